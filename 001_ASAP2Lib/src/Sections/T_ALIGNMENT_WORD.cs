@@ -1,0 +1,20 @@
+using System;
+using System.Collections.Generic;
+
+namespace ASAP2Lib.Sections
+{
+    public class T_ALIGNMENT_WORD : SectionBase
+    {
+        new public enum Fields
+        {
+            F_AlignmentBorder
+        }
+
+        public T_ALIGNMENT_WORD(KeyWords.Value v, List<String> items) : base(v, items)
+        {
+            ProcessParams<Fields>();
+        }
+
+        public UInt16 P_AlignmentBorder { get { return Convert.ToUInt16(Params[(int)Fields.F_AlignmentBorder]); } }
+    }
+}

@@ -1,0 +1,20 @@
+using System;
+using System.Collections.Generic;
+
+namespace ASAP2Lib.Sections
+{
+    public class T_BIT_MASK : SectionBase
+    {
+        new public enum Fields
+        {
+            F_Mask
+        }
+
+        public T_BIT_MASK(KeyWords.Value v, List<String> items) : base(v, items)
+        {
+            ProcessParams<Fields>();
+        }
+
+        public UInt32 P_Mask { get { return Convert.ToUInt32((Params)[(int)Fields.F_Mask].Remove(0, 2), 16); } }
+    }
+}

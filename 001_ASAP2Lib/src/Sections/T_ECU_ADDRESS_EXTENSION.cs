@@ -1,0 +1,25 @@
+using System.Collections.Generic;
+
+namespace ASAP2Lib.Sections
+{
+    public class T_ECU_ADDRESS_EXTENSION : SectionBase
+    {
+        public enum Fields
+        {
+            F_Extension
+        }
+
+        public T_ECU_ADDRESS_EXTENSION(KeyWords.Value v, List<string> items) : base(v, items)
+        {
+            ProcessParams<Fields>();
+        }
+
+        public short P_Extension
+        {
+            get
+            {
+                return System.Convert.ToInt16(Params[(int)Fields.F_Extension].Remove(0, 2), 16);
+            }
+        }
+    }
+}
