@@ -1,8 +1,5 @@
 using System;
 using CommonLib.Checksum;
-using CommonLib.Logger;
-using CommonLib.RTSim4Lib;
-using CommonLib.DispComKSim4Lib.Protocol;
 using CommonLib.Memory;
 using System.IO;
 

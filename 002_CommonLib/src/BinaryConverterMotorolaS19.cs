@@ -1,9 +1,6 @@
 using System;
 using System.Text;
 using CommonLib.Checksum;
-using CommonLib.Logger;
-using CommonLib.RTSim4Lib;
-using CommonLib.DispComKSim4Lib.Protocol;
 using CommonLib.Memory;
 
 namespace CommonLib

@@ -1,6 +1,3 @@
-using CommonLib.Auto;
-using CommonLib.Lang;
-using CommonLib.Win32.GdiPlus;
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -10,7 +7,7 @@ namespace CommonLib.MaxMeters2
     [DefaultProperty("Value")]
     [DefaultEvent("ValueChanged")]
     [Description("Base class for meters")]
-    [ToolboxBitmap(typeof(d), "CommonLib.Resources.max_meters_icon")]
+    [ToolboxBitmap(typeof(BaseMeterAdv), "CommonLib.Resources.max_meters_icon")]
     public abstract class BaseMeterAdv : Control
     {
         private System.Timers.Timer _refresh_timer = new System.Timers.Timer();
