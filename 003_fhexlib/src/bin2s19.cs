@@ -63,7 +63,7 @@ namespace fhex_lib
             {
                 byte buf_cursor = 0; // How many byte in this line?
                 line = "";
-                line += "S3"; // S3
+                line += "S2"; // S2: a 3-byte address
                 for (file_cursor = cur_addr; file_cursor <= end_addr && buf_cursor < 32;)
                 {
                     load_buf[buf_cursor++] = memory[file_cursor++];
@@ -81,7 +81,7 @@ namespace fhex_lib
                 stb.Append(line);
                 cur_addr += buf_cursor;
             }
-            stb.Append("S804FF000003\r\n");
+            stb.Append("S804000000FB\r\n");
             try
             {
                 File.WriteAllText(nome_file, stb.ToString());
