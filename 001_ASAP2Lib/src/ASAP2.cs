@@ -310,7 +310,7 @@ namespace ASAP2Lib
                 {
                     item.InitComponents(this.Module, least_significant_byte_first);
                     sb.AppendLine(String.Format("{0,-" + length.ToString() + "} 0x{1:X8} 0x{2:X2} / {3} / {4}",
-                       new Object[] { item.P_Name }));
+                       new Object[] { item.P_Name, item.P_Address, item.Get_RECORD_LAYOUT__DataType_Size(), item.Get_FormatString(), item.P_Conversion }));
                 }
                 catch (Exception)
                 {
@@ -385,11 +385,11 @@ namespace ASAP2Lib
 
                 switch (item.P_Type)
                 {
-                    case E_Type.Values.CURVE:
-                    case E_Type.Values.MAP:
-                    case E_Type.Values.CUBOID:
-                    case E_Type.Values.VALUE:
-                    case E_Type.Values.VAL_BLK:
+                    case E_Type.Values.T_CURVE:
+                    case E_Type.Values.T_MAP:
+                    case E_Type.Values.T_CUBOID:
+                    case E_Type.Values.T_VALUE:
+                    case E_Type.Values.T_VAL_BLK:
                         {
                             break;
                         }
@@ -424,7 +424,7 @@ namespace ASAP2Lib
             foreach (T_FUNCTION item in this.Functions.Values)
             {
                 item.InitComponents(this.Module);
-                sb.AppendLine(String.Format("{0,-" + length.ToString() + "} 0x{1:X8} 0x{2:X2} / {3} / {4}",
+                sb.AppendLine(String.Format("{0,-" + length.ToString() + "}",
                    new Object[] { item.P_Name }));
             }
 
@@ -454,7 +454,7 @@ namespace ASAP2Lib
             foreach (T_GROUP item in this.Groups.Values)
             {
                 item.InitComponents(this.Module);
-                sb.AppendLine(String.Format("{0,-" + length.ToString() + "} 0x{1:X8} 0x{2:X2} / {3} / {4}",
+                sb.AppendLine(String.Format("{0,-" + length.ToString() + "}",
                    new Object[] { item.P_GroupName }));
             }
 

@@ -172,7 +172,7 @@ namespace ASAP2Lib
 
         public static IEnumerable<String> GetWords(String txt)
         {
-            Regex rgx = new Regex("[^ \"]+|\"(?:[^\"\\\\]+|\\\\.)*\"", RegexOptions.None);
+            Regex rgx = new Regex("[^\\s\"]+|\"(?:[^\"\\\\]+|\\\\.)*\"", RegexOptions.None);
 
             return from object item in rgx.Matches(txt)
                    select ((Match)item).Value.Replace("\"", string.Empty);
@@ -573,9 +573,9 @@ namespace ASAP2Lib
 
         public static String FormatNumber(Double num, String format_string)
         {
-            String format_exp = GetFormatExpression(format_string);
+            String format_exp = "F" + GetDecimalPlaces(format_string);
 
-            String formatted_number = string.Format(Thread.CurrentThread.CurrentCulture, "{" + format_exp + "}", num).Replace(".", ",");
+            String formatted_number = string.Format(Thread.CurrentThread.CurrentCulture, "{0:" + format_exp + "}", num).Replace(".", ",");
             return (formatted_number);
         }
 

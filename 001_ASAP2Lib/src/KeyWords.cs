@@ -941,7 +941,13 @@ namespace ASAP2Lib
       /// <summary>
       /// CHARACTERISTIC physical value depends on other CHARACTERISTICs physical values
       /// </summary>
-      KEY_VIRTUAL_CHARACTERISTIC
+      KEY_VIRTUAL_CHARACTERISTIC,
+
+      /// <summary>
+      /// Not key words: A2L literals that stand for a missing reference (out of the key word index range)
+      /// </summary>
+      NO_INPUT_QUANTITY = 1000,
+      NO_COMPU_METHOD
     }
 
     /// <summary>
@@ -1002,7 +1008,16 @@ namespace ASAP2Lib
 
     public static string GetString<T>()
     {
-      return "/begin " + typeof(T).ToString().Remove(0, SectionHelper.CommonPrefix.Length);
+      return KEY_ + typeof(T).ToString().Remove(0, SectionHelper.CommonPrefix.Length);
+    }
+
+    /// <summary>
+    /// Gets the A2L text of a key word value.
+    /// </summary>
+    public static string Get(Value v)
+    {
+      string s = v.ToString();
+      return s.StartsWith(KEY_) ? s.Remove(0, PrefixLength) : s;
     }
 
   } // end of class KeyWords

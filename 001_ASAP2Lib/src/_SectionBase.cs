@@ -27,6 +27,12 @@ namespace ASAP2Lib
       }
     }
     public SectionBaseCollection SubSections { get; set; }
+
+    [JsonIgnore]
+    public KeyWords.Value Value { get { return KeyWordValueId; } }
+
+    protected static readonly SortedDictionary<KeyWords.Value, string> KeyWordOrderedDictionaryNames =
+      new SortedDictionary<KeyWords.Value, string>(Enum.GetValues(typeof(KeyWords.Value)).Cast<KeyWords.Value>().ToDictionary(v => v, KeyWords.Get));
     #endregion
 
     #region Operations
