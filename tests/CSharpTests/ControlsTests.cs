@@ -48,9 +48,10 @@ namespace CSharpTests
                 m.Value = -60;
                 Assert.Equal(-10f, m.Value);
             }
-            var v = new MaxMetersV { Max = 90 };
+            var v = new MaxMetersV { Size = new Size(200, 150), Max = 90, EnableChangeBackColor = true, ThChangeBackColor = 50, BackColor_OverTh = Color.Lime };
             v.Value = 140;
             Assert.Equal(140f, v.RealValue);
+            Assert.Equal(Color.Lime.ToArgb(), Draw(v).GetPixel(5, 5).ToArgb());
             var g = new AquaGauge { Size = new Size(150, 150), MinValue = -10, MaxValue = 90 };
             g.Value = g.MinValue;
             Bitmap gl = Draw(g);
