@@ -2,12 +2,15 @@ Imports max_Ex
 Imports CommonLib
 Imports CommonLibVB
 Imports max_Comm
+Imports Utils = CommonLibVB.Utils
 
 ''' <summary>
 ''' Values(5) declares six elements (indices 0 to 5). The constructor sets only indices 0 to 4
 ''' to empty strings, so index 5 stays Nothing.
 ''' </summary>
 Public Class TableProp
+    ''' <summary>Length of a variable that can size a table dimension: a single value.</summary>
+    Public Const VAR_LEN_1 As Integer = 1
     Public Nome As String
     Public Values(5) As String
     Public RetStatus As MsgBoxResult

@@ -34,6 +34,14 @@ Public Module Common
 
     Public AUTO_COMPARE_FOLDER As String = DOC_TOOL & "cyleza\autocompare\"
 
+    ' Configuration archives (max_Updater_Plus): the name of the uploaded list, the prefix of an archive's
+    ' name (resource <prefix>NNNNNN, server NNNNNN.zip) for each kind of configuration, and their password.
+    Public Const DOC_TOOL__CONFIG As String = "config"
+    Public Const DOC_TOOL__CONFIG_PREFIX As String = "config_"
+    Public Const DOC_TOOL__CONFIG_PREFIX_LR_ISO As String = "config_lriso_"
+    Public Const DOC_TOOL__CONFIG_PREFIX_RSA As String = "config_rsa_"
+    Public Const CONFIG_ZIP__PASSWORD As String = "cyleza-config"
+
     Public LICENSE_FOLDER_TALTANOR As String = DOC_TOOL & "cyleza\license\taltanor\"
     Public LICENSE_FOLDER_PELTENIX As String = DOC_TOOL & "cyleza\license\peltenix\"
 
@@ -88,6 +96,10 @@ Public Module Common
 
     '* Percorso completo del file di configurazione report
     Public LR_ISO__CONFIG_FILE_REPORT As String = LR_ISO__CONFIG_FOLDER & CONFIG_NOME_REPORT
+
+    ' Name shown in the calibration file filters, and the extension of calibration files.
+    Public Const NAME_PROGRAM As String = "cyleza"
+    Public Const CalibFiles_Extension As String = "cal"
 
     ' Filters for OpenFileDialogs.
     Public CAL_FILE_DIALOG_FILTER As String = NAME_PROGRAM & " (*.cal,*.cx3)|*.cal;*.cx3"
@@ -517,7 +529,7 @@ Public Module Common
 
         For k As Integer = 0 To float_list.Windows.Count - 1
             '* Ricerco ricorsivamente i controlli 
-            ctrls_out = float_list.Windows(k).egs.Controls.Find(nome_controllo, True)
+            ctrls_out = float_list.Windows(k).objs.Controls.Find(nome_controllo, True)
 
             result.AddRange(ctrls_out)
         Next

@@ -353,10 +353,10 @@ Public Class Form_Calibra_Horiz
         ' it shrink to nothing.
         horizontalBar.PanelSplitter.FixedPanel = FixedPanel.Panel1
         horizontalBar.PanelSplitter.IsSplitterFixed = True
-        Me.Panel20.Controls.Add(horizontalBar)
+        Me.pnlMain.Controls.Add(horizontalBar)
         ' The content panel starts just below the button strip. For example, ButtonHeight 24,
         ' ButtonsSpace 2, ButtonsBorderSize 1 and InternalBorderSize 1 give 24 + 4 + 2 + 2 = 32.
-        Me.Panel2.Top = horizontalBar.ButtonHeight + horizontalBar.ButtonsSpace * 2 + horizontalBar.ButtonsBorderSize * 2 + horizontalBar.InternalBorderSize * 2
+        Me.flpCalibraCommand.Top = horizontalBar.ButtonHeight + horizontalBar.ButtonsSpace * 2 + horizontalBar.ButtonsBorderSize * 2 + horizontalBar.InternalBorderSize * 2
 
         IsHorizontal = True
         Barra = horizontalBar
@@ -376,8 +376,8 @@ Public Class Form_Design_Ex
         Common.SetupMaxBar(verticalBar)
         ' The vertical bar shows only its button column, with no upper panel.
         verticalBar.PanelSplitter.Panel1Collapsed = True
-        Me.Panel20.Controls.Add(verticalBar)
-        Me.Panel2.Top = Me.Panel20.Width - Me.Panel2.Width - Me.Panel2.Left - 1
+        Me.pnl_top.Controls.Add(verticalBar)
+        Me.pnl_mode.Top = Me.pnl_top.Width - Me.pnl_mode.Width - Me.pnl_mode.Left - 1
         MaxBar1 = verticalBar
     End Sub
 
@@ -397,8 +397,8 @@ Public Class Form_Design_Horiz
         horizontalBar.PanelSplitter.Panel1MinSize = 0
         horizontalBar.PanelSplitter.FixedPanel = FixedPanel.Panel1
         horizontalBar.PanelSplitter.IsSplitterFixed = False
-        Me.Panel20.Controls.Add(horizontalBar)
-        Me.Panel2.Top = horizontalBar.ButtonHeight + horizontalBar.ButtonsSpace * 2 + horizontalBar.ButtonsBorderSize * 2 + Me.Panel20.Width - Me.Panel2.Width - Me.Panel2.Left - 1
+        Me.pnl_top.Controls.Add(horizontalBar)
+        Me.pnl_mode.Top = horizontalBar.ButtonHeight + horizontalBar.ButtonsSpace * 2 + horizontalBar.ButtonsBorderSize * 2 + Me.pnl_top.Width - Me.pnl_mode.Width - Me.pnl_mode.Left - 1
         MaxBar1 = horizontalBar
 
     End Sub

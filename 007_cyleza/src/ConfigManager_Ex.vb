@@ -11,6 +11,9 @@ Imports ZedGraph
 ''' rewrites the whole file, not only its own section.
 ''' </summary>
 Public Class ConfigManager_Ex : Inherits ConfigManager_Base
+    ' Prefixes of the function-key images in My.Resources.dnm: F1..F12, then the Ctrl+F1..F12 row.
+    Private Const csF As String = "F"
+    Private Const csN As String = "N"
 
     Private mSaveDecryptedConfig As Boolean = False
 
@@ -292,7 +295,7 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         ' Both lists are cleared first and filled in the same row order, so item n of egt stands
         ' for Windows(n).
         float_list.Windows.Clear()
-        float_list.egt.Items.Clear()
+        float_list.ListBoxFloatForm.Items.Clear()
 
         For Each r As DataRow In _ds.Tables(table_name).Rows
 
@@ -333,9 +336,9 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
             float_list.Windows.Add(f)
             ' The editing view lists windows by Name, the runtime view by their caption.
             If IsEditing Then
-                float_list.egt.Items.Add(f.Name)
+                float_list.ListBoxFloatForm.Items.Add(f.Name)
             Else
-                float_list.egt.Items.Add(f.Text)
+                float_list.ListBoxFloatForm.Items.Add(f.Text)
             End If
 
         Next
@@ -1059,10 +1062,10 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
             ' rows carry CS.CONTEST as panel id and the window name as component type.
             If Not myvisible Then f.Show()
 
-            For Each c As Control In f.egs.Controls
+            For Each c As Control In f.objs.Controls
                 Dim nr As DataRow = _ds.Tables(table_name).NewRow
 
-                If saveControl_in_datarow(f.egs, c, nr) Then
+                If saveControl_in_datarow(f.objs, c, nr) Then
                     saveBase_in_datarow(nr, CS.CONTEST, f.Name, c)
                     _ds.Tables(table_name).Rows.Add(nr)
                 End If
@@ -1733,4 +1736,11 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
 #End Region
 
+End Class
+
+''' <summary>Keys of the language table used by the layout code.</summary>
+Friend Class Lang
+    Friend Class Text_MainText
+        Public Const PANEL_LABEL_NO_BUTTONS As String = "PANEL_LABEL_NO_BUTTONS"
+    End Class
 End Class

@@ -452,7 +452,7 @@ End Class
     ''' </summary>
     Private Sub EnumDiagForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         If m_closeExt Then
-            max_Comm.Common.max_User.Save_FormLocation(Me)
+            Common.max_User.Save_FormLocation(Me)
             Return
         End If
 

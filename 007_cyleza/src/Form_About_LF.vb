@@ -28,7 +28,7 @@ Public Class Form_About_LF
     End Function
 
     Private Sub Form_About_LF_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Text = String.Format(Common.max_Lang.GetText_MainText("bx_about_titolo"), Common.PROGRAM_NAME)
+        Text = String.Format(Common.max_Lang.GetText_MainText("bx_about_titolo"), max_Comm.Common.PROGRAM_NAME)
 
         Dim c = CryptEngine.SoftwareCode(_sfw, _IsLrIso)
         ' An empty software code shows a localized message instead.

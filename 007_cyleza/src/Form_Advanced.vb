@@ -369,8 +369,8 @@ Partial Public Class Form_Advanced
                 Case Keys.F
                     ' CTRL + F
                     Form_Find_Table.Show()
-                    Form_Find_Table.txtNomeId.Focus()
-                    Form_Find_Table.txtNomeId.SelectAll()
+                    Form_Find_Table.TextBox_Find.Focus()
+                    Form_Find_Table.TextBox_Find.SelectAll()
 
                 Case Keys.V
                     ' CTRL + V
@@ -669,7 +669,7 @@ Partial Public Class Form_Advanced
                 ' new one. The changes are then saved at once, before the layout control is
                 ' renamed.
                 If r.Cells(0).Value <> newName Then
-                    For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_COLS_PALLINO
+                    For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_DOT_COLOR_VAR
                         If r.Cells(col).Value = oldName Then
                             r.Cells(col).Value = newName
                         End If
@@ -758,8 +758,8 @@ Partial Public Class Form_Advanced
 
     Private Sub menuProgFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuProgFind.Click
         Form_Find_Table.Show()
-        Form_Find_Table.txtNomeId.Focus()
-        Form_Find_Table.txtNomeId.SelectAll()
+        Form_Find_Table.TextBox_Find.Focus()
+        Form_Find_Table.TextBox_Find.SelectAll()
     End Sub
 
     Private Sub menuProgClear_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles menuProgClear.Click
@@ -935,13 +935,13 @@ Partial Public Class Form_Advanced
         ' the row are lost. The cells stay read-only either way; white only marks the row as a
         ' table and enables the double-click dialog.
         If isTable Then
-            For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_COLS_PALLINO
+            For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_DOT_COLOR_VAR
                 row.Cells(col) = New DataGridViewTextBoxCell
                 row.Cells(col).ReadOnly = True
                 row.Cells(col).Style.BackColor = Color.White
             Next
         Else
-            For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_COLS_PALLINO
+            For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_DOT_COLOR_VAR
                 row.Cells(col) = New DataGridViewTextBoxCell
                 row.Cells(col).ReadOnly = True
                 row.Cells(col).Style.BackColor = Color.LightGray
@@ -974,7 +974,7 @@ Partial Public Class Form_Advanced
 
                     Dim tbl As New TableProp
                     tbl.Nome = CStr(.Rows(CurrentRow).Cells(0).Value)
-                    For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_COLS_PALLINO
+                    For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_DOT_COLOR_VAR
                         ' col - 22 maps grid columns 22..26 (ASSE_COL_HEADER..ASSE_PALLINO) onto
                         ' Values(0..4). For example, ASSE_ROW_HEADER, column 23, becomes
                         ' Values(1). Get_Table_Prop fills Values in the same order.
@@ -988,7 +988,7 @@ Partial Public Class Form_Advanced
                         Exit Sub
                     End If
 
-                    For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_COLS_PALLINO
+                    For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_DOT_COLOR_VAR
                         .Rows(CurrentRow).Cells(col).Value = tbl.Values(col - 22)
                     Next
             End Select

@@ -343,7 +343,7 @@ Partial Public Class Form_Calibra_Base
         End If
 #End Region
         LogTiming("Load Maxbar")
-        Common.ConfigManager.LoadMaxBar(Me.MaxTabBar, Me.MaxTabBar.PanelContent, Common.obj_Form_Common.eem)
+        Common.ConfigManager.LoadMaxBar(Me.MaxTabBar, Me.MaxTabBar.PanelContent, Common.obj_Form_Common.ImageListStatus)
         If Me.MaxTabBar.Items.Count > 0 Then
             LogTiming("Load Layout")
             Common.ConfigManager.LoadLayout(Common.cmList, Me.MaxTabBar.PanelContent, Me.fixedPanel, Me.floatList, Me.myCalibraEvent)
@@ -1265,30 +1265,30 @@ Partial Public Class Form_Calibra_Base
         If mode = 1 Then 'Istanziazione e situazione iniziale
             lastTime = Date.Now
             totalTime = 0
-            Common.obj_Form_Common.efa.Text = ""
-            Common.obj_Form_Common.efa.Text &= String.Format("{0,-60}", message)
+            Common.obj_Form_Common.TextBoxInfo.Text = ""
+            Common.obj_Form_Common.TextBoxInfo.Text &= String.Format("{0,-60}", message)
         Else
             Dim currentTime As Date = Date.Now
             Dim elapsed As Double = currentTime.Subtract(lastTime).TotalMilliseconds / 1000
             totalTime += elapsed
             Dim elapsedText As String = String.Format("{0,6:#0.000}", elapsed)
-            Common.obj_Form_Common.efa.Text &= String.Format("{0,-10} s", elapsedText) & vbCrLf
-            Common.obj_Form_Common.efa.Text &= String.Format("{0,-60}", message)
+            Common.obj_Form_Common.TextBoxInfo.Text &= String.Format("{0,-10} s", elapsedText) & vbCrLf
+            Common.obj_Form_Common.TextBoxInfo.Text &= String.Format("{0,-60}", message)
             If mode = 2 Then
                 Dim totalText As String = String.Format("{0,8:#0.000}", totalTime)
-                Common.obj_Form_Common.efa.Text &= String.Format("{0,-10} s", totalText)
+                Common.obj_Form_Common.TextBoxInfo.Text &= String.Format("{0,-10} s", totalText)
                 If Common.lic.IsDeveloper Then
                     Try
-                        IO.File.WriteAllText(Common.TIME_FILE_BASE & DateTime.Now.ToString("yyyyMMdd_HHmmss") & Common.TIME_FILE_EXT, Common.obj_Form_Common.efa.Text)
+                        IO.File.WriteAllText(Common.TIME_FILE_BASE & DateTime.Now.ToString("yyyyMMdd_HHmmss") & Common.TIME_FILE_EXT, Common.obj_Form_Common.TextBoxInfo.Text)
                     Catch ex As Exception
                     End Try
                 End If
             End If
             lastTime = currentTime
         End If
-        Common.obj_Form_Common.efa.SelectionLength = 0
-        Common.obj_Form_Common.efa.SelectionStart = Common.obj_Form_Common.efa.Text.Length
-        Common.obj_Form_Common.efa.ScrollToCaret()
+        Common.obj_Form_Common.TextBoxInfo.SelectionLength = 0
+        Common.obj_Form_Common.TextBoxInfo.SelectionStart = Common.obj_Form_Common.TextBoxInfo.Text.Length
+        Common.obj_Form_Common.TextBoxInfo.ScrollToCaret()
         Application.DoEvents()
     End Sub
 #End Region

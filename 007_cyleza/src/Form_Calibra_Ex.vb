@@ -8,8 +8,8 @@ Public Class Form_Calibra_Ex
         Common.SetupMaxBar(Bar)
         ' Collapsing Panel1 leaves only the splitter's second panel visible.
         Bar.PanelSplitter.Panel1Collapsed = True
-        cont.Controls.Add(Bar)
-        pan_bar.Top = 0
+        pnlMain.Controls.Add(Bar)
+        flpCalibraCommand.Top = 0
         ' Keep this flag consistent with the vertical bar added above.
         IsHorizontal = False
         Barra = Bar

@@ -13,6 +13,24 @@ Public Class Form_Common
 
 #End Region
 
+#Region "image lists"
+
+    ' Pictures the main windows look up by key (blank placeholders): eek for the licence and about
+    ' buttons of the variants, ilImages16x16 for Form_Main's language button.
+    Friend ReadOnly eek As ImageList = KeyedImageList("LOCK.png", "UNLOCK.png", "3violet.ico", "crown.ico", "License",
+                                                      "page-unlocked", "picAbout.png", "picAbout_license_main.png", "sk", "em")
+    Friend ReadOnly ilImages16x16 As ImageList = KeyedImageList(menuUserResource.LIC_FILE, menuUserResource.LIC_KEY)
+
+    Private Shared Function KeyedImageList(ByVal ParamArray keys() As String) As ImageList
+        Dim il As New ImageList
+        For Each k As String In keys
+            il.Images.Add(k, New Bitmap(16, 16))
+        Next
+        Return il
+    End Function
+
+#End Region
+
 #Region "public enums"
     Public Enum CommonColorMode
         DontChange
@@ -1663,7 +1681,7 @@ Public Class Form_Common
         End If
     End Sub
     Private Function GetResourceBytes(ByVal resource_name As String) As Byte()
-        Dim res As IDictionaryEnumerator = My.Resources.ResourceManager.GetResourceSet(Globalization.CultureInfo.CurrentCulture, True, True).GetEnumerator()
+        Dim res As IDictionaryEnumerator = My.Resources.ResourceManager.GetResourceSet(System.Globalization.CultureInfo.CurrentCulture, True, True).GetEnumerator()
         While res.MoveNext
             Dim entry As DictionaryEntry = CType(res.Current, DictionaryEntry)
             If entry.Key = resource_name Then

@@ -2,6 +2,24 @@ Imports max_Comm
 Imports CommonLibVB.Utils
 
 Public Class Form_Conv
+
+    Private Const Form_Title As String = "Converter: "
+    Private Const Form_Conv_Add_Msg As String = "Name of the new converter:"
+    Private Const Form_Conv_Add_Title As String = "New converter"
+    Private Const Form_Conv_Add_Nope As String = "A converter with this name already exists."
+    Private Const Form_Conv_Mod_Msg As String = "Name of the copy of the selected converter:"
+    Private Const Form_Conv_Mod_Title As String = "Copy converter"
+    Private Const Form_Conv_Mod_Nope As String = Form_Conv_Add_Nope
+    Private Const Form_Conv_Txt_Msg As String = "Prefix to put before each text id (empty for none):"
+    Private Const Form_Conv_Txt_Title As String = "Text ids"
+    Private Const Form_Conv_Rem_Msg As String = "Remove the selected converter?"
+    Private Const Form_Conv_Rem_Title As String = "Remove converter"
+    Private Const Form_Conv_Rem_Yep As String = "Removing a converter is not available."
+    ' Row titles of the external function's seven coefficients and six parameter names.
+    Private Const sExt0 As String = "C0", sExt1 As String = "C1", sExt2 As String = "C2", sExt3 As String = "C3",
+                  sExt4 As String = "C4", sExt5 As String = "C5", sExt6 As String = "C6"
+    Private Const sP0 As String = "P0", sP1 As String = "P1", sP2 As String = "P2", sP3 As String = "P3",
+                  sP4 As String = "P4", sP5 As String = "P5"
 #Region "State variables"
     Private CurrentConv As tag_Converter = Nothing
     Private name_selected As String = ""

@@ -435,7 +435,7 @@ Public Class Form_Dep
             If Not needBlock Then
                 vvform.Show()
             End If
-            For Each c As Control In vvform.egs.Controls
+            For Each c As Control In vvform.objs.Controls
 
                 Dim cov = New maxObjG(c.Name)
 
@@ -872,3 +872,38 @@ tab_error:
     End Class
 
 End Class
+
+Namespace My_Resources
+    ''' <summary>
+    ''' Texts of Form_Dep and the markers it keys its grid groups by. Column 0 of a group row is
+    ''' drawn with zero width and holds only the group's kind (FP, SC, FB), which Link_Controller
+    ''' reads back. The fixed panel and the bar pages are both filed under the one window name
+    ''' GR_PANEL_BAR, and a page's panel is found by GR_PANEL_CONTROLS and the tab's key.
+    ''' </summary>
+    Friend Module Resources
+        Public Const Form_Dep_Title As String = "Dependencies: "
+        Public Const Form_Dep_TitleDcCheckBox As String = " - "
+        Public Const Form_Dep_TitleDCNomeOpzione As String = "option "
+        Public Const btn_ID As String = "ID"
+        Public Const btn_Name As String = "Name"
+        Public Const btn_Suffix As String = "Type"
+        Public Const btn_Hidden As String = "Hide"
+        Public Const btn_Disabled As String = "Disable"
+        Public Const btn_PanelVisible As String = "Visible"
+        Public Const btn_PanelEnable As String = "Enabled"
+        Public Const btn_Line_Disp As String = "Line"
+        Public Const GR_Disabled_dfv As String = "-"
+        Public Const on_FP As String = "Fixed panel"
+        Public Const Sections_FP As String = "FP"
+        Public Const Sections_SC As String = "SC"
+        Public Const Sections_FB As String = "FB"
+        Public Const UserControls_List As String = Sections_FP
+        Public Const SystemControlse_List As String = Sections_SC
+        Public Const Sub_Forms_List As String = Sections_FB
+        Public Const GR_PANEL_BAR As String = "GR_PANEL_BAR"
+        Public Const GR_FIXED_PANEL As String = GR_PANEL_BAR
+        Public Const GR_FLOAT_WINDOW As String = "GR_FLOAT_WINDOW_"
+        Public Const Declared_Controls As String = "Declared_Controls"
+        Public ReadOnly GR_PANEL_CONTROLS As String = CS.PANELNAME
+    End Module
+End Namespace

@@ -6,6 +6,15 @@ Imports CommonLibVB
 
 Public Partial Class Form_Design_Base
 
+    ' A tab's panel is named this prefix and the tab's key, as ConfigManager_Ex names the pages it loads.
+    Private ReadOnly PANEL_TAG_PREFIX As String = CS.PANELNAME
+    ' The last tab of the bar, which adds a new tab when clicked: its key and its text are the one marker.
+    Private Const CANCELLO_MARKER As String = "#"
+    Private Const TABREMOVED_MARKER As String = CANCELLO_MARKER
+    ' Text of a new tab, followed by "#" and its key; title of the floating window of an imported blue panel.
+    Private Const TABTEMPLATE_LABEL As String = "Tab"
+    Private Const CFG_BLUEFLOATING_NAME As String = "Blue panel"
+
     ''' <summary>
     ''' Tutto applies the change to labels, panel labels and objects alike.
     ''' </summary>
@@ -185,7 +194,7 @@ Public Partial Class Form_Design_Base
         Else : FixedPanel = Nothing
         End If
 
-        ConfigManager.LoadMaxBar(MaxBar1, MaxBar1.PanelContent, obj_Form_Common.MainImageList)
+        ConfigManager.LoadMaxBar(MaxBar1, MaxBar1.PanelContent, obj_Form_Common.ImageListStatus)
         ConfigManager.LoadWindows(FloatForm)
 
         ConfigManager.LoadLayout(cmList, MaxBar1.PanelContent, FixedPanel, FloatForm, Evento)
@@ -317,10 +326,10 @@ Public Partial Class Form_Design_Base
 
         If (chk_dep.Checked) Then
             Depender.OffAllDep()
-            DeselectAllControls()
+            bn.cnx()
         Else
             Depender.LoadAllDep()
-            DeselectAllControls()
+            bn.cnx()
 
         End If
     End Sub
@@ -351,12 +360,12 @@ Public Partial Class Form_Design_Base
                 ' converted to panel coordinates.
                 Dim p2 As Point = sender.PointToClient(New Point(Common.SnapCoord(e.X), Common.SnapCoord(e.Y)))
                 Dim ge2 As New GraphicalControl(Evento, p2, True)
-                ge2.EditMenu = obj_Form_Common.EditMenuObj
+                ge2.EditMenu = obj_Form_Common.ContextMenuObj
                 ge2.CONTROLLO_MAX = cm2
                 Dim c2() As Control = ge2.ToControlloConEtichetta()
                 For Each ctl As Control In c2
                     AddControlPlusCorrectBounds(cpanel, ctl)
-                    AddNewHandlersToControl(ctl)
+                    bn.cnn(ctl)
                 Next
 
             End If
@@ -373,7 +382,7 @@ Public Partial Class Form_Design_Base
 
 
     Private Sub PanelMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        DeselectAllControls()
+        bn.cnx()
     End Sub
 
     Private Sub PanelMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -396,7 +405,7 @@ Public Partial Class Form_Design_Base
             Dim objects() As Control = newGE.ToPanelLabel(nome2.NomePanelLabel)
             For Each nuovo As Control In objects
                 AddControlPlusCorrectBounds(cpanel, nuovo)
-                AddNewHandlersToControl(nuovo)
+                bn.cnn(nuovo)
             Next
         End If
 
@@ -418,7 +427,7 @@ Public Partial Class Form_Design_Base
             curr_panel = CType(sender, CustomPanel)
             LastPos = e.Location
             PopulateGradient()
-            obj_Form_Common.EditMenuBar.Show(CType(sender, Control), e.Location)
+            obj_Form_Common.ContextMenuUser.Show(CType(sender, Control), e.Location)
         End If
 
     End Sub
@@ -456,7 +465,7 @@ Public Partial Class Form_Design_Base
 
         Next
 
-        UpdateStreatchingMode(cpanel, p, index_to_be_toggled)
+        bn.cnp(cpanel, p, index_to_be_toggled)
 
     End Sub
 
@@ -481,7 +490,7 @@ Public Partial Class Form_Design_Base
                 AddHandler .MouseUp, AddressOf PanelMouseUp
                 AddHandler .RectSelectionEnd, AddressOf UpdateSelectedControls
                 For Each c As Control In .Controls
-                    AddNewHandlersToControl(c)
+                    bn.cnn(c)
                 Next
             End With
         End If
@@ -539,7 +548,7 @@ Public Partial Class Form_Design_Base
             AddHandler TestPanel.MouseUp, AddressOf PanelMouseUp
             AddHandler TestPanel.RectSelectionEnd, AddressOf UpdateSelectedControls
             For Each c As Control In TestPanel.Controls
-                AddNewHandlersToControl(c)
+                bn.cnn(c)
             Next
 
         End If
@@ -588,7 +597,7 @@ Public Partial Class Form_Design_Base
 
     Private Sub CreatePanel_Predefinito()
 
-        Dim npan As New MaxTabbedItem(CANCELLO_MARKER, TABREMOVED_MARKER, obj_Form_Common.MainImageList.Images("unchecked"), True, True)
+        Dim npan As New MaxTabbedItem(CANCELLO_MARKER, TABREMOVED_MARKER, obj_Form_Common.ImageListStatus.Images("unchecked"), True, True)
         MaxBar1.Items.Add(npan, True)
 
     End Sub
@@ -599,7 +608,7 @@ Public Partial Class Form_Design_Base
     ''' </summary>
     Private Sub CreatePanel_RadioButton(index As Integer, label As String)
 
-        Dim npan As New MaxTabbedItem(CStr(index), label, obj_Form_Common.MainImageList.Images("checked"), True, True)
+        Dim npan As New MaxTabbedItem(CStr(index), label, obj_Form_Common.ImageListStatus.Images("checked"), True, True)
         npan.Immagine = Nothing
 
         If MaxBar1.Items.Count = 0 Then
@@ -727,7 +736,7 @@ Public Partial Class Form_Design_Base
                     MaxBar1.SelectedKey = cmd.Name
                     ChangeTabbedItemClk(cmd.Name)
                     PopulateUtente()
-                    obj_Form_Common.EditMenuTab.Show(CType(sender, Control), e.Location)
+                    obj_Form_Common.ContextMenuPanel.Show(CType(sender, Control), e.Location)
                 End If
 
         End Select
@@ -740,37 +749,37 @@ Public Partial Class Form_Design_Base
     ''' </summary>
     Private Sub AddEventHandler_FormSpecific()
 
-        AddHandler obj_Form_Common.BarColor1MenuItem.Click, AddressOf BarColor1_Click
-        AddHandler obj_Form_Common.BarColor2MenuItem.Click, AddressOf BarColor2_Click
-        AddHandler obj_Form_Common.BarPasteMenuItem.Click, AddressOf BarPaste_Click
+        AddHandler obj_Form_Common.MenuUserItem1.Click, AddressOf BarColor1_Click
+        AddHandler obj_Form_Common.MenuUserItem2.Click, AddressOf BarColor2_Click
+        AddHandler obj_Form_Common.MenuUserItem4.Click, AddressOf BarPaste_Click
     End Sub
 
     Private Sub AddEventHandler_Common()
 
-        AddHandler obj_Form_Common.TabRenameMenuItem.Click, AddressOf TabRename_Click
-        AddHandler obj_Form_Common.TabIconMenuItem.Click, AddressOf TabIcon_Click
-        AddHandler obj_Form_Common.TabDeleteMenuItem.Click, AddressOf TabDelete_Click
-        AddHandler obj_Form_Common.TabMoveLeftMenuItem.Click, AddressOf TabMoveLeft_Click
-        AddHandler obj_Form_Common.TabMoveRightMenuItem.Click, AddressOf TabMoveRight_Click
-        AddHandler obj_Form_Common.TabRemoveIconMenuItem.Click, AddressOf TabRemoveIcon_Click
+        AddHandler obj_Form_Common.MenuPanelItem1.Click, AddressOf TabRename_Click
+        AddHandler obj_Form_Common.MenuPanelItem2.Click, AddressOf TabIcon_Click
+        AddHandler obj_Form_Common.MenuPanelDelete.Click, AddressOf TabDelete_Click
+        AddHandler obj_Form_Common.MenuPanelItem4.Click, AddressOf TabMoveLeft_Click
+        AddHandler obj_Form_Common.MenuPanelItem5.Click, AddressOf TabMoveRight_Click
+        AddHandler obj_Form_Common.MenuPanelItem3.Click, AddressOf TabRemoveIcon_Click
 
     End Sub
 
     Private Sub RemoveEventHandler_FormSpecific()
 
-        RemoveHandler obj_Form_Common.BarColor1MenuItem.Click, AddressOf BarColor1_Click
-        RemoveHandler obj_Form_Common.BarColor2MenuItem.Click, AddressOf BarColor2_Click
-        RemoveHandler obj_Form_Common.BarPasteMenuItem.Click, AddressOf BarPaste_Click
+        RemoveHandler obj_Form_Common.MenuUserItem1.Click, AddressOf BarColor1_Click
+        RemoveHandler obj_Form_Common.MenuUserItem2.Click, AddressOf BarColor2_Click
+        RemoveHandler obj_Form_Common.MenuUserItem4.Click, AddressOf BarPaste_Click
     End Sub
 
     Private Sub RemoveEventHandler_Common()
 
-        RemoveHandler obj_Form_Common.TabRenameMenuItem.Click, AddressOf TabRename_Click
-        RemoveHandler obj_Form_Common.TabIconMenuItem.Click, AddressOf TabIcon_Click
-        RemoveHandler obj_Form_Common.TabDeleteMenuItem.Click, AddressOf TabDelete_Click
-        RemoveHandler obj_Form_Common.TabMoveLeftMenuItem.Click, AddressOf TabMoveLeft_Click
-        RemoveHandler obj_Form_Common.TabMoveRightMenuItem.Click, AddressOf TabMoveRight_Click
-        RemoveHandler obj_Form_Common.TabRemoveIconMenuItem.Click, AddressOf TabRemoveIcon_Click
+        RemoveHandler obj_Form_Common.MenuPanelItem1.Click, AddressOf TabRename_Click
+        RemoveHandler obj_Form_Common.MenuPanelItem2.Click, AddressOf TabIcon_Click
+        RemoveHandler obj_Form_Common.MenuPanelDelete.Click, AddressOf TabDelete_Click
+        RemoveHandler obj_Form_Common.MenuPanelItem4.Click, AddressOf TabMoveLeft_Click
+        RemoveHandler obj_Form_Common.MenuPanelItem5.Click, AddressOf TabMoveRight_Click
+        RemoveHandler obj_Form_Common.MenuPanelItem3.Click, AddressOf TabRemoveIcon_Click
 
     End Sub
 
@@ -827,9 +836,9 @@ Public Partial Class Form_Design_Base
             Try
                 Dim ico As New System.Drawing.Icon(ofd.FileName)
                 ' The image list holds only the most recent icon, stored under the key "tab_icon".
-                obj_Form_Common.TabIconImageList.Images.Clear()
-                obj_Form_Common.TabIconImageList.Images.Add("tab_icon", ico)
-                MaxBar1.SelectedItem.Immagine = obj_Form_Common.TabIconImageList.Images("tab_icon")
+                obj_Form_Common.ImageListLarge.Images.Clear()
+                obj_Form_Common.ImageListLarge.Images.Add("tab_icon", ico)
+                MaxBar1.SelectedItem.Immagine = obj_Form_Common.ImageListLarge.Images("tab_icon")
             Catch ex As Exception
                 MsgBox("Impossibile caricare l'icona!", MsgBoxStyle.Information, PROGRAM_TITLE)
             End Try
@@ -894,7 +903,7 @@ Public Partial Class Form_Design_Base
 
     Private Sub BarPaste_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         If curr_panel IsNot Nothing Then
-            PasteControls(curr_panel, LastPos)
+            PanelClipboard.PasteSelection(curr_panel, LastPos)
         End If
     End Sub
 
@@ -908,7 +917,7 @@ Public Partial Class Form_Design_Base
             menu.Items.Add(mi)
         Next
 
-        obj_Form_Common.TabUserMenuItem.DropDown = menu
+        obj_Form_Common.MenuPanelOptions.DropDown = menu
     End Sub
 
     Private Sub PopulateUtente()
@@ -917,7 +926,7 @@ Public Partial Class Form_Design_Base
 
         If Utils.FindControlByName1level(MaxBar1.PanelContent, panelname, cp) Then
             Dim utente As String = SysVarOper.FindText(cp.Utente)
-            Dim menu As ToolStripDropDownMenu = CType(obj_Form_Common.TabUserMenuItem.DropDown, ToolStripDropDownMenu)
+            Dim menu As ToolStripDropDownMenu = CType(obj_Form_Common.MenuPanelOptions.DropDown, ToolStripDropDownMenu)
             For k = 0 To menu.Items.Count - 1
                 Dim mi As ToolStripMenuItem = CType(menu.Items(k), ToolStripMenuItem)
                 mi.Checked = (mi.Text = utente)
@@ -954,13 +963,13 @@ Public Partial Class Form_Design_Base
             menu.Items.Add(mi)
         Next
 
-        obj_Form_Common.BarGradientMenuItem.DropDown = menu
+        obj_Form_Common.MenuUserItem3.DropDown = menu
     End Sub
 
     Private Sub PopulateGradient()
         If curr_panel IsNot Nothing Then
             Dim sel As Integer = CInt(curr_panel.GradientMode)
-            Dim menu As ToolStripDropDownMenu = CType(obj_Form_Common.BarGradientMenuItem.DropDown, ToolStripDropDownMenu)
+            Dim menu As ToolStripDropDownMenu = CType(obj_Form_Common.MenuUserItem3.DropDown, ToolStripDropDownMenu)
             For k = 0 To menu.Items.Count - 1
                 CType(menu.Items(k), ToolStripMenuItem).Checked = (k = sel)
             Next
@@ -1020,7 +1029,7 @@ Public Partial Class Form_Design_Base
             obj_Form_ObjProp.WindowState = FormWindowState.Normal
         End If
 
-        RefreshObjProp()
+        bm.cmm(Common.DesignCurrentControl)
 
         obj_Form_ObjProp.Show()
         obj_Form_ObjProp.Focus()
@@ -1232,7 +1241,7 @@ Public Partial Class Form_Design_Base
         ' Calcola il posizionamento minimo
 
         Dim x_min As Integer = Integer.MaxValue
-        For Each cc As Control In form_float.FloatPanel.Controls
+        For Each cc As Control In form_float.objs.Controls
             Dim p As Point = cc.Location
             If p.X < x_min Then x_min = p.X
         Next
@@ -1240,7 +1249,7 @@ Public Partial Class Form_Design_Base
         ' Elimina il minimo in eccesso
         If x_min < pos_start.X Then
             x_min = -x_min + pos_start.X
-            For Each cc As Control In form_float.FloatPanel.Controls
+            For Each cc As Control In form_float.objs.Controls
                 cc.Left += x_min
             Next
         End If
@@ -1250,7 +1259,7 @@ Public Partial Class Form_Design_Base
         Dim ymax As Integer = 0
 
 
-        For Each cc As Control In form_float.FloatPanel.Controls
+        For Each cc As Control In form_float.objs.Controls
 
             Dim temp_e As Integer = cc.Location.X + cc.Size.Width
 
@@ -1267,11 +1276,11 @@ Public Partial Class Form_Design_Base
         Next
 
         ' Calcola location del panel interno
-        Dim pX As Integer = (form_float.Width - form_float.FloatPanel.Width) / 2
+        Dim pX As Integer = (form_float.Width - form_float.objs.Width) / 2
         ' pX is half the width difference between the window and its inner panel, taken as the
         ' border. pY is the rest of the vertical chrome. A 216x239 window around a 200x200 panel
         ' gives pX 8 and pY 23.
-        Dim pY As Integer = form_float.Height - form_float.FloatPanel.Height - pX * 2
+        Dim pY As Integer = form_float.Height - form_float.objs.Height - pX * 2
 
         ' The size is the content extent plus the pos_start margin plus the chrome. For the
         ' example above it is (xmax + 21, ymax + 44).
@@ -1500,7 +1509,7 @@ Public Partial Class Form_Design_Base
             Dim ctrlPanel = FloatForm.Windows(0)
 
             p += CType(pos_start, Size)
-            Return CreateCustomPanelControl(cm2, p, ctrlPanel.FloatPanel)
+            Return CreateCustomPanelControl(cm2, p, ctrlPanel.objs)
         End If
 
 
@@ -1549,7 +1558,7 @@ Public Partial Class Form_Design_Base
 
         End If
 
-        gg.EditMenu = obj_Form_Common.EditMenuObj
+        gg.EditMenu = obj_Form_Common.ContextMenuObj
         gg.CONTROLLO_MAX = cm2
 
 
@@ -1559,7 +1568,7 @@ Public Partial Class Form_Design_Base
 
             If Not c2(i2) Is Nothing Then
                 AddControlPlusCorrectBounds(cp_, c2(i2))
-                AddNewHandlersToControl(c2(i2))
+                bn.cnn(c2(i2))
             End If
 
         Next

@@ -2,6 +2,24 @@ Imports max_Comm
 
 Public Class Form_Diagnosi_Editor
 
+    ' A diagnostic is one unsigned byte.
+    Private Const cdDiagnosticsType As String = "Byte"
+    Private Const cdDiagnosticsSign As String = "+"
+    Private Const cdDiagnosticsSaveDialogQuestion As String = "Save the changes to the diagnostics?"
+    Private Const cdSortMsg As String = "This column cannot be sorted."
+    Private Const cdSortErrMsg As String = "Sorting failed: "
+    Private Const cdImportDiagDialogQuestion As String = "Choose an .xml or .cnv file."
+    Private Const cdAppendDiagDialogQuestion As String = cdImportDiagDialogQuestion
+    Private Const cdImportDiagDialogSuccess1 As String = "Added "
+    Private Const cdImportDiagDialogSuccess2 As String = " error diagnostics and "
+    Private Const cdImportDiagDialogSuccess3 As String = " diagnostics."
+    Private Const cdImportDiagDialogNoData As String = "No new diagnostics in the file."
+    ' The kinds of file the import dialogs offer.
+    Private Const fnameExtension1 As String = ".xml"
+    Private Const fnameExtension2 As String = ".cnv"
+    Private Const fnameBlueExtension1 As String = fnameExtension1
+    Private Const fnameBlueExtension2 As String = fnameExtension2
+
     Private myFind As Form_Find
     Private editingComboBox As DataGridViewComboBoxEditingControl
     ''' <summary>
@@ -207,7 +225,7 @@ Public Class Form_Diagnosi_Editor
             Select Case e.KeyCode
                 Case Keys.F
                     myFind.Show()
-                    myFind.txt_Find.Focus()
+                    myFind.TextBox_Find.Focus()
             End Select
         Else
             Select Case e.KeyCode
@@ -285,7 +303,7 @@ Public Class Form_Diagnosi_Editor
 
     Private Sub find(sender As Object, e As EventArgs) Handles miFind.Click
         myFind.Show()
-        myFind.txt_Find.Focus()
+        myFind.TextBox_Find.Focus()
     End Sub
 
     ''' <summary>

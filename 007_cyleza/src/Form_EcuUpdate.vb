@@ -116,7 +116,7 @@ Public Class Form_EcuUpdate
             ' FAIL TO OPENING VERSION FILE
             ' -> default(init) state
             ReinitDataGridView()
-            MsgBox("Corrupt file.", MsgBoxStyle.Critical, Common.PROGRAM_TITLE)
+            MsgBox("Corrupt file.", MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_TITLE)
             Exit Sub
         End If
 
@@ -157,7 +157,7 @@ Public Class Form_EcuUpdate
 
 
         Else
-            MsgBox("Fail to saving file.", MsgBoxStyle.Critical, Common.PROGRAM_TITLE)
+            MsgBox("Fail to saving file.", MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_TITLE)
             ' Clearing the path makes the next save go through SaveAs.
             EcuFilePath = "" ' reset ..
             SetTitle("")
@@ -304,7 +304,7 @@ Public Class Form_EcuUpdate
             ' The extension is checked again because a file name typed into the dialog can bypass
             ' the filter. The check is case-insensitive.
             If (System.IO.Path.GetExtension(path).ToUpper <> ".ECUFA") Or (EcuUpdater.CheckFirmwareName(fa_name) = False) Then
-                MsgBox(fa_name & ": This is not a FW image file.", MsgBoxStyle.Exclamation, Common.PROGRAM_TITLE)
+                MsgBox(fa_name & ": This is not a FW image file.", MsgBoxStyle.Exclamation, max_Comm.Common.PROGRAM_TITLE)
                 Exit Sub
             End If
 
@@ -366,7 +366,7 @@ Public Class Form_EcuUpdate
             ' A file name typed into the dialog can bypass the filter, so the extension is checked
             ' here. The check is case-insensitive.
             If System.IO.Path.GetExtension(path).ToUpper <> ".DAT" Then
-                MsgBox(path & ": This is not a calibration data file.", MsgBoxStyle.Exclamation, Common.PROGRAM_TITLE)
+                MsgBox(path & ": This is not a calibration data file.", MsgBoxStyle.Exclamation, max_Comm.Common.PROGRAM_TITLE)
                 Exit Sub
             End If
 

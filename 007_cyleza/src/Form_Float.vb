@@ -82,7 +82,7 @@ Public Class Form_Float
             Case &HA1
                 If Me.EditMode Then
                     Common.DesignCurrentForm = Me
-                    SetMovedForm(Me)
+                    bm.cml(Me)
                 End If
             Case &HA3
         End Select
@@ -133,11 +133,11 @@ Public Class Form_Float
     Private Sub Form_Float_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
         If Not EditMode Then Exit Sub
         Common.DesignCurrentForm = Me
-        SetMovedForm(Me)
+        bm.cml(Me)
     End Sub
     Public Sub objs_SetEditProp()
         For Each ctrl As Control In objs.Controls
-            FRMObj_SetEditProp(ctrl)
+            bn.cnn(ctrl)
         Next
     End Sub
     Private selectedctrl As Boolean = False
@@ -183,7 +183,7 @@ Public Class Form_Float
         ' coordinates.
         Dim tlP As Point = sndr.PointToClient(New Point(Common.SnapCoord(e.X), Common.SnapCoord(e.Y)))
         Dim gctrl As New GraphicalControl(CalibraEv, tlP, True)
-        gctrl.EditMenu = Common.obj_Form_Common.edp
+        gctrl.EditMenu = Common.obj_Form_Common.ContextMenuObj
         gctrl.CONTROLLO_MAX = currentMaxObjG
         Dim DSrow As DataRow = Nothing
         ' May return the control together with its label; every returned control is added and
@@ -191,7 +191,7 @@ Public Class Form_Float
         Dim addedctrls() As Control = gctrl.ToControlloConEtichetta(DSrow, False, False)
         For Each ctr As Control In addedctrls
             Common.AddControlPlusCorrectBounds(sndr, ctr)
-            FRMObj_SetEditProp(ctr)
+            bn.cnn(ctr)
         Next
     End Sub
 
@@ -204,7 +204,7 @@ Public Class Form_Float
 
     Private Sub objs_MouseClick(sender As Object, e As MouseEventArgs) Handles objs.MouseClick
         If EditMode Then
-            FRMObj_PanelClick()
+            bn.cnx()
         End If
     End Sub
     Private Sub SetPanDrawProp()
@@ -371,6 +371,6 @@ Public Class Form_Float
             End If
         Next
         If pID < 0 Then Exit Sub
-        FRMObj_MouseDown(objs.SelectedObjs(pID), New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        bn.cnq(objs.SelectedObjs(pID), New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
     End Sub
 End Class

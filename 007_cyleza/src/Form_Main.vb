@@ -2,6 +2,9 @@ Imports max_Comm
 Imports System.IO
 
 Partial Public Class Form_Main
+    ' Keys of il_EcuComm: the picture of btn_EcuComm while communication runs and while it is stopped.
+    Private Const SOCKET_GREEN As String = "kernel_load"
+    Private Const SOCKET_BLACK As String = "BlankImageTransparent"
     Dim res_basic As Byte()
     Dim res_standard As Byte()
 
@@ -67,7 +70,7 @@ Partial Public Class Form_Main
         obj_Form_Common.SetLicFolder(LICENSE_FOLDER_TALTANOR)
         obj_Form_Common.SetFormAbout(New Form_About_LF(obj_Form_Common.ProgramSelector, obj_Form_Common.Is_LR_ISO_Comp))
         obj_Form_Common.SetFormSplash(s)
-        obj_Form_Common.SetLabelSplash(s.lb_MainTextSplashScreen)
+        obj_Form_Common.SetLabelSplash(s.Label1)
         obj_Form_Common.SetToolButtonLang(tsb_Lang)
         obj_Form_Common.SetMenuSuperAutoSaveDecrypted(mnu_AutoSaveDecrypted)
         '
@@ -226,7 +229,7 @@ Partial Public Class Form_Main
 
         ' Only these two operations update the panel; any other result is ignored.
         Select Case result.operation
-        Case Form_Common.CommonWorkerOperation.StoreLC02_Data
+        Case Form_Common.CommonWorkerOperation.TryConnect
 
             If result.result = True Then
 
@@ -678,3 +681,28 @@ Partial Public Class Form_Main
 
     End Sub
 End Class
+
+''' <summary>Keys of the language table for the texts of the main window.</summary>
+Friend Module t_MAIN
+    Public Const ERR_UNKNOWN As String = "ERR_UNKNOWN"
+    Public Const MSG_COLLEGATA As String = "MSG_COLLEGATA"
+    Public Const MSG_CNN As String = "MSG_CNN"
+    Public Const MSG_NA As String = "MSG_NA"
+    Public Const MSG_NO_CALIBRA As String = "MSG_NO_CALIBRA"
+    Public Const MSG_CONFIG_NON_TROVATA As String = "MSG_CONFIG_NON_TROVATA"
+    Public Const STATE As String = "STATE"
+    Public Const UNIT As String = "UNIT"
+    Public Const CALIBRATION As String = "CALIBRATION"
+    Public Const FIRMWARE As String = "FIRMWARE"
+    Public Const PROGRAM_FW_LC02 As String = "PROGRAM_FW_LC02"
+    Public Const OPEN_CALIBRA As String = "OPEN_CALIBRA"
+    Public Const OPEN_CALIBRA_CLIENTE As String = "OPEN_CALIBRA_CLIENTE"
+    Public Const ADD_CONFIG As String = "ADD_CONFIG"
+    Public Const READ_DATA As String = "READ_DATA"
+End Module
+
+''' <summary>Keys of Form_Common.ilImages16x16: the licence read from a file, or unlocked by a key.</summary>
+Friend Module menuUserResource
+    Public Const LIC_FILE As String = "LIC_FILE"
+    Public Const LIC_KEY As String = "LIC_KEY"
+End Module

@@ -37,7 +37,7 @@ Public Class Form_Main_CALRIMEX
         Common.obj_Form_Common.SetFormAbout(New Form_About_CALRIMEX(Common.obj_Form_Common.ProgramSelector, Common.obj_Form_Common.Is_LR_ISO_Comp))
         Common.obj_Form_Common.SetFormSplash(splash_screen)
 
-        Common.obj_Form_Common.SetLabelSplash(splash_screen.Label_BuildStep)
+        Common.obj_Form_Common.SetLabelSplash(splash_screen.label_BuildNumber)
         Common.obj_Form_Common.SetToolButtonLang(ToolStripDropDownButton1)
 
         ' GUI delegates
@@ -261,12 +261,12 @@ Public Class Form_Main_CALRIMEX
     End Sub
     ' Configure the status toolstrip
     Private Sub Gui_ToolStripStatus(ByVal color_mode As Form_Common.CommonColorMode, ByVal msg As String)
-        ' Normal and Off both show red. Hide leaves the colour unchanged and only affects
+        ' Red and Yellow both show red. Hide leaves the colour unchanged and only affects
         ' visibility below.
         Select Case color_mode
-            Case Form_Common.CommonColorMode.On
+            Case Form_Common.CommonColorMode.Green
                 ToolStripStatusLabel_Right.BackColor = Color.Green
-            Case Form_Common.CommonColorMode.Off, Form_Common.CommonColorMode.Normal
+            Case Form_Common.CommonColorMode.Red, Form_Common.CommonColorMode.Yellow
                 ToolStripStatusLabel_Right.BackColor = Color.Red
         End Select
         Select Case color_mode

@@ -51,7 +51,7 @@ Public Class Form_Main_LF
             .SetLicFolder(Common.LICENSE_FOLDER_LF)
             .SetFormAbout(New Form_About_LF(Common.obj_Form_Common.ProgramSelector, Common.obj_Form_Common.Is_LR_ISO_Comp))
             .SetFormSplash(SplashScreen)
-            .SetLabelSplash(SplashScreen.label_Stato_Splash)
+            .SetLabelSplash(SplashScreen.Label_ProductName)
             .SetToolButtonLang(Me.ToolStripDropDownButton_Lang)
             ' The callbacks and Owner are registered before MainOpen runs below.
             .SetDelegateControlsStatus(AddressOf Me.SetControlsStatus)
@@ -137,7 +137,7 @@ Public Class Form_Main_LF
     Private Sub SetEcuConnectResult(ByVal tmp_result As Form_Common.CommonWorkerResult)
 
         Select Case tmp_result.operation
-            Case Form_Common.CommonWorkerOperation.Connect
+            Case Form_Common.CommonWorkerOperation.TryConnect
                 If tmp_result.result Then
 
                     SetItemDefaultText(Me.ToolStripStatusLabel_Main_000.Text, Common.max_Lang.GetText_MainText(17697) & ": " & Common.myLC02.ComPort())
@@ -222,14 +222,14 @@ Public Class Form_Main_LF
     Private Sub SetToolStripStatus(ByVal color_mode As Form_Common.CommonColorMode, ByVal str As String)
 
         Select Case color_mode
-            Case Form_Common.CommonColorMode.GreenOnline
+            Case Form_Common.CommonColorMode.Green
                 Me.ToolStripStatusLabel1.BackColor = Color.Green
             Case Form_Common.CommonColorMode.Red, _
-                Form_Common.CommonColorMode.RedOffline
+                Form_Common.CommonColorMode.Yellow
                 Me.ToolStripStatusLabel1.BackColor = Color.Red
         End Select
 
-        ' Hide only hides the label. Any mode other than GreenOnline, Red or RedOffline keeps the
+        ' Hide only hides the label. Any mode other than Green, Red or Yellow keeps the
         ' previous back color.
         If color_mode = Form_Common.CommonColorMode.Hide Then
             Me.ToolStripStatusLabel1.Visible = False

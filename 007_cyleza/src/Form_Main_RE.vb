@@ -60,7 +60,7 @@ Public Class Form_Main_RE
         Common.obj_Form_Common.SetLicFolder(Common.LICENSE_FOLDER_RE)
         Common.obj_Form_Common.SetFormAbout(New Form_About_RE(Common.obj_Form_Common.ProgramSelector, Common.obj_Form_Common.Is_LR_ISO_Comp))
         Common.obj_Form_Common.SetFormSplash(my_splash_screen)
-        Common.obj_Form_Common.SetLabelSplash(my_splash_screen.Label2)
+        Common.obj_Form_Common.SetLabelSplash(my_splash_screen.lblWarning)
         Common.obj_Form_Common.SetToolButtonLang(BottoneLingua)
         Common.obj_Form_Common.SetDelegateControlsStatus(AddressOf Me.DelegateMethodToDisableControls)
         Common.obj_Form_Common.SetDelegateButtonsOnlineStatus(AddressOf Me.DelegateMethodSetOnlineButtons)
@@ -169,7 +169,7 @@ Public Class Form_Main_RE
 
 
         Select Case result.operation
-            Case Form_Common.CommonWorkerOperation.Connect
+            Case Form_Common.CommonWorkerOperation.TryConnect
                 If result.result = True Then
                     AddTextAvoidDup(Me.ToolLabelStatus.Text, max_Lang.GetText_MainText("Dispositivo collegato su") & " " & "porta COM" & Common.myLC02.ComPort, False)
                     AddTextAvoidDup(Me.Label1.Text, max_Lang.GetText_MainText("In attesa"), False)
@@ -275,9 +275,9 @@ Public Class Form_Main_RE
     Private Sub DelegateMethodToSetToolStripStatus(ByVal mode As Form_Common.CommonColorMode, ByVal str_tt As String)
 
         Select Case mode
-            Case Form_Common.CommonColorMode.OkStandard
+            Case Form_Common.CommonColorMode.Green
                 Me.ToolStripStatusLabelColorMode.BackColor = Color.Green
-            Case Form_Common.CommonColorMode.ErrorStandard, Form_Common.CommonColorMode.ErrorFatal
+            Case Form_Common.CommonColorMode.Red, Form_Common.CommonColorMode.Yellow
                 Me.ToolStripStatusLabelColorMode.BackColor = Color.Red
         End Select
 

@@ -1,7 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Threading
 Imports max_Comm
-Imports SC_Common
 Imports System.IO
 Imports CommonLib
 Imports max_Ex
@@ -80,7 +79,7 @@ Public Class Form_Main_UZ
         obj_Form_Common.SetFormAbout(New Form_About_LF(obj_Form_Common.ProgramSelector, obj_Form_Common.Is_LR_ISO_Comp))
 
         obj_Form_Common.SetFormSplash(splash)
-        obj_Form_Common.SetLabelSplash(splash.duj)
+        obj_Form_Common.SetLabelSplash(splash.Label1)
         obj_Form_Common.SetToolButtonLang(tsddbLanguage)
 
         obj_Form_Common.SetDelegateControlsStatus(AddressOf ControlsStatus)
@@ -164,7 +163,7 @@ Public Class Form_Main_UZ
 
     Private Sub SetEcuConnectStatus(ByVal result As Form_Common.CommonWorkerResult)
         Select Case result.operation
-            Case Form_Common.CommonWorkerOperation.Connect
+            Case Form_Common.CommonWorkerOperation.TryConnect
                 ' A successful Connect only shows the port and "main_61" and leaves the other
                 ' values as placeholders. Online calibration stays disabled until a
                 ' CheckConnection succeeds.
@@ -264,12 +263,12 @@ Public Class Form_Main_UZ
     End Sub
 
     Private Sub SetToolStripStatus(ByVal status As Form_Common.CommonColorMode, ByVal Text_ As String)
-        ' Offline sets green and both error modes set red. Any other mode keeps the previous
+        ' Green sets green, and Red and Yellow set red. Any other mode keeps the previous
         ' color.
         Select Case status
-            Case Form_Common.CommonColorMode.Offline
+            Case Form_Common.CommonColorMode.Green
                 tsslMode.BackColor = Color.Green
-            Case Form_Common.CommonColorMode.Error_Retry, Form_Common.CommonColorMode.Error_Final
+            Case Form_Common.CommonColorMode.Red, Form_Common.CommonColorMode.Yellow
                 tsslMode.BackColor = Color.Red
         End Select
         ' Only Hide hides the label. The text is updated even when the label is hidden.

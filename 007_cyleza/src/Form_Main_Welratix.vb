@@ -8,6 +8,8 @@ Imports CommonLibVB
 ''' the ECU connection results reported by obj_Form_Common.
 ''' </summary>
 Public Class Form_Main_Welratix
+    ' Ends each caption, which stands on its own line above its value.
+    Private Const txt_BreakLine As String = vbCrLf
     Dim res_basic() As Byte
     Dim res_standard() As Byte
 
@@ -83,7 +85,7 @@ Public Class Form_Main_Welratix
         obj_Form_Common.SetFormAbout(New Form_About_LF(obj_Form_Common.ProgramSelector, obj_Form_Common.Is_LR_ISO_Comp))
         obj_Form_Common.SetFormSplash(obj_form_splash)
 
-        obj_Form_Common.SetLabelSplash(obj_form_splash.lbl_checking)
+        obj_Form_Common.SetLabelSplash(obj_form_splash.Label1)
         obj_Form_Common.SetToolButtonLang(tsb_language)
 
         ' Every delegate and Owner are registered before MainOpen runs, so the startup process can
@@ -305,9 +307,9 @@ Public Class Form_Main_Welratix
         ' Hide leaves the back colour unchanged. Any mode without a case here also keeps the
         ' previous colour.
         Select Case color_mode
-            Case Form_Common.CommonColorMode.Active
+            Case Form_Common.CommonColorMode.Green
                 tsl_status.BackColor = Color.Green
-            Case Form_Common.CommonColorMode.Inactive, Form_Common.CommonColorMode.Error
+            Case Form_Common.CommonColorMode.Yellow, Form_Common.CommonColorMode.Red
                 tsl_status.BackColor = Color.Red
         End Select
         If color_mode = Form_Common.CommonColorMode.Hide Then
@@ -461,3 +463,22 @@ Public Class Form_Main_Welratix
 #End Region
 
 End Class
+
+''' <summary>Keys of the language table for the texts of the WELRATIX main window.</summary>
+Friend Module TSK_MainText
+    Public Const String_NotAvailable As String = "String_NotAvailable"
+    Public Const ECU_Software As String = "ECU_Software"
+    Public Const CALIB_VERSION As String = "CALIB_VERSION"
+    Public Const GROUP_SUBGROUP As String = "GROUP_SUBGROUP"
+    Public Const CHASSIS As String = "CHASSIS"
+    Public Const SW_NUMBER As String = "SW_NUMBER"
+    Public Const FIRMWARE As String = "FIRMWARE"
+    Public Const config_pc_title As String = "config_pc_title"
+    Public Const RUNNING_CAR As String = "RUNNING_CAR"
+    Public Const flash_from_hex_file As String = "flash_from_hex_file"
+    Public Const flash_calib_online As String = "flash_calib_online"
+End Module
+
+Friend Module Tsk_GUI_DashBoard
+    Public Const config_pc_calibration As String = "config_pc_calibration"
+End Module

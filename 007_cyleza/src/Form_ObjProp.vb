@@ -239,3 +239,8 @@ Public Class Form_ObjProp
     End Sub
 
 End Class
+
+''' <summary>Font family of the property window's texts.</summary>
+Friend Module vbLatCyr
+    Public Const Sys_Font As String = "Microsoft Sans Serif"
+End Module

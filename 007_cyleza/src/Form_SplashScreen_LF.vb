@@ -12,12 +12,12 @@ Public NotInheritable Class Form_SplashScreen_LF
         Application.DoEvents()
     End Sub
     Private Sub FormSplash_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Label_Copyright.Text = Common.PROGRAM_NAME
+        Label_Copyright.Text = max_Comm.Common.PROGRAM_NAME
 
-        Label_Version.Text = "Ver " & Common.PROGRAM_RELEASE
-        If (Common.PROGRAM_DATE.Trim = "") Then
+        Label_Version.Text = "Ver " & max_Comm.Common.PROGRAM_RELEASE
+        If (max_Comm.Common.PROGRAM_DATE.Trim = "") Then
         Else
-            Label_Version.Text &= ", Last Compile " & Common.PROGRAM_DATE & ")"
+            Label_Version.Text &= ", Last Compile " & max_Comm.Common.PROGRAM_DATE & ")"
         End If
 
         Label_ProductName.Text = ""

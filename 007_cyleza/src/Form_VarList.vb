@@ -2,6 +2,11 @@ Imports max_Comm
 
 Partial Public Class Form_VarList
 
+    ' A page's panel is named this prefix and the tab's key (ConfigManager_Ex); the names of the two list windows.
+    Private ReadOnly fix_Page_Prefix As String = CS.PANELNAME
+    Private Const cn_VarList_Parameters As String = "Form_VarList_Parameters"
+    Private Const cn_VarList_Variables As String = "Form_VarList_Variables"
+
 #Region " Class Methods "
     ''' <summary>
     ''' Collects where one entry is shown: the fixed panel, tab page titles, and floating window
@@ -84,7 +89,7 @@ Partial Public Class Form_VarList
         Next
 
         For Each finestra As Form_Float In w.Windows
-            If CommonLibVB.Utils.FindControlByName1level(finestra.PanelContainer, TableName, cnt) Then
+            If CommonLibVB.Utils.FindControlByName1level(finestra.objs, TableName, cnt) Then
                 If Destinazioni.Linked.IndexOf(finestra.Name) < 0 Then Destinazioni.Linked.Add(finestra.Name)
             End If
         Next

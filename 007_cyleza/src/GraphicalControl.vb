@@ -8,6 +8,25 @@ Imports max_Ex
 ''' through max_Lang and wires events to the CalibraEvent object.
 ''' </summary>
 Public Class GraphicalControl
+
+    ' Pieces of the help text of a field: "Values from <min> to <max>.", the default value, the unit in brackets.
+    Private Const _HELP_MSG_START As String = "Values"
+    Private Const _HELP_MSG_SIMPLE As String = "Values"
+    Private Const _HELP_MSG_SINGLE_START As String = ":"
+    Private Const _HELP_MSG_SINGLE_TABLE_START As String = vbCrLf & "- "
+    Private Const _HELP_MSG_SINGLE_TABLE_LBL_TO_VAL As String = " from "
+    Private Const _HELP_MSG_SINGLE_TABLE_VAL_TO_VAL As String = " to "
+    Private Const _HELP_MSG_SINGLE_END As String = "."
+    Private Const _HELP_MSG_VALOR_MIN_INIZIALE As String = " from "
+    Private Const _HELP_MSG_VALOR_MAX_DIV As String = " to "
+    Private Const _HELP_MSG_SEPARATORE_SPAZIO_SINISTRO As String = " "
+    Private Const _HELP_MSG_FINE_RIGA As String = vbCrLf
+    Private Const _HELP_MSG_VALORE_DEFAULT_PRECEDE As String = "Default value"
+    Private Const _HELP_MSG_VALORE_DEFAULT_SEP As String = ": "
+    Private Const _HELP_MSG_SINGOLE_MISURA_START As String = " ["
+    Private Const _HELP_MSG_SINGOLE_MISURA_END As String = "]"
+    ' Text id of a new panel label.
+    Private Const _HELP_MSG_DEFALTVALUE As String = "PANEL_LABEL"
     'Font di default della Label (PDO)
     Shared _DefaultLabelFont As New Font("Microsoft Sans Serif", 8, FontStyle.Regular, GraphicsUnit.Point)
     ''' <summary>

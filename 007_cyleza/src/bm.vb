@@ -22,8 +22,8 @@ Module bm
         objSelected = ""
 
         If Common.obj_Form_ObjProp.IsDisposed = False Then
-            Common.obj_Form_ObjProp.ely.Item.Clear()
-            Common.obj_Form_ObjProp.ely.Refresh()
+            Common.obj_Form_ObjProp.DesignerPreview.Item.Clear()
+            Common.obj_Form_ObjProp.DesignerPreview.Refresh()
         End If
     End Sub
 
@@ -41,7 +41,7 @@ Module bm
                 If (objSelected <> frm.Name) Then
                     objSelected = frm.Name
                     Common.obj_Form_ObjProp.PropMode = Form_ObjProp.PropModeList.Form
-                    Dim pg As PropertyGridEx.PropertyGridEx = Common.obj_Form_ObjProp.ely
+                    Dim pg As PropertyGridEx.PropertyGridEx = Common.obj_Form_ObjProp.DesignerPreview
                     ' Makes the grid list the custom Item collection instead of the properties of
                     ' a selected object.
                     pg.ShowCustomProperties = True
@@ -88,7 +88,7 @@ Module bm
                 If (objSelected <> obj.Name) Then
                     objSelected = obj.Name
                     Common.obj_Form_ObjProp.PropMode = Form_ObjProp.PropModeList.Control
-                    Dim pg As PropertyGridEx.PropertyGridEx = Common.obj_Form_ObjProp.ely
+                    Dim pg As PropertyGridEx.PropertyGridEx = Common.obj_Form_ObjProp.DesignerPreview
                     pg.ShowCustomProperties = True
                     pg.Item.Clear()
 

@@ -183,40 +183,40 @@ Continua: Next
     If e.Button = MouseButtons.Right Then
       If objInfo.IsValid Then
         If objInfo.IsEtichetta Then
-          obj_Form_Common.edx.Enabled = False
-          obj_Form_Common.edr.Enabled = False
-          obj_Form_Common.eez.Enabled = True
+          obj_Form_Common.MenuObjOptions.Enabled = False
+          obj_Form_Common.MenuObjDependencies.Enabled = False
+          obj_Form_Common.MenuObjLinkLabels.Enabled = True
         Else
           If objInfo.IsPanelLabel Then
-            obj_Form_Common.edx.Enabled = True
-            obj_Form_Common.edr.Enabled = False
-            obj_Form_Common.eez.Enabled = False
+            obj_Form_Common.MenuObjOptions.Enabled = True
+            obj_Form_Common.MenuObjDependencies.Enabled = False
+            obj_Form_Common.MenuObjLinkLabels.Enabled = False
           Else
             If objInfo.CanHaveDep Then
-              obj_Form_Common.edx.Enabled = True
+              obj_Form_Common.MenuObjOptions.Enabled = True
               If objInfo.IsComboBox Then
                 With CType(DesignCurrentControl, ExtComboBox)
-                  obj_Form_Common.edr.Enabled = .myDO.Enabled
+                  obj_Form_Common.MenuObjDependencies.Enabled = .myDO.Enabled
                 End With
               ElseIf objInfo.IsCheckBox Then
                 With CType(DesignCurrentControl, ExtCheckBoxPlus)
-                  obj_Form_Common.edr.Enabled = .myDO.Enabled
+                  obj_Form_Common.MenuObjDependencies.Enabled = .myDO.Enabled
                 End With
               Else
-                obj_Form_Common.edr.Enabled = False
+                obj_Form_Common.MenuObjDependencies.Enabled = False
               End If
 
-              obj_Form_Common.eez.Enabled = True
+              obj_Form_Common.MenuObjLinkLabels.Enabled = True
             Else
-              obj_Form_Common.edx.Enabled = True
-              obj_Form_Common.edr.Enabled = False
-              obj_Form_Common.eez.Enabled = True
+              obj_Form_Common.MenuObjOptions.Enabled = True
+              obj_Form_Common.MenuObjDependencies.Enabled = False
+              obj_Form_Common.MenuObjLinkLabels.Enabled = True
             End If
           End If
         End If
         obj_Form_Common.MenuObj_Utente_Opzioni_Refresh()
-        obj_Form_Common.edv.Enabled = copy_prop.CanPaste(DesignCurrentControl)
-        obj_Form_Common.edp.Show(DesignCurrentControl, e.Location)
+        obj_Form_Common.MenuObjPaste.Enabled = copy_prop.CanPaste(DesignCurrentControl)
+        obj_Form_Common.ContextMenuObj.Show(DesignCurrentControl, e.Location)
       Else
         Exit Sub
       End If
@@ -311,7 +311,7 @@ Continua: Next
         .Top = 0
         .Left = 0
         .Name = "PictureBoxStretch" & 8
-        .Image = obj_Form_Common.een.Images(0)
+        .Image = obj_Form_Common.ImageListMisc.Images(0)
       End With
       ctrl.Parent.Controls.Add(frameHandles(8))
 

@@ -74,7 +74,7 @@ Public Class max_Depender
 
         For xc = 0 To FloatList.Windows.Count - 1
             Dim my_wnd As Form_Float = FloatList.Windows.Item(xc)
-            For Each c As Control In my_wnd.egs.Controls
+            For Each c As Control In my_wnd.objs.Controls
                 c.Visible = True
             Next
         Next
@@ -121,7 +121,7 @@ Public Class max_Depender
         End If
         For xc = 0 To FloatList.Windows.Count - 1
             Dim my_wnd As Form_Float = FloatList.Windows.Item(xc)
-            For Each c As Control In my_wnd.egs.Controls
+            For Each c As Control In my_wnd.objs.Controls
                 LoadSingleDep(c)
             Next
 
@@ -228,7 +228,7 @@ Public Class max_Depender
         End If
         For xc = 0 To FloatList.Windows.Count - 1
             Dim my_wnd As Form_Float = FloatList.Windows.Item(xc)
-            For Each c As Control In my_wnd.egs.Controls
+            For Each c As Control In my_wnd.objs.Controls
                 AllControls.Add(c)
             Next
         Next

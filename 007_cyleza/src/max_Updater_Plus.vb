@@ -5,6 +5,7 @@ Imports Ionic.Zip
 Imports CommonLibVB
 Imports max_Comm
 Imports CommonLib
+Imports Utils = CommonLibVB.Utils
 
 Public Class max_Updater_Plus
     Private ReadOnly strUPDATER_REPOSITORY_WEB As String = "http://updater.belsabex.eu/"
@@ -206,7 +207,7 @@ Public Class max_Updater_Plus
                     If autorizzato Then
                         Try
                             Dim hex_file As Object = My.Resources.ResourceManager.GetObject(res_name)
-                            System.IO.File.WriteAllBytes(max_Comm.Common.HEX_FOLDER & file_name, hex_file)
+                            System.IO.File.WriteAllBytes(HEX_FOLDER & file_name, hex_file)
                         Catch ex As Exception
                             MsgBox("Error Copy Hex - File " & file_name, MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, max_Comm.Common.PROGRAM_NAME)
                         End Try

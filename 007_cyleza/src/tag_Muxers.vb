@@ -1,4 +1,4 @@
-Imports ConfigManager_Ex
+Imports cyleza.ConfigManager_Ex
 Imports max_Comm
 Imports CommonLibVB
 
@@ -75,7 +75,7 @@ Public Class tag_ActiveControl_List
         'salva i valori delle variabili nelle finestre float
         For i As Integer = 0 To float_list.Windows.Count - 1
             With float_list.Windows.Item(i)
-                For Each c In .egs.Controls
+                For Each c In .objs.Controls
                     CollectControl(c)
                 Next
             End With

@@ -11,6 +11,12 @@ Imports CommonLibVB.ManagerFiles
 
 Namespace CALRIMEX
 Public Class Form_Diag    
+    ' Status texts: not available, no, fault, ok, yes.
+    Private Const Tag200 As String = "N/A"
+    Private Const Tag201 As String = "No"
+    Private Const Tag202 As String = "Fault"
+    Private Const Tag203 As String = "OK"
+    Private Const Tag204 As String = "Yes"
     ''' <summary>
     ''' The form never clears faults itself. Listeners handle the reset, and the labels change only
     ''' on the next RefreshDiag call.

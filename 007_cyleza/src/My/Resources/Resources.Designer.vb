@@ -607,5 +607,132 @@ Namespace My.Resources
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
+        Friend ReadOnly Property dno() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dno", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
+        Friend ReadOnly Property dnp() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dnp", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type Byte().
+        '''</summary>
+        Friend ReadOnly Property dnr() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dnr", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type Byte().
+        '''</summary>
+        Friend ReadOnly Property _hidden() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("_hidden", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized string.
+        '''</summary>
+        Friend ReadOnly Property dof() As String
+            Get
+                Return ResourceManager.GetString("dof", resourceCulture)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type Byte().
+        '''</summary>
+        Friend ReadOnly Property dpe() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dpe", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type Byte().
+        '''</summary>
+        Friend ReadOnly Property dpg() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dpg", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type Byte().
+        '''</summary>
+        Friend ReadOnly Property dpi() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dpi", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type Byte().
+        '''</summary>
+        Friend ReadOnly Property dpl() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dpl", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type Byte().
+        '''</summary>
+        Friend ReadOnly Property dpo() As Byte()
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dpo", resourceCulture)
+                Return CType(obj,Byte())
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
+        Friend ReadOnly Property dps() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dps", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Looks up a localized resource of type System.Drawing.Bitmap.
+        '''</summary>
+        Friend ReadOnly Property dpt() As System.Drawing.Bitmap
+            Get
+                Dim obj As Object = ResourceManager.GetObject("dpt", resourceCulture)
+                Return CType(obj,System.Drawing.Bitmap)
+            End Get
+        End Property
+
+        '''<summary>
+        '''  Returns the resource set of the function-key images (keys F1..F12, N1..N12).
+        '''</summary>
+        Friend ReadOnly Property dnm() As System.Resources.ResourceManager
+            Get
+                Return ResourceManager
+            End Get
+        End Property
     End Module
 End Namespace
