@@ -3,7 +3,7 @@ Imports System.IO
 Namespace CALRIMEX
 Public Class Form_Plot
     ' The sheet that Form_Plot writes its curves to.
-    Private Const GRAPH_FILENAME_FW As String = "CURVE"
+    Private Const GRAPH_FILENAME_FW As String = "FW"
     ''' <summary>
     ''' Set only by the live-data constructor. The file constructor leaves it False and never calls
     ''' GetFolder.
