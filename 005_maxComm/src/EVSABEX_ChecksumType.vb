@@ -4,4 +4,5 @@
 Public Enum EVSABEX_ChecksumType
     Crc16
     ByteSum
+    CRC_16_CCITT = Crc16
 End Enum

@@ -86,7 +86,7 @@ Public Class EVSABEX_MessageBuilder
     ''' Sent exactly as given, with no length, name or checksum. No reply is expected.
     ''' </summary>
     Public Sub APP_enable_proto_comm(ByVal id_message_bytes() As Byte)
-        m_cmd_name = CommandNames.None
+        m_cmd_name = EVSABEX_CommandNames.None
         m_mode = EVSABEX_Mode.Application
         m_bytes_to_read = 0
         m_data.Clear()
@@ -94,7 +94,7 @@ Public Class EVSABEX_MessageBuilder
     End Sub
     Public Sub APP_info(ByVal version_max_len As UShort)
         ' Reply size is 4 overhead bytes + 1 + version_max_len. The total must fit in a Byte.
-        generate(EVSABEX_CommandNames.App.INFO_______, 5 + version_max_len, 0, Nothing)
+        generate(EVSABEX_CommandNames.App.INFO_______, CByte(5 + version_max_len), 0, Nothing)
     End Sub
 
     Public Sub APP_system_status()
@@ -116,18 +116,18 @@ Public Class EVSABEX_MessageBuilder
 
 
     Public Sub APP_4B_multi(ByVal b() As Byte)
-        generate(EVSABEX_CommandNames.App.ADDR4_MULTI, 2 + b.Length, b.Length, b, 0)
+        generate(EVSABEX_CommandNames.App.ADDR4_MULTI, CByte(2 + b.Length), CByte(b.Length), b, 0)
     End Sub
 
     Public Sub APP_read_multi(ByVal b() As Byte)
-        generate(EVSABEX_CommandNames.App.PARAM_READ__MULTI, 4 + b.Length, b.Length, b, 0)
+        generate(EVSABEX_CommandNames.App.PARAM_READ__MULTI, CByte(4 + b.Length), CByte(b.Length), b, 0)
     End Sub
 
     Public Sub APP_read08(ByVal b() As Byte)
         ' Third parameter byte is the requested count. The reply is 4 overhead bytes plus that
         ' count, so 16 bytes requested expect 20.
         Dim r_len As Byte = b(2)
-        generate(EVSABEX_CommandNames.App.READ08_____, 4 + r_len, 3, b, 0)
+        generate(EVSABEX_CommandNames.App.READ08_____, CByte(4 + r_len), 3, b, 0)
     End Sub
 
     Public Sub APP_read08(ByVal id As Byte, offset As Byte, size As Byte)
@@ -137,7 +137,7 @@ Public Class EVSABEX_MessageBuilder
 
     Public Sub APP_read16(ByVal b() As Byte)
         Dim r_len As Byte = b(3)
-        generate(EVSABEX_CommandNames.App.READ16_____, 4 + r_len, 4, b, 0)
+        generate(EVSABEX_CommandNames.App.READ16_____, CByte(4 + r_len), 4, b, 0)
     End Sub
 
     Public Sub APP_read16(ByVal id As Byte, offset As UShort, size As Byte)
@@ -212,7 +212,7 @@ Public Class EVSABEX_MessageBuilder
 
     Public Sub APP_3B_address_read(ByVal b() As Byte)
         Dim r_len As Byte = b(3)
-        generate(EVSABEX_CommandNames.App.ADDR3_READ_, 4 + r_len, 4, b, 0)
+        generate(EVSABEX_CommandNames.App.ADDR3_READ_, CByte(4 + r_len), 4, b, 0)
     End Sub
 
     Public Sub APP_3B_address_read(ByVal address As UInteger, ByVal size As Byte)
@@ -223,7 +223,7 @@ Public Class EVSABEX_MessageBuilder
 
     Public Sub APP_4B_address_read(ByVal b() As Byte)
         Dim r_len As Byte = b(4)
-        generate(EVSABEX_CommandNames.App.ADDR4_READ_, 4 + r_len, 5, b, 0)
+        generate(EVSABEX_CommandNames.App.ADDR4_READ_, CByte(4 + r_len), 5, b, 0)
     End Sub
 
     Public Function APP_4B_address_read(ByVal address As UInteger, ByVal size As Byte) As Boolean
@@ -332,7 +332,7 @@ Public Class EVSABEX_MessageBuilder
     Public Sub APP_pos_read(ByVal b() As Byte)
         ' First byte is the requested count. The reply is 4 overhead bytes plus that count.
         Dim r_len As Byte = b(0)
-        generate(EVSABEX_CommandNames.App.POS_READ___, 4 + r_len, 1, b, 0)
+        generate(EVSABEX_CommandNames.App.POS_READ___, CByte(4 + r_len), 1, b, 0)
     End Sub
 
     Public Sub APP_change_bps(ByVal b() As Byte)
@@ -342,7 +342,7 @@ Public Class EVSABEX_MessageBuilder
 
     Public Sub APP_flash_read(ByVal b() As Byte)
         Dim r_len As Byte = b(3)
-        generate(EVSABEX_CommandNames.App.FLASH_READ_, 4 + r_len, 4, b, 0)
+        generate(EVSABEX_CommandNames.App.FLASH_READ_, CByte(4 + r_len), 4, b, 0)
     End Sub
 
     Public Sub APP_flash_read(ByVal address As UInteger, ByVal size As Byte)
@@ -393,7 +393,7 @@ Public Class EVSABEX_MessageBuilder
 
     Public Sub APP_unlock(ByVal b() As Byte)
         ' The whole key is sent as variable data, so it must be at most 255 bytes.
-        generate(EVSABEX_CommandNames.App.UNLOCK_____, 4, 0, b, b.Length)
+        generate(EVSABEX_CommandNames.App.UNLOCK_____, 4, 0, b, CByte(b.Length))
     End Sub
 
     Public Sub APP_get_calib_info(ByVal mem_num As Byte)
@@ -439,7 +439,7 @@ Public Class EVSABEX_MessageBuilder
     Public Sub BOOT_start_download(ByVal flash_info() As Byte)
         ' flash_info must hold at least 10 bytes, such as the output of
         ' EVSABEX_flash_info.ToByteArray.
-        generate(EVSABEX_CommandNames.Boot.START_DOWNLOAD__, 4, 10, flash_info)
+        generate(EVSABEX_CommandNames.Boot.START_DOWNLOAD__, 5, 10, flash_info)
     End Sub
 
     Public Sub BOOT_set_address(ByVal address() As Byte)

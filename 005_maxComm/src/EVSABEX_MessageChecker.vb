@@ -223,7 +223,7 @@ Public Class EVSABEX_MessageChecker
         ' The whole frame must fit in what is left of b. At pos 10 with length byte 3, b needs at
         ' least 17 bytes.
         If (pos + len_total <= b.Length) Then
-            If (cmd_name <> CommandNames.None) And (cmd_name <> (b(pos + 1) And &H7F)) Then
+            If (cmd_name <> EVSABEX_CommandNames.None) And (cmd_name <> (b(pos + 1) And &H7F)) Then
                 Return setErrorCode(EVSABEX_Bootloader_Protocol_Errors.INV_NAME)
             End If
 

@@ -5,4 +5,6 @@ Public Enum EVSABEX_Mode
     None
     App
     Boot
+    Application = App
+    Bootloader = Boot
 End Enum

@@ -283,7 +283,7 @@ Public Class EVSABEX_exchanger
                 ' its own enable message. For example, "01 02, 0A" sends {&H01, &H02} and then
                 ' {&H0A}.
                 Dim id_list = id_message.Split(New [Char]() {","c}, StringSplitOptions.RemoveEmptyEntries)
-                For Each id In id_list
+                For Each id As String In id_list
                     Dim id_value = CheckHexString(id.Trim())
                     App_EnableProtoComm(id_value)
                 Next

@@ -428,7 +428,7 @@ Public Class LC02_exchanger
             'Se timeout ritorna false
             timeoutTicks = 100
             While timeoutTicks > 0
-                If rxMessage.is_ok() = 0 Then
+                If rxMessage.is_ok = 0 Then
                     Return True
                 End If
                 Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -575,7 +575,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.version()
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_version()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1648,7 +1648,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_wait_hello()
         timeoutTicks = 200
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1660,7 +1660,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_hello()
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1689,7 +1689,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_watchdog_off()
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1713,7 +1713,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_read_test_status()
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1725,7 +1725,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_write_test_status(s)
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1738,7 +1738,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_write_trac(s.ToEcuByte())
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1751,7 +1751,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_setup_vref_pwm(ch_num, set_point_mv)
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1764,7 +1764,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_setup_ginj_current(ch_num, ginj_current)
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1777,7 +1777,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST__eol_ginj_test_start(rpm, t)
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1790,7 +1790,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST__eol_ginj_test_stop()
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando
@@ -1802,7 +1802,7 @@ Public Class LC02_exchanger
         txCommand = msgSender.TEST_write_trac_gm(s.ToEcuByteGM())
         timeoutTicks = 50
         While timeoutTicks > 0
-            If rxMessage.is_ok() = 0 Then
+            If rxMessage.is_ok = 0 Then
                 Return rxMessage.eval_test_msg()
             End If
             Threading.Thread.Sleep(2) 'cede temporaneamente il controllo - permette di fare altro aspettando

@@ -7,4 +7,6 @@ Public Enum LC02_mode
     Boot
     Test
     Belrero
+    Custom = App
+    [Short] = Boot
 End Enum

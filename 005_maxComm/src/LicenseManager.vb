@@ -321,7 +321,7 @@ Public Class LicenseManager
                    ByVal user_settings As UserSettings, _
                    ByVal tool_code_prefix As String, _
                    ByVal program_selector As String, is_lr_iso As Boolean)
-        Utils.CreateAndCheckDirectory(lic_folder_user)
+        CommonLibVB.Utils.CreateAndCheckDirectory(lic_folder_user)
         mProgramSelector = program_selector
         m_IsLR_ISO = is_lr_iso
         m_CodicePrefisso = tool_code_prefix
@@ -749,7 +749,7 @@ Public Class LicenseManager
         user_code_entered = user_code_entered.ToUpper()
         If (user_code_entered = User_Code()) Then
             Dim lic_txt As String = CryptEngine.Decrypt_Decompress_ByteArray_To_Text(b_standard)
-            lic_txt = m_LicStringList(4) & " = " & eval_shortcode_buffer() & vbCrLf & lic_txt
+            lic_txt = m_LicStringList(4) & " " & eval_shortcode_buffer() & vbCrLf & lic_txt
             Try
                 If (CryptEngine.Compress_Encrypt_Text_To_File(lic_txt, NomeFileUser)) Then
                     Return LicenseUploadErrorCodes.OK
@@ -788,9 +788,9 @@ Public Class LicenseManager
                             Dim strEndSecons As String = Math.Round(t2.TotalSeconds).ToString
 
                             Dim lic_txt As String = CryptEngine.Decrypt_Decompress_ByteArray_To_Text(b_standard)
-                            lic_txt = m_LicStringList(5) & " = " & eval_shortcode_buffer() & vbCrLf _
-                                & m_LicStringList(10) & " = " & strStartSecons & vbCrLf _
-                                & m_LicStringList(11) & " = " & strEndSecons & vbCrLf & lic_txt
+                            lic_txt = m_LicStringList(5) & " " & eval_shortcode_buffer() & vbCrLf _
+                                & m_LicStringList(10) & " " & strStartSecons & vbCrLf _
+                                & m_LicStringList(11) & " " & strEndSecons & vbCrLf & lic_txt
                             Try
                                 If Not (CryptEngine.Compress_Encrypt_Text_To_File(lic_txt, NomeFileUser)) Then
                                     Return LicenseUploadErrorCodes.CompEncError2

@@ -41,4 +41,11 @@ Module ROBO_Utils
     Public Function GetUInt32(ByVal val_32() As Byte) As UInt32
         Return val_32(0) * 1.0 + val_32(1) * 256.0 + val_32(2) * 65536.0 + val_32(3) * 16777216.0
     End Function
+
+    ''' <summary>
+    ''' The same order, reading the four bytes from offset.
+    ''' </summary>
+    Public Function GetUInt32(ByVal val_32() As Byte, ByVal offset As Integer) As UInt32
+        Return GetUInt32({val_32(offset), val_32(offset + 1), val_32(offset + 2), val_32(offset + 3)})
+    End Function
 End Module

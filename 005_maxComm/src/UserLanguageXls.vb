@@ -349,7 +349,7 @@ Public Class UserLanguageXls
         Dim sheet As String = "TabMainText"
         For Each c As tag_Converter In converters.Items
             Select Case c.CurrentMode
-                Case ConverterMode.text
+                Case ConverterMode.VERBAL
                     ' Only text-mode converters supply ids. Ids are taken as they are, without
                     ' trimming, and empty ones are ignored.
                     For Each id As String In c.VerbalTextIds

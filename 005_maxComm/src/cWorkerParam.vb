@@ -1,4 +1,3 @@
-Imports max_Comm.CommonLib
 
 ''' <summary>
 ''' Settings for one background job. Each constructor sets CurrentMode, ComPort and its own payload
@@ -13,8 +12,8 @@ Public Class cWorkerParam
             Return ComPortColl
         End Get
         Set(ByVal Value As String)
-            ' A value equal to avvia._invariante is stored as "", so the getter returns "" for it.
-            If Value = avvia._invariante Then
+            ' A value equal to Common.COM_PORT_STRING_AUTO is stored as "", so the getter returns "" for it.
+            If Value = Common.COM_PORT_STRING_AUTO Then
                 ComPortColl = ""
             Else
                 ComPortColl = Value
@@ -44,7 +43,7 @@ Public Class cWorkerParam
 
     Public Sub New(mode As WorkerHelper.Mode, selected_com_port As String)
         CurrentMode = mode
-        ' Assigned through the property, so the avvia._invariante check applies in every
+        ' Assigned through the property, so the COM_PORT_STRING_AUTO check applies in every
         ' constructor.
         ComPort = selected_com_port
     End Sub

@@ -103,13 +103,17 @@ Public Class tag_CONTROLLO_BASE
     ''' <summary>
     ''' Header and values share length and order, so their columns line up one to one.
     ''' </summary>
-    Function get_header() As String
-        Return get_items(CTRL_NAME)
-    End Function
+    ReadOnly Property header() As String
+        Get
+            Return get_items(CTRL_NAME)
+        End Get
+    End Property
 
-    Function get_string() As String
-        Return get_items(value)
-    End Function
+    ReadOnly Property [string]() As String
+        Get
+            Return get_items(value)
+        End Get
+    End Property
 
     Private Function get_items(ByRef itms() As String) As String
         Dim tst As String

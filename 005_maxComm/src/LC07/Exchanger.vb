@@ -2138,7 +2138,7 @@ Public Class Exchanger
     End Function
 
     Public Sub Copy_Local_Buffer(ByRef b() As Byte, ByVal dest_index As Int32, ByVal length As Int32)
-        Array.Copy(source:=Rx.rx_data_buffer, sourceIndex:=0, destinationArray:=b, destinationIndex:=dest_index, length:=length)
+        Array.Copy(sourceArray:=Rx.rx_data_buffer, sourceIndex:=0, destinationArray:=b, destinationIndex:=dest_index, length:=length)
     End Sub
 
     Private Function ReportAborted() As Boolean

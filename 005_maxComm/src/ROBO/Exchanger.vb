@@ -265,21 +265,21 @@ Public Class Exchanger
     ''' </summary>
     Public Function App_Connect() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_BLUELOCK)
+            .BuildMessage(CommandNames.CONNECT)
             m_command.SendMessage()
             Return WaitResponse(TIMEOUT_20MS)
         End With
     End Function
     Private Function HomeRail() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_HOME_RAIL)
+            .BuildMessage(CommandNames.JOG_ENABLE)
             m_command.SendMessage()
             Return WaitResponse(TIMEOUT_20MS)
         End With
     End Function
     Private Function StopRail() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_STOP_RAIL)
+            .BuildMessage(CommandNames.JOG_DISABLE)
             m_command.SendMessage()
             Return WaitResponse(TIMEOUT_20MS)
         End With
@@ -765,7 +765,7 @@ Public Class Exchanger
     ''' </summary>
     Public Function App_Read_Pack0() As Pack0
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PACK_0)
+            .BuildMessage(CommandNames.PACK0)
             m_command.SendMessage()
             ' A failed reply returns Nothing, and the retry loops rely on that to detect a bad
             ' read.
@@ -779,7 +779,7 @@ Public Class Exchanger
 
     Public Function App_Read_Pack1() As Pack1
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PACK_1)
+            .BuildMessage(CommandNames.PACK1)
             m_command.SendMessage()
             If (Not WaitResponse(TIMEOUT_10MS)) Then
                 Return Nothing
@@ -791,7 +791,7 @@ Public Class Exchanger
 
     Public Function App_Read_Pack2() As Pack2
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PACK_2)
+            .BuildMessage(CommandNames.PACK2)
             m_command.SendMessage()
             If (Not WaitResponse(TIMEOUT_20MS)) Then
                 Return Nothing
@@ -802,7 +802,7 @@ Public Class Exchanger
 
     Public Function App_Read_Pack3() As Pack3
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PACK_3)
+            .BuildMessage(CommandNames.PACK3)
             m_command.SendMessage()
             If (Not WaitResponse(TIMEOUT_20MS)) Then
                 Return Nothing
@@ -820,7 +820,7 @@ Public Class Exchanger
         Dim c As New Config
 
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PROTECTION_PAGES_NUM)
+            .BuildMessage(CommandNames.ID_NUM_PROT_PAGES)
             m_command.SendMessage()
             If WaitResponse(TIMEOUT_20MS) = False Then Return Nothing
             c.NumProtPages = m_command.RxData(0)
@@ -1040,7 +1040,7 @@ Public Class Exchanger
 
     Public Function App_Program_Start() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PROGRAM_START)
+            .BuildMessage(CommandNames.PROGRAM_START)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
@@ -1048,7 +1048,7 @@ Public Class Exchanger
 
     Public Function App_Program_Stop() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PROGRAM_STOP)
+            .BuildMessage(CommandNames.PROGRAM_STOP)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
@@ -1056,7 +1056,7 @@ Public Class Exchanger
 
     Public Function App_Reset_Errors() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_RESET_ERRORS)
+            .BuildMessage(CommandNames.RESET_ERRORS)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
@@ -1064,14 +1064,14 @@ Public Class Exchanger
 
     Public Function App_Cmd_Homing() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_HOMING_CMD)
+            .BuildMessage(CommandNames.CMD_HOMING)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
     End Function
     Public Function App_Cmd_Park() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PARK_CMD)
+            .BuildMessage(CommandNames.CMD_PARK)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
@@ -1079,7 +1079,7 @@ Public Class Exchanger
 
     Public Function App_Cmd_Run() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_RUN_CMD)
+            .BuildMessage(CommandNames.CMD_RUN)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
@@ -1087,7 +1087,7 @@ Public Class Exchanger
 
     Public Function App_Cmd_Pause() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_PAUSE_CMD)
+            .BuildMessage(CommandNames.CMD_PAUSE)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
@@ -1095,7 +1095,7 @@ Public Class Exchanger
 
     Public Function App_Cmd_Step() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_STEP_CMD)
+            .BuildMessage(CommandNames.CMD_STEP)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)
@@ -1103,7 +1103,7 @@ Public Class Exchanger
 
     Public Function App_Cmd_STOP() As Boolean
         With m_command.MessageBuilder
-            .BuildMessage(CommandNames.ID_STOP_CMD)
+            .BuildMessage(CommandNames.CMD_STOP)
             m_command.SendMessage()
         End With
         Return WaitResponse(TIMEOUT_20MS)

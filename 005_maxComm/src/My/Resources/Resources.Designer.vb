@@ -126,5 +126,121 @@ Namespace My.Resources
                 Return ResourceManager.GetString("STRUCT_BootFlags", resourceCulture)
             End Get
         End Property
+
+        '''<summary>
+        '''  Name of the EVSABEX exchanger's settings file.
+        '''</summary>
+        Public ReadOnly Property Str() As String
+            Get
+                Return "EVSABEX.xml"
+            End Get
+        End Property
+
+        ' Hidden strings of the original build: each gives its name in brackets.
+        Public ReadOnly Property Str_7() As String
+            Get
+                Return "[Str_7]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_8() As String
+            Get
+                Return "[Str_8]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_15() As String
+            Get
+                Return "[Str_15]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_26() As String
+            Get
+                Return "[Str_26]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_27() As String
+            Get
+                Return "[Str_27]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_28() As String
+            Get
+                Return "[Str_28]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_29() As String
+            Get
+                Return "[Str_29]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_34() As String
+            Get
+                Return "[Str_34]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_36() As String
+            Get
+                Return "[Str_36]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_37() As String
+            Get
+                Return "[Str_37]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_38() As String
+            Get
+                Return "[Str_38]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_39() As String
+            Get
+                Return "[Str_39]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_44() As String
+            Get
+                Return "[Str_44]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_66() As String
+            Get
+                Return "[Str_66]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_67() As String
+            Get
+                Return "[Str_67]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_76() As String
+            Get
+                Return "[Str_76]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_80() As String
+            Get
+                Return "[Str_80]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_81() As String
+            Get
+                Return "[Str_81]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_83() As String
+            Get
+                Return "[Str_83]"
+            End Get
+        End Property
+        Public ReadOnly Property Str_84() As String
+            Get
+                Return "[Str_84]"
+            End Get
+        End Property
+        Public ReadOnly Property Info_20532_Aborted_by_user() As String
+            Get
+                Return "[Info_20532_Aborted_by_user]"
+            End Get
+        End Property
     End Module
 End Namespace
