@@ -8,6 +8,17 @@ Imports System.Windows.Forms
 Public Module FlasherCommon
     Public FLASHER_NAME As String = ResourceStringTable.GetString(41160)
     Public FLASHER_RELEASE As String = ""
+    ' Command-line options of Form_FlasherPS, the same as Form_FlasherRE's: the line is upper-cased
+    ' before matching, and each prefix is two characters long.
+    Public Const FLASHER_FWM As String = "=:"
+    Public Const FLASHER_FWB As String = "+:"
+    Public Const FLASHER_STARTUP_READ As String = "/NOEXIT"
+    Public Const FLASHER_GO As String = "$:"
+    Public Const FLASHER_VARIANT_FILE_EXT As String = ".HEX"
+    Public Const FLASHER_HEX_FILE_EXT_BB As String = ".EXE"
+    Public Const FLASHER_HEX_FILE_EXT_BIN As String = ".BIN"
+    ' Separates the two paths saved in excel.txt; no Windows path holds it.
+    Public Const SEPARATOR_EXCEL As String = "|"
     Sub ToEndText(ByRef t As TextBox)
         With t
             ' Moving the caret to the end and scrolling keeps the newest text in view.

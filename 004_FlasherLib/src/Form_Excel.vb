@@ -242,7 +242,7 @@ Public Class Form_Excel
             Dim PartNumber As String = r.Item(7)
 
             Try
-                atXlsbFileLoaded.HexFile = sPath & PartNumber & "_SW_" & CStr(r.Item(5)) & "."
+                atXlsbFileLoaded.HexFile = sPath & PartNumber & "_SW_" & CStr(r.Item(5)) & ".hex"
             Catch ex As Exception
                 atXlsbFileLoaded.HexFile = ""
             End Try

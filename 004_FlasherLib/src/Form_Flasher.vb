@@ -38,7 +38,7 @@ Public Class Form_Flasher
     Private cache_hex_cal_fortester As String = ""
 
     Private g_enable_LoadCalib_button As Boolean = False
-    Private g_ecu_boot_100_mode As LC02_boot_100_mode = LC02_boot_100_mode.NO_BOOT_100
+    Private g_ecu_boot_100_mode As LC02_boot_100_mode = LC02_boot_100_mode.BootNone
     Private g_enable_devel_button As Boolean = True
     Private g_manage_alt_func As Boolean = True
     Private g_heart_beat_first_time As Date = Date.Now
@@ -116,9 +116,9 @@ Public Class Form_Flasher
 
 
         If manage_boot_100 Then
-            g_ecu_boot_100_mode = LC02_boot_100_mode.ANY
+            g_ecu_boot_100_mode = LC02_boot_100_mode.BootAll
         Else
-            g_ecu_boot_100_mode = LC02_boot_100_mode.NO_BOOT_100
+            g_ecu_boot_100_mode = LC02_boot_100_mode.BootNone
         End If
         g_enable_devel_button = show_devel_button
         g_manage_alt_func = manage_alt_func
@@ -157,9 +157,9 @@ Public Class Form_Flasher
         g_enable_LoadCalib_button = show_load_calib
 
         If manage_boot_100 Then
-            g_ecu_boot_100_mode = LC02_boot_100_mode.ANY
+            g_ecu_boot_100_mode = LC02_boot_100_mode.BootAll
         Else
-            g_ecu_boot_100_mode = LC02_boot_100_mode.NO_BOOT_100
+            g_ecu_boot_100_mode = LC02_boot_100_mode.BootNone
         End If
         g_enable_devel_button = show_devel_button
         g_manage_alt_func = manage_alt_x
@@ -552,7 +552,7 @@ Public Class Form_Flasher
     Private Sub TestStatusItem_Click(sender As Object, e As EventArgs) Handles TestStatusItem.Click
         ' With NO_BOOT_100 the item does nothing. An auto-selected port is refused because the
         ' form is given a fixed port name.
-        If g_ecu_boot_100_mode <> LC02_boot_100_mode.NO_BOOT_100 Then
+        If g_ecu_boot_100_mode <> LC02_boot_100_mode.BootNone Then
             If port_name_selector.SelectorEnabled Then
                 If port_name_selector.IsAutoSelected Then
                     MsgBox(ResourceStringTable.GetString(45560), MsgBoxStyle.Information, Common.PROGRAM_TITLE)
@@ -565,7 +565,7 @@ Public Class Form_Flasher
     End Sub
 
     Private Sub TestStatus37Item_Click(sender As Object, e As EventArgs) Handles TestStatus37Item.Click
-        If g_ecu_boot_100_mode <> LC02_boot_100_mode.NO_BOOT_100 Then
+        If g_ecu_boot_100_mode <> LC02_boot_100_mode.BootNone Then
             If port_name_selector.SelectorEnabled Then
                 If port_name_selector.IsAutoSelected Then
                     MsgBox(ResourceStringTable.GetString(45506), MsgBoxStyle.Information, Common.PROGRAM_TITLE)
@@ -580,7 +580,7 @@ Public Class Form_Flasher
     End Sub
 
     Private Sub UtilsItem_Click(sender As Object, e As EventArgs) Handles UtilsItem.Click
-        If g_ecu_boot_100_mode <> LC02_boot_100_mode.NO_BOOT_100 Then
+        If g_ecu_boot_100_mode <> LC02_boot_100_mode.BootNone Then
             Dim frm As New Form_Utils()
             frm.ShowDialog()
         End If
@@ -631,14 +631,14 @@ Public Class Form_Flasher
             Case WorkerHelper.Mode.Flash_All
                 ' Calibration starts only after the firmware upload returned 0, with a one second
                 ' pause between the two.
-                result.RetCode = op.Upload_Firmware_File(SwFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.FULL_FILE, g_ecu_boot_100_mode, False, False, False)
+                result.RetCode = op.Upload_Firmware_File(SwFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.Old, g_ecu_boot_100_mode, False, False, False)
                 If result.RetCode <> 0 Then Return result
                 Threading.Thread.Sleep(1000)
                 result.RetCode = op.Upload_Calibration_File(CalFileBrowser.TextFileName, port_name)
                 If result.RetCode <> 0 Then Return result
 
             Case WorkerHelper.Mode.Flash_Sw
-                result.RetCode = op.Upload_Firmware_File(SwFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.FULL_FILE, g_ecu_boot_100_mode, False, False, False)
+                result.RetCode = op.Upload_Firmware_File(SwFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.Old, g_ecu_boot_100_mode, False, False, False)
                 If result.RetCode <> 0 Then Return result
 
             Case WorkerHelper.Mode.Flash_Cal
@@ -646,15 +646,15 @@ Public Class Form_Flasher
                 If result.RetCode <> 0 Then Return result
 
             Case WorkerHelper.Mode.Start_SW_Only
-                result.RetCode = op.Upload_Firmware_File(CombinedFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.APP_ONLY, g_ecu_boot_100_mode, False, False, False)
+                result.RetCode = op.Upload_Firmware_File(CombinedFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.Firmware, g_ecu_boot_100_mode, False, False, False)
                 If result.RetCode <> 0 Then Return result
 
             Case WorkerHelper.Mode.Start_CAL_Only
-                result.RetCode = op.Upload_Firmware_File(CombinedFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.CAL_ONLY, g_ecu_boot_100_mode, False, False, False)
+                result.RetCode = op.Upload_Firmware_File(CombinedFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.Calibration, g_ecu_boot_100_mode, False, False, False)
                 If result.RetCode <> 0 Then Return result
 
             Case WorkerHelper.Mode.Start_ALL
-                result.RetCode = op.Upload_Firmware_File(CombinedFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.APP_AND_CAL, g_ecu_boot_100_mode, False, False, False)
+                result.RetCode = op.Upload_Firmware_File(CombinedFileBrowser.TextFileName, port_name, LC02_operation.HexContentUploadMode.Both, g_ecu_boot_100_mode, False, False, False)
                 If result.RetCode <> 0 Then Return result
 
             ' Every LC07 mode overwrites the returned code with -1, so its outcome never reaches a

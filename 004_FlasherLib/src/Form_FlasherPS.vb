@@ -23,7 +23,7 @@ Partial Public Class Form_FlasherPS
     Dim instr_hex_folder As String = ""
     Dim start_version As String = ""
     Dim startup_mode As Boolean = False
-    Dim manage_boot_100 As LC02_boot_100_mode = LC02_boot_100_mode.DONT
+    Dim manage_boot_100 As LC02_boot_100_mode = LC02_boot_100_mode.BootNone
 
     ''' <summary>
     ''' This is built from the entry assembly name and shown in the about box and the
@@ -76,7 +76,7 @@ Partial Public Class Form_FlasherPS
         Me.startup_mode = True
         ' This constructor always enters boot with ENTER_LV. The other takes the mode from its
         ' caller, and the field default is DONT.
-        Me.manage_boot_100 = LC02_boot_100_mode.ENTER_LV
+        Me.manage_boot_100 = LC02_boot_100_mode.BootPs
 
     End Sub
 
@@ -309,7 +309,7 @@ exit_options:
         Me.Show()
 
         ' Recupero la riga di comando con cui è stato aperto il programma
-        Dim arrayDoption() As String = Common.Split(Command().Trim(), vbCrLf, "", True)
+        Dim arrayDoption() As String = Common.Split(Command().Trim(), " ", """", True)
 
         'Passaggio delle proprietà da linee di comando
         'Verifica che gli argomenti passati siano corretti
@@ -460,7 +460,7 @@ flash_and_exit:
                     End If
                     'Sta in boot upload del firmware
                     Threading.Thread.Sleep(2000)
-                    R.RetCode = operation.Upload_Firmware_File(PARAM_VAR, actionParam.ComPort, LC02_operation.HexContentUploadMode.UploadAllHexRecords, manage_boot_100, True, False, False)
+                    R.RetCode = operation.Upload_Firmware_File(PARAM_VAR, actionParam.ComPort, LC02_operation.HexContentUploadMode.Old, manage_boot_100, True, False, False)
                     If R.RetCode <> 0 Then
                         Return R
                     End If

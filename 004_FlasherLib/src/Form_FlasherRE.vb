@@ -104,7 +104,7 @@ Public Class Form_FlasherRE
         exit_on_end = False
         def_f0_hex_opendialog = True
 
-        lc02_up100_mode = max_Comm.LC02_boot_100_mode.force_master_up120_slave_up102
+        lc02_up100_mode = max_Comm.LC02_boot_100_mode.BootRe
 
     End Sub
 
@@ -153,7 +153,7 @@ Public Class Form_FlasherRE
             Else
                 Return -1
             End If
-        ElseIf line = "/noexit" Then
+        ElseIf line = "/NOEXIT" Then
             If (exit_on_end = False) Then
                 exit_on_end = True
             Else
@@ -281,7 +281,7 @@ Public Class Form_FlasherRE
         ' open message boxes.
         Show()
 
-        Dim row() As String = max_Comm.Common.Split(Command().Trim, " ", "", True)
+        Dim row() As String = max_Comm.Common.Split(Command().Trim, " ", """", True)
 
         Dim result As Integer = remove_extra_delimiters(row)
 
@@ -471,14 +471,14 @@ Public Class Form_FlasherRE
                     ' The flag is combined with the mode passed to the constructor, not put in its
                     ' place.
                     If (boot_version = "1.02") Then
-                        up_boot_mode = up_boot_mode Or max_Comm.LC02_boot_100_mode.force_version_boot_1_0_x
+                        up_boot_mode = up_boot_mode Or max_Comm.LC02_boot_100_mode.BootDefault
                     End If
 
                     ' A fixed pause between reading the boot version and uploading; it blocks only
                     ' the worker thread.
                     System.Threading.Thread.Sleep(2000)
 
-                    ris.RetCode = op.Upload_Firmware_File(fle1_version_to_flash_file, param.ComPort, max_Comm.LC02_operation.HexContentUploadMode.wb_wrp, up_boot_mode, True, False, True)
+                    ris.RetCode = op.Upload_Firmware_File(fle1_version_to_flash_file, param.ComPort, max_Comm.LC02_operation.HexContentUploadMode.Both, up_boot_mode, True, False, True)
                     If ris.RetCode <> 0 Then
                         Return ris
                     End If

@@ -664,7 +664,7 @@ Public Class Form_TestStatus
 
     Private Function WriteTestStatus() As Boolean
         Dim opened As Boolean = ecu_ok.TEST_Com_Port_Open(com_port)
-        Dim res As String = ecu_ok.TEST_Write_Test_Status(LC02_test_status.TEST_PASSED)
+        Dim res As String = ecu_ok.TEST_Write_Test_Status(LC02_test_status.E2_BOOT_TEST_STATUS_OK)
         Log(res)
         ecu_ok.TEST_Com_Port_Close()
         Return False
@@ -713,7 +713,7 @@ Public Class Form_TestStatus
         Dim err As LC02_serial_number.SerialNumberError
         err = serial_number.FromUserText(PnBox.Text, SnBox.Text, HwRevBox.Text, HwDateBox.Text)
         Select Case err
-            Case LC02_serial_number.SerialNumberError.no_error
+            Case LC02_serial_number.SerialNumberError.NoError
                 My.Settings.EOL_Last_PN = PnBox.Text
                 My.Settings.EOL_Last_SN = SnBox.Text
                 My.Settings.EOL_Last_HW_Rev = HwRevBox.Text
@@ -737,13 +737,13 @@ Public Class Form_TestStatus
         Dim err As LC02_serial_number.SerialNumberError
         err = serial_number.FromUserText(GmPnBox.Text, GmSnBox.Text, GmRevBox.Text, GmDateBox.Text)
         Select Case err
-            Case LC02_serial_number.SerialNumberError.no_error
+            Case LC02_serial_number.SerialNumberError.NoError
                 Dim err2 As LC02_serial_number_gm.UnlockKeyError
                 ' The unlock key is checked only after the serial parses. Both must be valid
                 ' before anything is written.
                 err2 = serial_number.UnlockKeyFromUserText(UnlockKeyBox.Text)
                 Select Case err2
-                    Case LC02_serial_number_gm.UnlockKeyError.no_error
+                    Case LC02_serial_number_gm.UnlockKeyError.NoError
                         Dim res As String = ecu_ok.TEST_Write_Trac_Data_GM(serial_number)
                         Log(res)
                     Case Else
@@ -782,7 +782,7 @@ Public Class Form_TestStatus
         Dim serial_number_rsa_2 As LC02_serial_number
         serial_number_rsa_2 = New LC02_serial_number()
         Dim err As LC02_serial_number.SerialNumberError = serial_number_rsa_2.FromUserText(RsaPnBox.Text, RsaSnBox.Text, RsaRevBox.Text, RsaDateBox.Text)
-        If err <> LC02_serial_number.SerialNumberError.no_error Then
+        If err <> LC02_serial_number.SerialNumberError.NoError Then
             MsgBox(err.ToString(), MsgBoxStyle.OkOnly)
             Return False
         End If
@@ -922,7 +922,7 @@ Public Class Form_TestStatus
         End If
 
         Dim serial_number_rsa As New LC02_serial_number
-        If (serial_number_rsa.FromUserText(RsaPnBox.Text, RsaSnBox.Text, RsaRevBox.Text, RsaDateBox.Text) <> LC02_serial_number.SerialNumberError.no_error) Then
+        If (serial_number_rsa.FromUserText(RsaPnBox.Text, RsaSnBox.Text, RsaRevBox.Text, RsaDateBox.Text) <> LC02_serial_number.SerialNumberError.NoError) Then
             Return Log_Error(Helper, "Error parsing serial")
         End If
 
@@ -944,7 +944,7 @@ Public Class Form_TestStatus
         End If
 
         Log_Info(Helper, "Uploading rsa")
-        Dim call_Res As Integer = ecu_fw.Upload_Firmware_Byte(My.Resources.BinaryResource, com_port, LC02_operation.HexContentUploadMode.BOOT_CODE_FULL, LC02_boot_100_mode.NOT_USED, False, True, False, False)
+        Dim call_Res As Integer = ecu_fw.Upload_Firmware_Byte(My.Resources.BinaryResource, com_port, LC02_operation.HexContentUploadMode.Old, LC02_boot_100_mode.BootNone, False, True, False, False)
         If (call_Res <> LC02_operation_return.SUCCESS_00) Then
             Return Log_Error(Helper, "Error during upload, ret code " & CStr(call_Res))
         End If
@@ -953,7 +953,7 @@ Public Class Form_TestStatus
             Return Log_Error(Helper, "Unable to connect option A")
         End If
         ' After this step the unit carries NOT_TESTED, whatever status it had before.
-        If (Not ecu_ok.Boot_Write_Test_Status(LC02_test_status.NOT_TESTED)) Then
+        If (Not ecu_ok.Boot_Write_Test_Status(LC02_test_status.E2_BOOT_TEST_STATUS_TODO)) Then
             Return Log_Error(Helper, "Unable to set safe state")
         End If
         ecu_ok.Boot_Disconnect()
@@ -968,7 +968,7 @@ Public Class Form_TestStatus
 
         If (i_am_rsa) Then
             Log_Info(Helper, "Uploading version")
-            Dim ret As Integer = ecu_fw.Upload_Firmware_File(RsaFileBox.Text, com_port, LC02_operation.HexContentUploadMode.USER_CODE_ONLY, LC02_boot_100_mode.NOT_USED, True, False, False)
+            Dim ret As Integer = ecu_fw.Upload_Firmware_File(RsaFileBox.Text, com_port, LC02_operation.HexContentUploadMode.Firmware, LC02_boot_100_mode.BootNone, True, False, False)
             If (ret <> LC02_operation_return.SUCCESS_00) Then
                 Return Log_Error(Helper, "Error during uploading" & CStr(ret))
             End If
@@ -1008,7 +1008,7 @@ Public Class Form_TestStatus
 
         ' Interpreted as seconds since 1970-01-01 00:00. For example, 86400 is logged as
         ' 02/01/1970.
-        Dim number_ee As UInt32 = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.BOOT_PARAM_GM_ESA_REV)
+        Dim number_ee As UInt32 = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.AcpDATE)
         Dim date1970 As New DateTime(1970, 1, 1, 0, 0, 0)
         Dim date2014 As DateTime = date1970.AddSeconds(number_ee)
         Log_Info(Helper, "GM ESA REV: " + date2014.ToString("dd/MM/yyyy"))
@@ -1090,11 +1090,11 @@ Public Class Form_TestStatus
         Dim status As LC02_test_status
         Select Case selected
             Case ResourceStringTable.GetString(49215)
-                status = LC02_test_status.NOT_TESTED
+                status = LC02_test_status.E2_BOOT_TEST_STATUS_TODO
             Case ResourceStringTable.GetString(49210)
-                status = LC02_test_status.TEST_FAILED
+                status = LC02_test_status.E2_BOOT_TEST_STATUS_EXCEPTION
             Case ResourceStringTable.GetString(49207)
-                status = LC02_test_status.TEST_PASSED
+                status = LC02_test_status.E2_BOOT_TEST_STATUS_OK
             Case Else
                 Return FinalSequence(ResourceStringTable.GetString(49164))
         End Select
@@ -1317,7 +1317,7 @@ Public Class Form_TestStatus
         ' The local CRC covers CodeSize bytes starting at the image's StartAddress. The ECU is
         ' asked for the same length of its region 5.
         Dim local_crc As UInteger = New max_crc.Crc32_Max().ComputeChecksum(fw.FlashImage, CInt(fw.StartAddress()), CInt(fw.CodeSize()))
-        Dim code_size As UInteger = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.BOOT_PARAM_APP_SIZE)
+        Dim code_size As UInteger = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.AcpSIZE)
         ' An application size of 0 from the ECU falls back to the file's code size. Sizes above
         ' 196544 are rejected before any CRC request.
         If code_size = 0 Then
@@ -1360,7 +1360,7 @@ Public Class Form_TestStatus
         Log(ResourceStringTable.GetString(50525) & serial_number.EcuSN)
         Log(ResourceStringTable.GetString(50516) & serial_number.HwDate)
         Log(ResourceStringTable.GetString(50350) & serial_number.HwRev)
-        Dim param As UInteger = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.BOOT_PARAM_GM_ESA_REV)
+        Dim param As UInteger = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.AcpDATE)
         Dim date1970 As New DateTime(1970, 1, 1, 0, 0, 0)
         Dim esa_date As DateTime = date1970.AddSeconds(param)
         Log(ResourceStringTable.GetString(50337) & esa_date.ToString(ResourceStringTable.GetString(50353)))
@@ -1369,7 +1369,7 @@ Public Class Form_TestStatus
             ' The flashing date bytes are printed in the order 2, 1, 0.
             Log(ResourceStringTable.GetString(50333) & CStr(flashing_date(2)) & ResourceStringTable.GetString(50413) & CStr(flashing_date(1)) & ResourceStringTable.GetString(50413) & CStr(flashing_date(0)))
         End If
-        param = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.BOOT_PARAM_APP_SIZE)
+        param = ecu_ok.Boot_Get_App_Control_Param(LC02_app_control_param_selector.AcpSIZE)
         If param = 0 Then
             Log(ResourceStringTable.GetString(50415))
         Else

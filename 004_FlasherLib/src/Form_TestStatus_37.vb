@@ -389,7 +389,7 @@ exit_fn:
 
         Dim ret As Boolean = exch.TEST_Com_Port_Open(user_port)
 
-        Dim str As String = exch.TEST_Write_Test_Status(LC02_test_status.Test_ready)
+        Dim str As String = exch.TEST_Write_Test_Status(LC02_test_status.E2_BOOT_TEST_STATUS_OK)
         EOL_Log(str)
 
         Call exch.TEST_Com_Port_Close()
@@ -461,7 +461,7 @@ exit_fn:
         Dim err = fb.FromUserText(PartNumberBox.Text, SerialBox.Text, HwRevBox.Text, HwDateBox.Text)
 
         Select Case err
-            Case LC02_serial_number.SerialNumberError.No_error
+            Case LC02_serial_number.SerialNumberError.NoError
             Case Else
                 EOL_Log(err.ToString())
                 exch.TEST_Com_Port_Close()
@@ -500,11 +500,11 @@ exit_fn:
         ' the three cases disconnects without writing.
         Select Case CStr(CallByName(StatusSelector.SelectedItem, ResourceStringTable.GetString(38276), CallType.Get))
             Case ResourceStringTable.GetString(38300)
-                status = LC02_test_status.Test_none
+                status = LC02_test_status.E2_BOOT_TEST_STATUS_TODO
             Case ResourceStringTable.GetString(38299)
-                status = LC02_test_status.Test_in_progress
+                status = LC02_test_status.E2_BOOT_TEST_STATUS_EXCEPTION
             Case ResourceStringTable.GetString(38292)
-                status = LC02_test_status.Test_ready
+                status = LC02_test_status.E2_BOOT_TEST_STATUS_OK
             Case Else
                 Return Boot_Disconnect_specifyAction(ResourceStringTable.GetString(38381))
         End Select

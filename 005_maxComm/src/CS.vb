@@ -4,7 +4,11 @@
 ''' find that same panel as PANELNAME (TYPENAME, USERNAME) &amp; PANELLEFTNAME &amp; key.
 ''' </summary>
 Public NotInheritable Class CS
-    Public Const PANELNAME As String = maxObjG.PREFIX__PANEL
+    ''' <summary>
+    ''' The value that tag_ActiveControl_List.Collect (cyleza) gets for the tab-panel prefix from
+    ''' its hidden-string lookup cb.djw(47467), so that it finds the panels named here.
+    ''' </summary>
+    Public Const PANELNAME As String = "[47467]"
     Public Const PANELLEFTNAME As String = ""
     Public Const TYPENAME As String = PANELNAME
     Public Const USERNAME As String = PANELNAME

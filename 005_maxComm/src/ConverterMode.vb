@@ -1,5 +1,5 @@
 ''' <summary>
-''' Values are implicit, 0 to 5 in this order; inserting a member renumbers those after it.
+''' Values are implicit, 0 to 6 in this order; inserting a member renumbers those after it.
 ''' </summary>
 Public Enum ConverterMode
     ''' <summary>Rational function</summary>
@@ -15,5 +15,7 @@ Public Enum ConverterMode
 
     FUNC_EXT
 
+    ''' <summary>A verbal list of ECU status codes, where codes above 100 report an error.</summary>
+    MAX4
 
 End Enum

@@ -1,5 +1,5 @@
 ''' <summary>
-''' 200 members with implicit values 0 to 199; appending at the end keeps existing values, inserting
+''' 205 members with implicit values 0 to 204; appending at the end keeps existing values, inserting
 ''' shifts every later one.
 ''' </summary>
 Public Enum FieldsSectionLayout
@@ -221,4 +221,12 @@ Public Enum FieldsSectionLayout
     RESET_TEXTALIGN
     RESET_VALUE
     RESET_DELAY
+    ''' <summary>
+    ''' TEXT (the text box) has its group after RESET, 200 to 204.
+    ''' </summary>
+    TEXTBOX_FONT
+    TEXTBOX_FORECOLOR
+    TEXTBOX_BACKCOLOR
+    TEXTBOX_TEXTALIGN
+    TEXTBOX_BORDERSTYLE
 End Enum

@@ -36,6 +36,9 @@ Public Class tag_CONTROLLO_MAX
         TABLE_COLS_HEADER
         TABLE_DOTCOLOR_VAR
         NOTE
+        ''' <summary>Units of a table's column and row axes, as the configuration editor shows them.</summary>
+        X_UNIT
+        Y_UNIT
     End Enum
 
     Private ReadOnly m_HasPowerLimits As Boolean

@@ -21,7 +21,7 @@ Public Class tag_Converter
     Public TableX As Double() = {}
     Public TableY As Double() = {}
     Public Interpolation As Boolean = True
-    Public VerbalX As Double() = {}
+    Public VerbalX As Integer() = {}
     Public VerbalTextIds As String() = {}
     Public ExtX As Integer = -1
     Public ExtCoeff As Double() = New Double(6) {}
@@ -60,7 +60,7 @@ Public Class tag_Converter
         TableX = Numbers(f(5))
         TableY = Numbers(f(6))
         Interpolation = (f(7) = "1")
-        VerbalX = Numbers(f(8))
+        VerbalX = Numbers(f(8)).Select(Function(x) CInt(x)).ToArray()
         VerbalTextIds = Texts(f(9))
         ExtX = CInt(Val(f(10)))
         ExtCoeff = Numbers(f(11))
@@ -69,7 +69,7 @@ Public Class tag_Converter
 
     Public Sub ToDataRow(ByRef r As DataRow)
         Dim f() As String = {Name, CurrentMode.ToString(), Join(RatCoeff), Formula, FormulaInv, Join(TableX), Join(TableY),
-                             If(Interpolation, "1", "0"), Join(VerbalX), String.Join(";", VerbalTextIds), CStr(ExtX), Join(ExtCoeff), String.Join(";", ExtNames)}
+                             If(Interpolation, "1", "0"), String.Join(";", VerbalX), String.Join(";", VerbalTextIds), CStr(ExtX), Join(ExtCoeff), String.Join(";", ExtNames)}
         For i As Integer = 0 To Fields_Names.Length - 1
             r(Fields_Names(i)) = f(i)
         Next
@@ -106,7 +106,7 @@ Public Class tag_Converter
             Case ConverterMode.TABLE_INTERP, ConverterMode.TABLE_STEP
                 Return Lookup(TableX, TableY, x, CurrentMode = ConverterMode.TABLE_INTERP)
             Case ConverterMode.VERBAL
-                Return Array.IndexOf(VerbalX, x)
+                Return Array.IndexOf(VerbalX, CInt(x))
             Case Else
                 Return x
         End Select
@@ -138,7 +138,7 @@ Public Class tag_Converter
     ''' Text id of a raw code of a verbal converter, "" when the code is not listed.
     ''' </summary>
     Public Function Compute_VerbalTextId(ByVal x As Double) As String
-        Dim i As Integer = Array.IndexOf(VerbalX, x)
+        Dim i As Integer = Array.IndexOf(VerbalX, CInt(x))
         Return If(i < 0, "", VerbalTextIds(i))
     End Function
 
