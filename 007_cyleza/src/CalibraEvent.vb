@@ -299,57 +299,57 @@ Public Class CalibraEvent
     ''' </summary>
     Public Function Get_Controllo_Valori(ByRef sender As Object, ByVal o As maxObjG, ByVal active_mode As ActiveModeEnum) As String()
         Select Case o.TipoComponenteId
-            Case max_Comm.IdControl.max_Label
+            Case max_Comm.IdControl.LABEL
                 Dim ls = DirectCast(sender, Label).Text
 
                 Dim a9() As String = {ls}
                 Return a9
-            Case max_Comm.IdControl.max_ProgressBar
+            Case max_Comm.IdControl.EXTBAR
                 Dim pgb_val = CStr(DirectCast(sender, ProgressBarEx).Value)
 
                 Dim a9() As String = {pgb_val}
                 Return a9
-            Case max_Comm.IdControl.max_Led
+            Case max_Comm.IdControl.LED
                 ' CInt of a Boolean gives -1 for True and 0 for False, so an active led yields
                 ' "-1".
                 Dim val = CInt(DirectCast(sender, MaxLed).Active)
 
                 Dim a9() As String = {CStr(val)}
                 Return a9
-            Case max_Comm.IdControl.max_MeterLeft
+            Case max_Comm.IdControl.LEFTMETER
                 Dim val_m = CStr(DirectCast(sender, MaxMetersLeft).Value)
 
                 Dim a9() As String = {val_m}
                 Return a9
-            Case max_Comm.IdControl.max_MeterThermo
+            Case max_Comm.IdControl.THERMO
                 Dim val_t = CStr(DirectCast(sender, MaxMetersThermo).Value)
 
                 Dim a9() As String = {val_t}
                 Return a9
-            Case max_Comm.IdControl.max_MeterV
+            Case max_Comm.IdControl.VMETER
                 Dim val_v = CStr(DirectCast(sender, MaxMetersV).Value)
 
                 Dim a9() As String = {val_v}
                 Return a9
-            Case max_Comm.IdControl.max_GaugeCircular
+            Case max_Comm.IdControl.TACHO
                 Dim val_g = CStr(DirectCast(sender, AquaGauge).Value)
 
                 Dim a9() As String = {val_g}
                 Return a9
-            Case max_Comm.IdControl.max_PushButton
+            Case max_Comm.IdControl.RESET
                 Dim resetButton = DirectCast(sender, CustomResetButton)
 
                 Dim normalValue = CStr(resetButton.NormalValue)
 
                 Dim a9() As String = {normalValue}
                 Return a9
-            Case max_Comm.IdControl.max_ComboBox
+            Case max_Comm.IdControl.COMBO
                 Dim c = DirectCast(sender, ExtComboBox)
 
                 ' The selected index is sent, not the item text. With no selection this is -1.
                 Dim a9() As String = {CStr(c.SelectedIndex)}
                 Return a9
-            Case max_Comm.IdControl.max_CheckBoxSets
+            Case max_Comm.IdControl.CHECK
                 Dim ch = DirectCast(sender, ExtCheckBoxPlus)
 
                 Dim checkValue As String = cb.djw(57718)
@@ -359,7 +359,7 @@ Public Class CalibraEvent
 
                 Dim a9() As String = {checkValue}
                 Return a9
-            Case max_Comm.IdControl.max_CheckBoxges
+            Case max_Comm.IdControl.PUSHBUTTON
                 Dim ch = DirectCast(sender, CustomPushButton)
 
                 Dim checkValue As String = cb.djw(57718)
@@ -369,12 +369,12 @@ Public Class CalibraEvent
 
                 Dim a9() As String = {checkValue}
                 Return a9
-            Case max_Comm.IdControl.max_UpDown
+            Case max_Comm.IdControl.UPDOWN
                 Dim ud = DirectCast(sender, NumericUpDown)
 
                 Dim a9() As String = {Utils.Double2String(CDbl(ud.Value), -1)}
                 Return a9
-            Case max_Comm.IdControl.max_DotLed
+            Case max_Comm.IdControl.NUMBER
                 ' DotLed controls are read as NumericUpDown, the same as max_UpDown.
                 Dim ud = DirectCast(sender, NumericUpDown)
 
@@ -382,7 +382,7 @@ Public Class CalibraEvent
 
                 Dim a9() As String = {NumericValue}
                 Return a9
-            Case max_Comm.IdControl.max_Grid
+            Case max_Comm.IdControl.TABLE
                 Dim mode = active_mode
                 Dim g = DirectCast(sender, CustomGrid)
 
@@ -458,7 +458,7 @@ Public Class CalibraEvent
         If ctrlObjG.IsEtichetta Then Return
         If ctrlObjG.IsParametro Then
             Select Case ctrlObjG.TipoComponenteId
-                Case IdControl.max_ComboBox
+                Case IdControl.COMBO
                     Dim combo = DirectCast(sender, ExtComboBox)
 
                     Me._listIndex = Me._cmList.SearchIndex(ctrlObjG.NomeID)
@@ -476,7 +476,7 @@ Public Class CalibraEvent
                         Me._depender.LoadSingleDepU(sender)
 
                     End If
-                Case IdControl.max_CheckBoxSets
+                Case IdControl.CHECK
                     Dim chk = DirectCast(sender, ExtCheckBoxPlus)
 
                     Me._listIndex = Me._cmList.SearchIndex(ctrlObjG.NomeID)
@@ -495,7 +495,7 @@ Public Class CalibraEvent
 
                     End If
                 ' This control type queues the write but triggers no dependency reload.
-                Case IdControl.max_CheckBoxges
+                Case IdControl.PUSHBUTTON
                     Dim chk = DirectCast(sender, CustomPushButton)
 
                     Me._listIndex = Me._cmList.SearchIndex(ctrlObjG.NomeID)
@@ -506,7 +506,7 @@ Public Class CalibraEvent
                     Dim controlValues() As String = {value1}
                     Me.WriteContrValue(ctrlObjG.NomeID, controlValues)
                     Exit Sub
-                Case IdControl.max_UpDown, IdControl.max_DotLed
+                Case IdControl.UPDOWN, IdControl.NUMBER
                     Dim updown = DirectCast(sender, NumericUpDown)
                     Me._listIndex = Me._cmList.SearchIndex(ctrlObjG.NomeID)
 
@@ -538,7 +538,7 @@ Public Class CalibraEvent
                     Dim controlValues() As String = {Utils.Double2String(CDbl(updown.Value), -1)}
                     Me.WriteContrValue(ctrlObjG.NomeID, controlValues)
                     Exit Sub
-                Case IdControl.max_Grid
+                Case IdControl.TABLE
                     Select Case table_mode
                         Case TableWriteMode.SingleCell
                             Dim g = DirectCast(sender, CustomGrid)
@@ -579,8 +579,7 @@ Public Class CalibraEvent
                             sender = g
                     End Select
                     Return
-                Case IdControl.max_Led_Multicolor 'nothing special here
-                Case IdControl.max_Led_GreenRed 'nothing special here
+                Case IdControl.LED 'nothing special here (multicolour and green-red LEDs)
             End Select
 
         End If

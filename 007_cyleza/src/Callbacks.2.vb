@@ -75,7 +75,7 @@ Public Class tag_Aggiornatore
                     my_diag.UpdateEcuInfoLogBook(dgi.NomeID, m.CodiceErrore, m.Vread)
                     Return Nothing
                 End If
-                If cd.CurrentDiagOffsetType = tag_CONTROLLO_DIAG_List.DiagOffsetType.logbooks_version_current Then
+                If cd.CurrentDiagOffsetType = tag_CONTROLLO_DIAG_List.DiagOffsetType.LogBooksVersion Then
                     my_diag.UpdateEcuInfoLogBooksVersion(m.Vread)
                     Return Nothing
                 End If
@@ -118,7 +118,7 @@ Public Class tag_Aggiornatore
         If c.Converter IsNot Nothing Then
             ' Converter modes other than Calibration and Temperature leave sval untouched here.
             Select Case c.Converter.CurrentMode
-                Case ConverterMode.Calibration, ConverterMode.Temperature
+                Case ConverterMode.VERBAL, ConverterMode.RATIONAL_FUNC
                     For i% = 0 To m.Len - 1
                         sval(i) = c.Converter.Compute(m.Vread(i))
                     Next
@@ -192,7 +192,7 @@ Public Class tag_Aggiornatore
         Dim o As New maxObjG(current_control.Name)
         Try
             Select Case o.TipoComponenteId
-                Case IdControl.CustomGrid
+                Case IdControl.TABLE
                     Dim mcontrol As CustomGrid = current_control
                     ' The first role whose variable name matches nome_id wins. A variable bound to
                     ' several roles updates only the first.
@@ -228,7 +228,7 @@ Public Class tag_Aggiornatore
                         Case Else
                             If my_log IsNot Nothing Then my_log.AddLine("Warning: matrix controll can't work on var " & o.NomeID)
                     End Select
-                Case IdControl.NumericUpDown, IdControl.NumericUpDown2
+                Case IdControl.UPDOWN, IdControl.NUMBER
                     Dim mcontrol As NumericUpDown = current_control
                     Dim v As Decimal = sval(0)
                     ' With bypass_limits the range grows to take v instead of clamping it. With
@@ -255,11 +255,11 @@ Public Class tag_Aggiornatore
                         End If
                     End If
                     mcontrol.Value = v
-                Case IdControl.CheckBoxPlus
+                Case IdControl.CHECK
                     CType(current_control, ExtCheckBoxPlus).Checked = CBool(sval(0))
-                Case IdControl.ButtonPush
+                Case IdControl.PUSHBUTTON
                     CType(current_control, CustomPushButton).Checked = CBool(sval(0))
-                Case IdControl.ComboBox
+                Case IdControl.COMBO
                     Dim mcontrol As ComboBox = current_control
                     Dim v As Decimal = sval(0)
                     ' Out-of-range indexes select item 0 and are logged. With no items, setting
@@ -270,25 +270,25 @@ Public Class tag_Aggiornatore
                         mcontrol.SelectedIndex = 0
                         If my_log IsNot Nothing Then my_log.AddLine("Valore non ammesso.")
                     End If
-                Case IdControl.CustomTextBox
+                Case IdControl.TEXT
                     CType(current_control, CustomTextBox).SelectItem(CInt(sval(0)))
                 Case IdControl.Label
                     CType(current_control, Label).Text = sval(0)
-                Case IdControl.ProgressBar
+                Case IdControl.EXTBAR
                     Dim mcontrol As ProgressBarEx = CType(current_control, ProgressBarEx)
                     mcontrol.Value = sval(0)
                     ' The caption shows the value as the bar holds it after the assignment.
                     mcontrol.Caption = mcontrol.Value
-                Case IdControl.MaxMeterV
+                Case IdControl.VMETER
                     Dim mcontrol As MaxMetersV = CType(current_control, MaxMetersV)
                     mcontrol.Value = String2Double(sval(0))
-                Case IdControl.MaxMeterTemperature
+                Case IdControl.THERMO
                     Dim mcontrol As MaxMetersThermo = CType(current_control, MaxMetersThermo)
                     mcontrol.Value = String2Double(sval(0))
-                Case IdControl.MaxMeterH
+                Case IdControl.LEFTMETER
                     Dim mcontrol As MaxMetersLeft = CType(current_control, MaxMetersLeft)
                     mcontrol.Value = String2Double(sval(0))
-                Case IdControl.Gauge1
+                Case IdControl.TACHO
                     Dim mcontrol As AquaGauge = CType(current_control, AquaGauge)
                     Dim v As Single = String2Double(sval(0))
                     mcontrol.Value = v
@@ -296,7 +296,7 @@ Public Class tag_Aggiornatore
                 Case IdControl.Led
                     ' The LED is on for any integer greater than zero.
                     CType(current_control, MaxLed).Active = (CInt(sval(0)) > 0)
-                Case IdControl.ZGTrend
+                Case IdControl.GRAPH
                     Dim mcontrol As ZedGraph.ZedGraphControl = CType(current_control, ZedGraph.ZedGraphControl)
                     Dim pane As ZedGraph.GraphPane = mcontrol.GraphPane
                     Dim v As Double = String2Double(sval(0))

@@ -65,16 +65,15 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
     End Sub
 
     ''' <summary>
-    ''' Stamps the setup fields, then puts MAXCTRL, LAYOUT and DIAG rows in CTRL_ADDR order, then
+    ''' Stamps the setup fields, then puts the TABLE and DIAG rows in OFFSET order (LAYOUT has no such field), then
     ''' writes. Both steps must come before Write, or the file keeps the previous stamps and order.
     ''' </summary>
     Public Sub WriteDataSet()
         Set_SetupProgramRelease()
         Set_SetupUtcDateCreation()
         Set_SetupUtcDateModification()
-        RebuildSortedTable(Section.MAXCTRL, FieldsSectionMaxCtrl.CTRL_ADDR.ToString)
-        RebuildSortedTable(Section.LAYOUT, FieldsSectionMaxCtrl.CTRL_ADDR.ToString)
-        RebuildSortedTable(Section.DIAG, FieldsSectionMaxCtrl.CTRL_ADDR.ToString)
+        RebuildSortedTable(Section.TABLE, tag_CONTROLLO_MAX.CTRL_ID.OFFSET.ToString)
+        RebuildSortedTable(Section.DIAG, tag_CONTROLLO_MAX.CTRL_ID.OFFSET.ToString)
 
         CommonLibVB.DataSetManager.Write(_ds, NomeFile, mSaveDecryptedConfig)
 
@@ -87,14 +86,14 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
     ''' Must set top/left position before
     ''' </summary>
     Public Sub SaveTable(ByRef d As DataGridView)
-        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.MAXCTRL
+        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.TABLE
         Dim table_name As String = s.ToString
         Try   'must be first to init header column
             _ds.Tables(table_name).Rows.Clear()
         Catch ex As Exception
             ' Reached when clearing fails, for example when the table is not in _ds. The rows
             ' below assume the table exists once MakeDefaultSection returns.
-            MakeDefaultSection(ConfigManager_Base.Section.MAXCTRL)
+            MakeDefaultSection(ConfigManager_Base.Section.TABLE)
         End Try
 
         For Each r As DataGridViewRow In d.Rows
@@ -124,12 +123,12 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
     End Sub
 
     Public Sub SaveTable(ByRef lista As tag_CONTROLLO_MAX_List)
-        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.MAXCTRL
+        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.TABLE
         Dim table_name As String = s.ToString
         Try   'must be first to init header colum
             _ds.Tables(table_name).Rows.Clear()
         Catch ex As Exception
-            MakeDefaultSection(ConfigManager_Base.Section.MAXCTRL)
+            MakeDefaultSection(ConfigManager_Base.Section.TABLE)
         End Try
 
         ' Unlike the grid overload, no entry is skipped here, whatever its NOME_ID.
@@ -303,18 +302,18 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
             With f
                 .EditMode = IsEditing
-                .Name = WindowsRowItemGet(r, FieldsSectionWindows.ID)
-                .Text = WindowsRowItemGet(r, FieldsSectionWindows.TITLE)
+                .Name = WindowsRowItemGet(r, FieldsSectionWindows.NAME)
+                .Text = WindowsRowItemGet(r, FieldsSectionWindows.TEXT)
 
-                .PanelBackColor = WindowsRowItemGetColor(r, FieldsSectionWindows.BACKGROUND_COLOR)
-                .SizableBorder = WindowsRowItemGetBool(r, FieldsSectionWindows.BORDER_SIZABLE)
-                .FormOnTop = WindowsRowItemGetBool(r, FieldsSectionWindows.ON_TOP)
-                .MoveOnMousePass = WindowsRowItemGetBool(r, FieldsSectionWindows.MOVE_ON_MOUSE_PASS)
+                .PanelBackColor = WindowsRowItemGetColor(r, FieldsSectionWindows.PANELBACKCOLOR)
+                .SizableBorder = WindowsRowItemGetBool(r, FieldsSectionWindows.SIZEABLEBORDER)
+                .FormOnTop = WindowsRowItemGetBool(r, FieldsSectionWindows.FORMONTOP)
+                .MoveOnMousePass = WindowsRowItemGetBool(r, FieldsSectionWindows.MOVEONMOUSEPASS)
 
-                Dim x As Integer = WindowsRowItemGet(r, FieldsSectionWindows.LEFT_POSITION)
-                Dim y As Integer = WindowsRowItemGet(r, FieldsSectionWindows.TOP_POSITION)
-                Dim w As Integer = WindowsRowItemGet(r, FieldsSectionWindows.WIDTH_pixel)
-                Dim h As Integer = WindowsRowItemGet(r, FieldsSectionWindows.HEIGHT_pixel)
+                Dim x As Integer = WindowsRowItemGet(r, FieldsSectionWindows.X)
+                Dim y As Integer = WindowsRowItemGet(r, FieldsSectionWindows.Y)
+                Dim w As Integer = WindowsRowItemGet(r, FieldsSectionWindows.WIDTH)
+                Dim h As Integer = WindowsRowItemGet(r, FieldsSectionWindows.HEIGHT)
 
                 ' Bounds are fitted to the primary screen's working area only. The left/top clamp
                 ' runs before the right/bottom one, so a window larger than the area ends up at a
@@ -366,20 +365,20 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
             ' A hidden window is shown while its properties are read and hidden again afterwards,
             ' so after saving every window keeps the visibility it had.
             If Not myvisible Then f.Show()
-            WindowsRowItemAdd(nr, FieldsSectionWindows.ID, f.Name)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.TITLE, f.Text)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.LEFT_POSITION, f.Left)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.TOP_POSITION, f.Top)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.WIDTH_pixel, f.Width)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.HEIGHT_pixel, f.Height)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.NAME, f.Name)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.TEXT, f.Text)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.X, f.Left)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.Y, f.Top)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.WIDTH, f.Width)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.HEIGHT, f.Height)
 
             ' Booleans and integers reach the String overload through implicit conversion and are
             ' stored as "True"/"False" and decimal text, which LoadWindows reads back with CBool
             ' and Integer conversion.
-            WindowsRowItemAdd(nr, FieldsSectionWindows.ON_TOP, f.FormOnTop)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.BORDER_SIZABLE, f.SizableBorder)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.MOVE_ON_MOUSE_PASS, f.MoveOnMousePass)
-            WindowsRowItemAdd(nr, FieldsSectionWindows.BACKGROUND_COLOR, f.PanelBackColor)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.FORMONTOP, f.FormOnTop)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.SIZEABLEBORDER, f.SizableBorder)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.MOVEONMOUSEPASS, f.MoveOnMousePass)
+            WindowsRowItemAdd(nr, FieldsSectionWindows.PANELBACKCOLOR, f.PanelBackColor)
 
             If Not myvisible Then f.Hide()
 
@@ -491,7 +490,7 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
                           , ByRef panel_main As Panel,
                           ByRef imgList As ImageList _
                           )
-        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.MAXBAR
+        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.BUTTONBAR
         Dim table_name As String = s.ToString
 
         b.LabelNoButtonsText = max_Lang.GetText_MainText(Lang.Text_MainText.PANEL_LABEL_NO_BUTTONS)
@@ -503,11 +502,11 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
         For Each r As DataRow In _ds.Tables(table_name).Rows
 
-            Dim back_color As Color = String2Color(MaxBarRowItemGet(r, FieldsSectionButtonBar.BackColor_))
-            Dim back_color2 As Color = String2Color(MaxBarRowItemGet(r, FieldsSectionButtonBar.BackColor2_))
+            Dim back_color As Color = String2Color(MaxBarRowItemGet(r, FieldsSectionButtonBar.BGCOLOR1))
+            Dim back_color2 As Color = String2Color(MaxBarRowItemGet(r, FieldsSectionButtonBar.BGCOLOR2))
             ' Val returns 0 for an empty or non-numeric field, so a missing GradientMode_ or
             ' Utente becomes 0. A Utente above 255 makes CByte throw and stops the load.
-            Dim grad_mode As Integer = CInt(Val(MaxBarRowItemGet(r, FieldsSectionButtonBar.GradientMode_)))
+            Dim grad_mode As Integer = CInt(Val(MaxBarRowItemGet(r, FieldsSectionButtonBar.GRADIENTE)))
             Dim user_level As Byte = CByte(Val(MaxBarRowItemGet(r, FieldsSectionButtonBar.Utente)))
 
             Dim f As MaxTabbedItem = New MaxTabbedItem
@@ -515,13 +514,13 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
             ' SaveMaxBar writes Item.Text back into LANG_ENG, so only a bar loaded in editing mode
             ' saves the untranslated text.
             If IsEditing Then
-                f.Text = MaxBarRowItemGet(r, FieldsSectionButtonBar.LANG_ENG)
+                f.Text = MaxBarRowItemGet(r, FieldsSectionButtonBar.TEXT)
             Else
-                f.Text = max_Lang.GetText_ComboItem(MaxBarRowItemGet(r, FieldsSectionButtonBar.LANG_ENG))
+                f.Text = max_Lang.GetText_ComboItem(MaxBarRowItemGet(r, FieldsSectionButtonBar.TEXT))
             End If
 
-            f.Key = MaxBarRowItemGet(r, FieldsSectionButtonBar.PANEL_NOME)
-            f.StringaImmagine = MaxBarRowItemGet(r, FieldsSectionButtonBar.IMG_INDEX)
+            f.Key = MaxBarRowItemGet(r, FieldsSectionButtonBar.NAME)
+            f.StringaImmagine = MaxBarRowItemGet(r, FieldsSectionButtonBar.IMAGE)
 
             f.BackGroundImmagine = GetFuncKeyImage(i + 1)
             i = i + 1
@@ -568,12 +567,12 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
                           , ByRef panel_main As Panel _
                           )
 
-        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.MAXBAR
+        Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.BUTTONBAR
         Dim table_name = s.ToString
 
         ' Unlike the other Save methods, the section is rebuilt through MakeDefaultSection
         ' directly instead of having its rows cleared.
-        MakeDefaultSection(ConfigManager_Base.Section.MAXBAR)
+        MakeDefaultSection(ConfigManager_Base.Section.BUTTONBAR)
 
         Dim ir As Integer = 0
         For ir = 0 To b.Items.Count - 1
@@ -584,25 +583,25 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
             Dim nr As DataRow = _ds.Tables(table_name).NewRow
             nr(FieldsSectionButtonBar.ID.ToString) = ir
-            Dim s2 = FieldsSectionButtonBar.PANEL_NOME
+            Dim s2 = FieldsSectionButtonBar.NAME
             nr(s2.ToString) = b.Items(ir).Key
 
-            Dim s3 = FieldsSectionButtonBar.LANG_ENG
+            Dim s3 = FieldsSectionButtonBar.TEXT
             nr(s3.ToString) = b.Items(ir).Text
 
-            Dim s4 = FieldsSectionButtonBar.IMG_INDEX
+            Dim s4 = FieldsSectionButtonBar.IMAGE
             nr(s4.ToString) = b.Items(ir).StringaImmagine
 
             ' Colours, gradient and user level come from panels found by name. When the panel is
             ' absent, GetGradientMode gives 4 and GetUtente gives 0, and those values are stored.
             Dim tmp_bc() As Color = GetPanelColors(panel_main, b.Items(ir).Key)
-            Dim s5 = FieldsSectionButtonBar.BackColor_
+            Dim s5 = FieldsSectionButtonBar.BGCOLOR1
             nr(s5.ToString) = Color2String(tmp_bc(0))
-            Dim s6 = FieldsSectionButtonBar.BackColor2_
+            Dim s6 = FieldsSectionButtonBar.BGCOLOR2
             nr(s6.ToString) = Color2String(tmp_bc(1))
 
             Dim tmp_type As Integer = GetGradientMode(panel_main, b.Items(ir).Key)
-            Dim s7 = FieldsSectionButtonBar.GradientMode_
+            Dim s7 = FieldsSectionButtonBar.GRADIENTE
             nr(s7.ToString) = tmp_type
             Dim s8 = FieldsSectionButtonBar.Utente
             nr(s8.ToString) = GetUtente(panel_main, b.Items(ir).Key)
@@ -621,12 +620,12 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         With panel_fixd
             .Name = CS.PANEL_FIXED
             .IsEditing = IsEditing
-            .BackColor = String2Color(FixedPanel(FieldsSectionFixedPanel.BACKCOLOR))
-            .BackColor2 = String2Color(FixedPanel(FieldsSectionFixedPanel.BACKCOLOR2))
-            .GradientMode = CInt(Val(FixedPanel(FieldsSectionFixedPanel.GRADMODE)))
+            .BackColor = String2Color(FixedPanel(FieldsSectionFixedPanel.BGCOLOR1))
+            .BackColor2 = String2Color(FixedPanel(FieldsSectionFixedPanel.BGCOLOR2))
+            .GradientMode = CInt(Val(FixedPanel(FieldsSectionFixedPanel.GRADIENTE)))
             ' Val turns a missing or non-numeric SPLITTER_POS_Y into 0, and that value is used as
             ' SplitterDistance.
-            b.PanelSplitter.SplitterDistance = CInt(Val(FixedPanel(FieldsSectionFixedPanel.SPLITTER_POS_Y)))
+            b.PanelSplitter.SplitterDistance = CInt(Val(FixedPanel(FieldsSectionFixedPanel.HEIGHT)))
 
             .BorderStyle = BorderStyle.None
             .Dock = DockStyle.Fill
@@ -645,12 +644,12 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         ' written.
         If panel_fixd Is Nothing Then Exit Sub
         With panel_fixd
-            FixedPanel(FieldsSectionFixedPanel.BACKCOLOR) = Color2String(.BackColor)
-            FixedPanel(FieldsSectionFixedPanel.BACKCOLOR2) = Color2String(.BackColor2)
-            FixedPanel(FieldsSectionFixedPanel.GRADMODE) = CInt(.GradientMode)
+            FixedPanel(FieldsSectionFixedPanel.BGCOLOR1) = Color2String(.BackColor)
+            FixedPanel(FieldsSectionFixedPanel.BGCOLOR2) = Color2String(.BackColor2)
+            FixedPanel(FieldsSectionFixedPanel.GRADIENTE) = CInt(.GradientMode)
             ' Stores the height of the panel's parent as SPLITTER_POS_Y. LoadFixedPanel docks this
             ' panel to fill b.PanelFixed and feeds the same value back into SplitterDistance.
-            FixedPanel(FieldsSectionFixedPanel.SPLITTER_POS_Y) = CInt(.Parent.Height)
+            FixedPanel(FieldsSectionFixedPanel.HEIGHT) = CInt(.Parent.Height)
         End With
         WriteDataSet()
     End Sub
@@ -754,7 +753,7 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
                                                   , ByRef cmList As tag_CONTROLLO_MAX_List _
                                                   , ByRef el_local As CalibraEvent _
                                                   ) As Control()
-        Dim mobj As New maxObjG(GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.ID_OBJ))
+        Dim mobj As New maxObjG(GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.NAME))
         Dim GObj As New GraphicalControl(el_local, r, IsEditing)        'controlli grafici gestione colori
 
         If mobj.IsPanelLabel Then
@@ -791,7 +790,7 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         ' Panel labels and variables never yield a ControlInfo, nor do rows whose entry is missing
         ' or whose component type differs. The control is built with editing off regardless of
         ' IsEditing.
-        Dim mobj As New maxObjG(GraphicalControl.LayoutRowItemGet(row, FieldsSectionLayout.ID_OBJ))
+        Dim mobj As New maxObjG(GraphicalControl.LayoutRowItemGet(row, FieldsSectionLayout.NAME))
         Dim GObj As New GraphicalControl(my_events, row, False)        'controlli grafici gestione colori
 
         If mobj.IsPanelLabel Then
@@ -825,12 +824,12 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         Try
             Dim skip As Boolean = False
             With l
-                .ID = GraphicalControl.LayoutRowItemGetInt(r, FieldsSectionLayout.LINE_ID)
-                .Name = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.LINE_NAME)
-                .p0 = GraphicalControl.LayoutRowItemGetPoint(r, FieldsSectionLayout.LINE_P0)
-                .p1 = GraphicalControl.LayoutRowItemGetPoint(r, FieldsSectionLayout.LINE_P1)
-                .Width = GraphicalControl.LayoutRowItemGetInt(r, FieldsSectionLayout.LINE_WIDTH)
-                .ForeColor = GraphicalControl.LayoutRowItemGetColor(r, FieldsSectionLayout.LINE_FORECOLOR)
+                .ID = GraphicalControl.LayoutRowItemGetInt(r, FieldsSectionLayout.PANEL_LINE_ID)
+                .Name = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.PANEL_LINE_NAME)
+                .p0 = GraphicalControl.LayoutRowItemGetPoint(r, FieldsSectionLayout.PANEL_LINE_P0)
+                .p1 = GraphicalControl.LayoutRowItemGetPoint(r, FieldsSectionLayout.PANEL_LINE_P1)
+                .Width = GraphicalControl.LayoutRowItemGetInt(r, FieldsSectionLayout.PANEL_LINE_WIDTH)
+                .ForeColor = GraphicalControl.LayoutRowItemGetColor(r, FieldsSectionLayout.PANEL_LINE_FORECOLOR)
                 If .ID = 0 Then skip = True
                 If .Name = "" Then skip = True
                 If .p0.X - .p1.X = 0 And .p0.Y - .p1.Y = 0 Then skip = True
@@ -850,9 +849,9 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         Public TipoComponente As String
         Public Name As String
         Public Sub New(ByRef r As DataRow)
-            IdPanel = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.PANEL_PARENT)
-            TipoComponente = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.NOME_COMPONENTE)
-            Name = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.ID_OBJ)
+            IdPanel = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.BUTTON_NAME)
+            TipoComponente = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.WINDOW)
+            Name = GraphicalControl.LayoutRowItemGet(r, FieldsSectionLayout.NAME)
         End Sub
     End Class
 
@@ -1080,14 +1079,14 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
     End Sub
 
     Private Sub saveBase_in_datarow(ByRef r As DataRow, ByVal id_panel As String, ByVal tipo_componente As String, ByVal c As Control)
-        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_PARENT, id_panel)
-        LayoutRowItemAdd(r, FieldsSectionLayout.NOME_COMPONENTE, tipo_componente)
-        LayoutRowItemAdd(r, FieldsSectionLayout.NOME_COMPONENTE_PARENT, c.Parent.Name)
-        LayoutRowItemAdd(r, FieldsSectionLayout.ID_OBJ, c.Name)
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_LEFT, CStr(c.Left))
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_TOP, CStr(c.Top))
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_WIDTH, CStr(c.Width))
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_HEIGHT, CStr(c.Height))
+        LayoutRowItemAdd(r, FieldsSectionLayout.BUTTON_NAME, id_panel)
+        LayoutRowItemAdd(r, FieldsSectionLayout.WINDOW, tipo_componente)
+        LayoutRowItemAdd(r, FieldsSectionLayout.PARENT, c.Parent.Name)
+        LayoutRowItemAdd(r, FieldsSectionLayout.NAME, c.Name)
+        LayoutRowItemAdd(r, FieldsSectionLayout.X, CStr(c.Left))
+        LayoutRowItemAdd(r, FieldsSectionLayout.Y, CStr(c.Top))
+        LayoutRowItemAdd(r, FieldsSectionLayout.WIDTH, CStr(c.Width))
+        LayoutRowItemAdd(r, FieldsSectionLayout.HEIGHT, CStr(c.Height))
     End Sub
 
     ''' <summary>
@@ -1095,20 +1094,20 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
     ''' CS.TABLE_LAYOUT_LINE, which LoadLayout and UniqueControls use to recognise them.
     ''' </summary>
     Private Sub saveLine_in_datarow(ByRef r As DataRow, ByVal id_panel As String, ByVal parent_name As String, ByVal l As max_Line)
-        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_PARENT, id_panel)
-        LayoutRowItemAdd(r, FieldsSectionLayout.NOME_COMPONENTE, CS.CONTROLNAME)
-        LayoutRowItemAdd(r, FieldsSectionLayout.NOME_COMPONENTE_PARENT, parent_name)
-        LayoutRowItemAdd(r, FieldsSectionLayout.ID_OBJ, CS.TABLE_LAYOUT_LINE)
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_LEFT, CStr(0))
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_TOP, CStr(0))
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_WIDTH, CStr(0))
-        LayoutRowItemAdd(r, FieldsSectionLayout.CTRL_HEIGHT, CStr(0))
-        LayoutRowItemAdd(r, FieldsSectionLayout.LINE_ID, CStr(l.ID))
-        LayoutRowItemAdd(r, FieldsSectionLayout.LINE_NAME, l.Name)
-        LayoutRowItemAdd(r, FieldsSectionLayout.LINE_P0, l.p0)
-        LayoutRowItemAdd(r, FieldsSectionLayout.LINE_P1, l.p1)
-        LayoutRowItemAdd(r, FieldsSectionLayout.LINE_WIDTH, CStr(l.Width))
-        LayoutRowItemAdd(r, FieldsSectionLayout.LINE_FORECOLOR, l.ForeColor)
+        LayoutRowItemAdd(r, FieldsSectionLayout.BUTTON_NAME, id_panel)
+        LayoutRowItemAdd(r, FieldsSectionLayout.WINDOW, CS.CONTROLNAME)
+        LayoutRowItemAdd(r, FieldsSectionLayout.PARENT, parent_name)
+        LayoutRowItemAdd(r, FieldsSectionLayout.NAME, CS.TABLE_LAYOUT_LINE)
+        LayoutRowItemAdd(r, FieldsSectionLayout.X, CStr(0))
+        LayoutRowItemAdd(r, FieldsSectionLayout.Y, CStr(0))
+        LayoutRowItemAdd(r, FieldsSectionLayout.WIDTH, CStr(0))
+        LayoutRowItemAdd(r, FieldsSectionLayout.HEIGHT, CStr(0))
+        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LINE_ID, CStr(l.ID))
+        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LINE_NAME, l.Name)
+        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LINE_P0, l.p0)
+        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LINE_P1, l.p1)
+        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LINE_WIDTH, CStr(l.Width))
+        LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LINE_FORECOLOR, l.ForeColor)
     End Sub
 
     ''' <summary>
@@ -1126,25 +1125,25 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         If m.IsPanelLabel Then
             If cx.FindControlByName(panel, m.NomePanelLabel, f) Then
                 Dim panel_label As MaxLabelPlus = f
-                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LABEL_FONT, panel_label.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LABEL_FORECOLOR, panel_label.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LABEL_BACKCOLOR, panel_label.BackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LABEL_DRAWMODE, panel_label.TextDrawMode)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LABEL_MIDDLEGROW, CStr(panel_label.MiddleGrow))
-                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LABEL_TEXT, panel_label.LabelText)
+                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LBL_FONT, panel_label.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LBL_FORECOLOR, panel_label.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LBL_BACKCOLOR, panel_label.BackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LBL_TEXTDIR, panel_label.TextDrawMode)
+                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LBL_MIDDLEGROW, CStr(panel_label.MiddleGrow))
+                LayoutRowItemAdd(r, FieldsSectionLayout.PANEL_LBL_LABELTEXT, panel_label.LabelText)
             End If
             Return True
         End If
 
         If cx.FindControlByName(panel, m.NomeEtichetta, f) Then
             Dim etichetta As MaxLabelPlus = f
-            LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_LEFT, CStr(etichetta.Left))
-            LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_TOP, CStr(etichetta.Top))
-            LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_FONT, etichetta.Font)
-            LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_FORECOLOR, etichetta.ForeColor)
-            LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_BACKCOLOR, etichetta.BackColor)
-            LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_DRAWMODE, etichetta.TextDrawMode)
-            LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_MIDDLEGROW, CStr(etichetta.MiddleGrow))
+            LayoutRowItemAdd(r, FieldsSectionLayout.LBL_X, CStr(etichetta.Left))
+            LayoutRowItemAdd(r, FieldsSectionLayout.LBL_Y, CStr(etichetta.Top))
+            LayoutRowItemAdd(r, FieldsSectionLayout.LBL_FONT, etichetta.Font)
+            LayoutRowItemAdd(r, FieldsSectionLayout.LBL_FORECOLOR, etichetta.ForeColor)
+            LayoutRowItemAdd(r, FieldsSectionLayout.LBL_BACKCOLOR, etichetta.BackColor)
+            LayoutRowItemAdd(r, FieldsSectionLayout.LBL_TEXTDIR, etichetta.TextDrawMode)
+            LayoutRowItemAdd(r, FieldsSectionLayout.LBL_MIDDLEGROW, CStr(etichetta.MiddleGrow))
         End If
 
         ' The component type decoded from the name must equal the runtime class name, because each
@@ -1153,42 +1152,42 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         Select Case m.TipoComponente
             Case GetType(CustomGrid).Name
                 Dim grid As CustomGrid = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTWIDTH, CStr(grid.DotWidth))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLORSECONDARY, grid.DotColorSecondary)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR0, grid.DotColor(0))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR1, grid.DotColor(1))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR2, grid.DotColor(2))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR3, grid.DotColor(3))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR4, grid.DotColor(4))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR5, grid.DotColor(5))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR6, grid.DotColor(6))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR7, grid.DotColor(7))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR8, grid.DotColor(8))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTCOLOR9, grid.DotColor(9))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTGRADIENTMODE, grid.DotGradientMode)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTBORDERWIDTH, CStr(grid.DotBorderWidth))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_DOTBORDERCOLOR, grid.DotBorderColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_ROWSHEADERBACKCOLOR, grid.RowsHeaderBackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_ROWSHEADERFORECOLOR, grid.RowsHeaderForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_COLSHEADERBACKCOLOR, grid.ColsHeaderBackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_COLSHEADERFORECOLOR, grid.ColsHeaderForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_ROWSHEADERFONT, grid.RowsHeaderFont)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_COLSHEADERFONT, grid.ColsHeaderFont)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLTOUCHEDCOLOR, grid.CellTouchedColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLTOUCHEDTIMEOUT, CStr(grid.CellTouchedTimeout))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLTOUCHEDENABLED, CStr(grid.CellTouchedEnabled))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSFORECOLOR, grid.CellsForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSBACKCOLOR, grid.CellsBackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSBACKCOLORALT, grid.CellsBackColorAlt)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSFONT, grid.CellsFont)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_GRIDCOLOR, grid.GridColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSSFUMATOENABLED, CStr(grid.CellsSfumatoEnabled))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSSFUMATOCOLOR, grid.CellsSfumatoColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSSFUMATOMINGRAD, CStr(grid.CellsSfumatoMinGrad))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_CELLSSFUMATOMAXGRAD, CStr(grid.CellsSfumatoMaxGrad))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_AUTOSETUPMODE, grid.AutoSetupMode)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_POINTSCOLLECTIONMODE, grid.PointsCollectionMode)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRID_EDITABLEHEADERS, grid.EditableHeaders)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTWIDTH, CStr(grid.DotWidth))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLORSECONDARY, grid.DotColorSecondary)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR0, grid.DotColor(0))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR1, grid.DotColor(1))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR2, grid.DotColor(2))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR3, grid.DotColor(3))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR4, grid.DotColor(4))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR5, grid.DotColor(5))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR6, grid.DotColor(6))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR7, grid.DotColor(7))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR8, grid.DotColor(8))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTCOLOR9, grid.DotColor(9))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTGRADIENTMODE, grid.DotGradientMode)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTBORDERWIDTH, CStr(grid.DotBorderWidth))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_DOTBORDERCOLOR, grid.DotBorderColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_ROWSHEADERBACKCOLOR, grid.RowsHeaderBackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_ROWSHEADERFORECOLOR, grid.RowsHeaderForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_COLSHEADERBACKCOLOR, grid.ColsHeaderBackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_COLSHEADERFORECOLOR, grid.ColsHeaderForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_ROWSHEADERFONT, grid.RowsHeaderFont)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_COLSHEADERFONT, grid.ColsHeaderFont)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLTOUCHEDCOLOR, grid.CellTouchedColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLTOUCHEDTIMEOUT, CStr(grid.CellTouchedTimeout))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLTOUCHEDENABLED, CStr(grid.CellTouchedEnabled))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSFORECOLOR, grid.CellsForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSBACKCOLOR, grid.CellsBackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSBACKCOLORALT, grid.CellsBackColorAlt)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSFONT, grid.CellsFont)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_GRIDCOLOR, grid.GridColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSSFUMATOENABLED, CStr(grid.CellsSfumatoEnabled))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSSFUMATOCOLOR, grid.CellsSfumatoColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSSFUMATOMINGRAD, CStr(grid.CellsSfumatoMinGrad))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_CELLSSFUMATOMAXGRAD, CStr(grid.CellsSfumatoMaxGrad))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_AUTOSETUPMODE, grid.AutoSetupMode)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_POINTSCOLLECTIONMODE, grid.PointsCollectionMode)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TABLE_EDITABLEHEADERS, grid.EditableHeaders)
 
             Case GetType(ExtComboBox).Name
                 Dim combo As ExtComboBox = c
@@ -1196,9 +1195,9 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
                 LayoutRowItemAdd(r, FieldsSectionLayout.COMBO_FORECOLOR, combo.ForeColor)
                 LayoutRowItemAdd(r, FieldsSectionLayout.COMBO_BACKCOLOR, combo.BackColor)
                 LayoutRowItemAdd(r, FieldsSectionLayout.COMBO_FLATSTYLE, combo.FlatStyle)
-                LayoutRowItemAdd(r, FieldsSectionLayout.DO_ENABLED, CStr(combo.myDO.Enabled))
-                LayoutRowItemAdd(r, FieldsSectionLayout.DO_PRIORITY, combo.myDO.Priority)
-                LayoutRowItemAdd(r, FieldsSectionLayout.DO_ITEMS, combo.myDO.ItemsToText())
+                LayoutRowItemAdd(r, FieldsSectionLayout.COMBO_DEP_ENABLED, CStr(combo.myDO.Enabled))
+                LayoutRowItemAdd(r, FieldsSectionLayout.COMBO_DEP_PRIORITY, combo.myDO.Priority)
+                LayoutRowItemAdd(r, FieldsSectionLayout.COMBO_DEP_LIST, combo.myDO.ItemsToText())
 
             Case GetType(CustomTextBox).Name
                 Dim text_box As CustomTextBox = c
@@ -1210,34 +1209,34 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
             Case GetType(NumericUpDown).Name
                 Dim numeric As NumericUpDown = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.NUMUPDOWN_FONT, numeric.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.NUMUPDOWN_FORECOLOR, numeric.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.NUMUPDOWN_BACKCOLOR, numeric.BackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.NUMUPDOWN_TEXTALIGN, CType(numeric.TextAlign, LeftRightAlignment))
-                LayoutRowItemAdd(r, FieldsSectionLayout.NUMUPDOWN_UPDOWNALIGN, numeric.UpDownAlign)
-                LayoutRowItemAdd(r, FieldsSectionLayout.NUMUPDOWN_BORDERSTYLE, numeric.BorderStyle)
+                LayoutRowItemAdd(r, FieldsSectionLayout.UPDOWN_FONT, numeric.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.UPDOWN_FORECOLOR, numeric.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.UPDOWN_BACKCOLOR, numeric.BackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.UPDOWN_TEXTALIGN, CType(numeric.TextAlign, LeftRightAlignment))
+                LayoutRowItemAdd(r, FieldsSectionLayout.UPDOWN_UPDOWNALIGN, numeric.UpDownAlign)
+                LayoutRowItemAdd(r, FieldsSectionLayout.UPDOWN_BORDERSTYLE, numeric.BorderStyle)
 
             Case GetType(MaxMetersV).Name
                 Dim meter As MaxMetersV = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_FONT, meter.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_FORECOLOR, meter.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_TEXTCOLOR, meter.TextColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_TEXTDESCRIPTION, meter.TextDescription)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_STARTANGLE, CStr(meter.StartAngle))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_STOPANGLE, CStr(meter.StopAngle))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_ARROWANGLESPAN, CStr(meter.ArrowAngleSpan))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_BACKCOLOR, meter.BackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_BARHEIGHT, CStr(meter.BarHeight))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_BARINNERMARGIN, CStr(meter.BarInnerMargin))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_BAROUTERMARGIN, CStr(meter.BarOuterMargin))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_BORDERWIDTH, CStr(meter.BorderWidth))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_DECIMALS, CStr(meter.Decimals))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_ARROWCOLOR, meter.ArrowColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_NUMBARS, CStr(meter.NumBars))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_NUMSUBBARS, CStr(meter.NumSubBars))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_BACKCOLOR_OVERTH, meter.BackColor_OverTh)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_ENABLECHANGEBACKCOLOR, CStr(meter.EnableChangeBackColor))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERV_THCHANGEBACKCOLOR, CStr(meter.ThChangeBackColor))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_FONT, meter.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_FORECOLOR, meter.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_TEXTCOLOR, meter.TextColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_TEXTDESCRIPTION, meter.TextDescription)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_STARTANGLE, CStr(meter.StartAngle))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_STOPANGLE, CStr(meter.StopAngle))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_ARROWANGLESPAN, CStr(meter.ArrowAngleSpan))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_BACKCOLOR, meter.BackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_BARHEIGHT, CStr(meter.BarHeight))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_BARINNERMARGIN, CStr(meter.BarInnerMargin))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_BAROUTERMARGIN, CStr(meter.BarOuterMargin))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_BORDERWIDTH, CStr(meter.BorderWidth))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_DECIMALS, CStr(meter.Decimals))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_ARROWCOLOR, meter.ArrowColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_NUMBARS, CStr(meter.NumBars))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_NUMSUBBARS, CStr(meter.NumSubBars))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_BACKCOLOROVERTH, meter.BackColor_OverTh)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_ENABLECHANGEBACKCOLOR, CStr(meter.EnableChangeBackColor))
+                LayoutRowItemAdd(r, FieldsSectionLayout.VMETER_THCHANGEBACKCOLOR, CStr(meter.ThChangeBackColor))
 
             Case GetType(MaxMetersThermo).Name
                 Dim thermo As MaxMetersThermo = c
@@ -1260,39 +1259,39 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
             Case GetType(MaxMetersLeft).Name
                 Dim meter_left As MaxMetersLeft = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_FONT, meter_left.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_FORECOLOR, meter_left.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_TEXTCOLOR, meter_left.TextColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_STARTANGLE, CStr(meter_left.StartAngle))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_STOPANGLE, CStr(meter_left.StopAngle))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_ARROWANGLESPAN, CStr(meter_left.ArrowAngleSpan))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_BARHEIGHT, CStr(meter_left.BarHeight))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_BARINNERMARGIN, CStr(meter_left.BarInnerMargin))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_BAROUTERMARGIN, CStr(meter_left.BarOuterMargin))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_BORDERWIDTH, CStr(meter_left.BorderWidth))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_DECIMALS, CStr(meter_left.Decimals))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_ARROWCOLOR, meter_left.ArrowColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_NUMBARS, CStr(meter_left.NumBars))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_NUMSUBBARS, CStr(meter_left.NumSubBars))
-                LayoutRowItemAdd(r, FieldsSectionLayout.METERL_DIVIDERARROWBASE, meter_left.DividerArrowBase)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_FONT, meter_left.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_FORECOLOR, meter_left.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_TEXTCOLOR, meter_left.TextColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_STARTANGLE, CStr(meter_left.StartAngle))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_STOPANGLE, CStr(meter_left.StopAngle))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_ARROWANGLESPAN, CStr(meter_left.ArrowAngleSpan))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_BARHEIGHT, CStr(meter_left.BarHeight))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_BARINNERMARGIN, CStr(meter_left.BarInnerMargin))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_BAROUTERMARGIN, CStr(meter_left.BarOuterMargin))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_BORDERWIDTH, CStr(meter_left.BorderWidth))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_DECIMALS, CStr(meter_left.Decimals))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_ARROWCOLOR, meter_left.ArrowColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_NUMBARS, CStr(meter_left.NumBars))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_NUMSUBBARS, CStr(meter_left.NumSubBars))
+                LayoutRowItemAdd(r, FieldsSectionLayout.LEFTMETER_DIVIDERARROWBASE, meter_left.DividerArrowBase)
 
             Case GetType(System.Windows.Forms.Label).Name
                 Dim text_label As System.Windows.Forms.Label = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.TEXTLABEL_FONT, text_label.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.TEXTLABEL_FORECOLOR, text_label.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.TEXTLABEL_BACKCOLOR, text_label.BackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.TEXTLABEL_BORDERSTYLE, text_label.BorderStyle)
-                LayoutRowItemAdd(r, FieldsSectionLayout.TEXTLABEL_TEXTALIGN, text_label.TextAlign)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_FONT, text_label.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_FORECOLOR, text_label.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_BACKCOLOR, text_label.BackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_BORDERSTYLE, text_label.BorderStyle)
+                LayoutRowItemAdd(r, FieldsSectionLayout.LABEL_TEXTALIGN, text_label.TextAlign)
 
             Case GetType(ExtCheckBoxPlus).Name
                 Dim check_box As ExtCheckBoxPlus = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.CHECKBOX_FONT, check_box.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.CHECKBOX_FORECOLOR, check_box.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.CHECKBOX_BACKCOLOR, check_box.BackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.CHECKBOX_CHECKALIGN, check_box.CheckAlign)
-                LayoutRowItemAdd(r, FieldsSectionLayout.CHECKBOX_DO_ENABLED, CStr(check_box.myDO.Enabled))
-                LayoutRowItemAdd(r, FieldsSectionLayout.CHECKBOX_DO_PRIORITY, check_box.myDO.Priority)
-                LayoutRowItemAdd(r, FieldsSectionLayout.CHECKBOX_DO_ITEMS, check_box.myDO.ItemsToText())
+                LayoutRowItemAdd(r, FieldsSectionLayout.CHECK_FONT, check_box.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CHECK_FORECOLOR, check_box.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CHECK_BACKCOLOR, check_box.BackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CHECK_CHECKALIGN, check_box.CheckAlign)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CHECK_DEP_ENABLED, CStr(check_box.myDO.Enabled))
+                LayoutRowItemAdd(r, FieldsSectionLayout.CHECK_DEP_PRIORITY, check_box.myDO.Priority)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CHECK_DEP_LIST, check_box.myDO.ItemsToText())
 
             Case GetType(CustomPushButton).Name
                 Dim push_button As CustomPushButton = c
@@ -1305,19 +1304,19 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
             Case GetType(Button).Name
                 Dim btn As Button = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.BUTTON_FONT, btn.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.BUTTON_FORECOLOR, btn.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.BUTTON_BACKCOLOR, btn.BackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.BUTTON_TEXTALIGN, btn.TextAlign)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CMDBUTTON_FONT, btn.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CMDBUTTON_FORECOLOR, btn.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CMDBUTTON_BACKCOLOR, btn.BackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.CMDBUTTON_TEXTALIGN, btn.TextAlign)
 
             Case GetType(CustomResetButton).Name
                 Dim reset_button As CustomResetButton = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.RESETBUTTON_FONT, reset_button.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.RESETBUTTON_FORECOLOR, reset_button.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.RESETBUTTON_BACKCOLOR, reset_button.BackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.RESETBUTTON_TEXTALIGN, reset_button.TextAlign)
-                LayoutRowItemAdd(r, FieldsSectionLayout.RESETBUTTON_RESETVALUE, CStr(reset_button.ResetValue))
-                LayoutRowItemAdd(r, FieldsSectionLayout.RESETBUTTON_RESETDELAY, CStr(reset_button.ResetDelay))
+                LayoutRowItemAdd(r, FieldsSectionLayout.RESET_FONT, reset_button.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.RESET_FORECOLOR, reset_button.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.RESET_BACKCOLOR, reset_button.BackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.RESET_TEXTALIGN, reset_button.TextAlign)
+                LayoutRowItemAdd(r, FieldsSectionLayout.RESET_VALUE, CStr(reset_button.ResetValue))
+                LayoutRowItemAdd(r, FieldsSectionLayout.RESET_DELAY, CStr(reset_button.ResetDelay))
 
             Case GetType(MaxLed).Name
                 Dim led As MaxLed = c
@@ -1326,39 +1325,39 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
 
             Case GetType(ProgressBarVertical).Name
                 Dim progress_v As ProgressBarVertical = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESSV_COLOR, progress_v.Color)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESSV_STYLE, progress_v.Style)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VBAR_COLOR, progress_v.Color)
+                LayoutRowItemAdd(r, FieldsSectionLayout.VBAR_STYLE, progress_v.Style)
 
             Case GetType(ProgressBarEx).Name
                 Dim progress As ProgressBarEx = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_CAPTIONCOLOR, progress.CaptionColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_CAPTIONSHADOWCOLOR, progress.CaptionShadowColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_FONT, progress.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_EDGE, progress.Edge)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_EDGECOLOR, progress.EdgeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_EDGELIGHTCOLOR, progress.EdgeLightColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_EDGEWIDTH, CStr(progress.EdgeWidth))
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_ORIENTATION, progress.Orientation)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_INVERT, CStr(progress.Invert))
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_BAROFFSET, CStr(progress.BarOffset))
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_DASHSPACE, CStr(progress.DashSpace))
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_DASHWIDTH, CStr(progress.DashWidth))
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_FLOODPERCENTAGE, progress.FloodPercentage)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_FLOODSTYLE, progress.FloodStyle)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_MAINCOLOR, progress.MainColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_MAINCOLORNEGATIVE, progress.MainColorNegative)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_VALUETH, CStr(progress.ValueTh))
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_SECONDCOLOR, progress.SecondColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_BACKCOLOR, progress.ProgressBackColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.PROGRESS_BARSTYLE, progress.ProgressBarStyle)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_CAPTIONCOLOR, progress.CaptionColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_CAPTIONSHADOWCOLOR, progress.CaptionShadowColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_FONT, progress.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_EDGE, progress.Edge)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_EDGECOLOR, progress.EdgeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_EDGELIGHTCOLOR, progress.EdgeLightColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_EDGEWIDTH, CStr(progress.EdgeWidth))
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_ORIENTATION, progress.Orientation)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_INVERT, CStr(progress.Invert))
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_BAROFFSET, CStr(progress.BarOffset))
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_DASHSPACE, CStr(progress.DashSpace))
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_DASHWIDTH, CStr(progress.DashWidth))
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_FLOODPERC, progress.FloodPercentage)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_FLOODSTYLE, progress.FloodStyle)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_BARMAINCOLOR, progress.MainColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_BARMAINCOLORNEGATIVE, progress.MainColorNegative)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_VALUETH, CStr(progress.ValueTh))
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_BAR2NDCOLOR, progress.SecondColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_PROGRESSBACKCOLOR, progress.ProgressBackColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.EXTBAR_PROGRESSBARSTYLE, progress.ProgressBarStyle)
 
             Case GetType(AquaGauge).Name
                 Dim gauge As AquaGauge = c
-                LayoutRowItemAdd(r, FieldsSectionLayout.GAUGE_FONT, gauge.Font)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GAUGE_FORECOLOR, gauge.ForeColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GAUGE_DIALCOLOR, gauge.DialColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GAUGE_NOOFDIVISIONS, CStr(gauge.NoOfDivisions))
-                LayoutRowItemAdd(r, FieldsSectionLayout.GAUGE_NOOFSUBDIVISIONS, CStr(gauge.NoOfSubDivisions))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TACHO_FONT, gauge.Font)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TACHO_FORECOLOR, gauge.ForeColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TACHO_DIALCOLOR, gauge.DialColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.TACHO_NOOFDIV, CStr(gauge.NoOfDivisions))
+                LayoutRowItemAdd(r, FieldsSectionLayout.TACHO_NOOFSUBDIV, CStr(gauge.NoOfSubDivisions))
 
             Case GetType(ZedGraphControl).Name
                 Dim graph As ZedGraphControl = c
@@ -1367,23 +1366,23 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
                 ' current scaling.
                 Dim font_x As Font = pane.XAxis.Title.FontSpec.GetFont(1.0F)
                 Dim font_y As Font = pane.YAxis.Title.FontSpec.GetFont(1.0F)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_XTITLE_FONT, font_x)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_YTITLE_FONT, font_y)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_XFONT, font_x)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_YFONT, font_y)
                 Dim color_x As Color = pane.XAxis.Title.FontSpec.FontColor
                 Dim color_y As Color = pane.YAxis.Title.FontSpec.FontColor
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_XTITLE_COLOR, color_x)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_YTITLE_COLOR, color_y)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_CHART_COLOR2, pane.Chart.Fill.SecondaryValueGradientColor)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_CHART_COLOR, pane.Chart.Fill.Color)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_XCOLOR, color_x)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_YCOLOR, color_y)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_FILLCOLOR1, pane.Chart.Fill.SecondaryValueGradientColor)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_FILLCOLOR2, pane.Chart.Fill.Color)
                 Dim x_scale As ZedGraph.Scale = pane.XAxis.Scale
                 ' Only the X span is kept, not the bounds: Min 0 and Max 100 store "100". CStr
                 ' uses the current culture, so a fractional span is written with the local decimal
                 ' separator.
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_XSCALE_SPAN, CStr(x_scale.Max - x_scale.Min))
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_TIMESPAN, CStr(x_scale.Max - x_scale.Min))
                 ' The first entry of CurveList must exist and be a LineItem, or this line throws.
                 Dim curve As LineItem = pane.CurveList(0)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_CURVE_COLOR, curve.Color)
-                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_SYMBOL_TYPE, curve.Symbol.Type)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_CURVECOLOR, curve.Color)
+                LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_CURVESYMBOL, curve.Symbol.Type)
                 LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_BORDERSTYLE, graph.BorderStyle)
                 LayoutRowItemAdd(r, FieldsSectionLayout.GRAPH_DOCK, graph.Dock)
 
@@ -1576,17 +1575,17 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
         Dim s As ConfigManager_Base.Section = ConfigManager_Base.Section.LAYOUT
         Dim table_name As String = s.ToString
         For Each dr As DataRow In _ds.Tables(table_name).Rows
-            Dim nome_id As String = GraphicalControl.LayoutRowItemGet(dr, FieldsSectionLayout.ID_OBJ)
+            Dim nome_id As String = GraphicalControl.LayoutRowItemGet(dr, FieldsSectionLayout.NAME)
             Dim obj As New maxObjG(nome_id)
             If obj.NomeID = nome_id_old Then
                 obj.NomeID = nome_id_new
-                LayoutRowItemAdd(dr, FieldsSectionLayout.ID_OBJ, obj.NomeOggetto)
+                LayoutRowItemAdd(dr, FieldsSectionLayout.NAME, obj.NomeOggetto)
             End If
 
             If Not (obj.CanHaveDep) Then Continue For
-            If GraphicalControl.LayoutRowItemGetBool(dr, FieldsSectionLayout.DO_ENABLED, False) Then
+            If GraphicalControl.LayoutRowItemGetBool(dr, FieldsSectionLayout.COMBO_DEP_ENABLED, False) Then
                 Dim ds As New DepOptions()
-                ds.ItemsFromText(GraphicalControl.LayoutRowItemGet(dr, FieldsSectionLayout.DO_ITEMS))
+                ds.ItemsFromText(GraphicalControl.LayoutRowItemGet(dr, FieldsSectionLayout.COMBO_DEP_LIST))
 
                 For Each z In ds.Items
                     For Each w In z.Controlli
@@ -1599,7 +1598,7 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
                 Next
 
                 Dim newdepString As String = ds.ItemsToText()
-                LayoutRowItemAdd(dr, FieldsSectionLayout.DO_ITEMS, newdepString)
+                LayoutRowItemAdd(dr, FieldsSectionLayout.COMBO_DEP_LIST, newdepString)
             End If
 
         Next

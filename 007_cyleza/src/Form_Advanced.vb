@@ -1743,16 +1743,16 @@ Partial Public Class Form_Advanced
             ' GridColumn must match the column order built in DataGrid_SetUp_Columns: 2 UNITA, 3
             ' ADDR, 10 PRECISIONE, 11..14 default and standard limits, 17 X_UNIT, 18 Y_UNIT, 19
             ' CONTROLLO.
-            Items.Add(New UpdateField("UNITA", 2, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.UNITA))
-            Items.Add(New UpdateField("ADDR", 3, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.ADDR))
-            Items.Add(New UpdateField("PRECISIONE", 10, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.PRECISIONE))
-            Items.Add(New UpdateField("VALORE_DEFAULT", 11, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.VALORE_DEFAULT))
-            Items.Add(New UpdateField("MOLTIPLICATORE", 12, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.MOLTIPLICATORE))
-            Items.Add(New UpdateField("LIMITE_MIN_STD", 13, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.LIMITE_MIN_STD))
-            Items.Add(New UpdateField("LIMITE_MAX_STD", 14, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.LIMITE_MAX_STD))
-            Items.Add(New UpdateField("X_UNIT", 17, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.X_UNIT))
-            Items.Add(New UpdateField("Y_UNIT", 18, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.Y_UNIT))
-            Items.Add(New UpdateField("CONTROLLO", 19, max_Comm.tag_CONTROLLO_BLUE.CTRL_ID.CONTROLLO))
+            Items.Add(New UpdateField("UNITA", 2, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.UNITA))
+            Items.Add(New UpdateField("ADDR", 3, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.OFFSET))
+            Items.Add(New UpdateField("PRECISIONE", 10, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.FORMATO))
+            Items.Add(New UpdateField("VALORE_DEFAULT", 11, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.DEFAULT_VALUE))
+            Items.Add(New UpdateField("MOLTIPLICATORE", 12, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.SCALA))
+            Items.Add(New UpdateField("LIMITE_MIN_STD", 13, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.MIN_STD))
+            Items.Add(New UpdateField("LIMITE_MAX_STD", 14, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.MAX_STD))
+            Items.Add(New UpdateField("X_UNIT", 17, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.X_UNIT))
+            Items.Add(New UpdateField("Y_UNIT", 18, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.Y_UNIT))
+            Items.Add(New UpdateField("CONTROLLO", 19, max_Comm.tag_CONTROLLO_MAX.CTRL_ID.COMPONENTE))
         End Sub
 
         Public Function Find(ByVal fieldName As String) As UpdateField
@@ -1769,11 +1769,9 @@ Partial Public Class Form_Advanced
             Public GridColumn As Integer
             Public CtrlId As max_Comm.tag_CONTROLLO_MAX.CTRL_ID
 
-            Public Sub New(ByVal fieldLabel As String, ByVal column As Integer, ByVal id As max_Comm.tag_CONTROLLO_BLUE.CTRL_ID)
+            Public Sub New(ByVal fieldLabel As String, ByVal column As Integer, ByVal id As max_Comm.tag_CONTROLLO_MAX.CTRL_ID)
                 Label = fieldLabel
                 GridColumn = column
-                ' The BLUE id is stored into a MAX CTRL_ID by numeric value, so both enums must
-                ' give these members the same numbers.
                 CtrlId = id
             End Sub
         End Class

@@ -687,10 +687,10 @@ Partial Public Class Form_Calibra_Base
 
         Dim status As max_Comm.ConfigManager_Base.ConfigCompatibilityStatus = Common.ConfigManager.IsCompatibleWith(saved.NomeConfig)
         Select Case status
-            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.NotCompatible
+            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.NotCompatibleAtAll
                 MsgBox(Me.txtIncompatible, MsgBoxStyle.Exclamation, max_Comm.Common.PROGRAM_NAME)
                 Return False
-            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.CompatibleWithWarning
+            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.SameBaseLineButDifferentConfig
                 If Common.lic.IsPowerOrMore Then
                     If MsgBox(Me.txtLoadAnyway, MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.DefaultButton2, max_Comm.Common.PROGRAM_NAME) = MsgBoxResult.No Then
                         Return False
@@ -699,8 +699,8 @@ Partial Public Class Form_Calibra_Base
                     MsgBox(Me.txtIncompatible, MsgBoxStyle.Exclamation, max_Comm.Common.PROGRAM_NAME)
                     Return False
                 End If
-            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.Compatible
-            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.NotDefined
+            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.FullyCompatible
+            Case max_Comm.ConfigManager_Base.ConfigCompatibilityStatus.ConfigNotOpen
                 Throw New Exception("Compatibilità della configurazione non definita")
             Case Else
                 Throw New Exception("Stato di compatibilità della configurazione sconosciuto")
@@ -1137,7 +1137,7 @@ Partial Public Class Form_Calibra_Base
                                 RestoreDefault()
                             Case PendingCommand.ForceParamSave
                                 If Common.myLC02.Force_Param_Save Then
-                                    If Common.myLC02.AckValue = max_Comm.LC02_message_received.AckValues.Param_Saved Then
+                                    If Common.myLC02.AckValue = max_Comm.LC02_message_received.AckValues.Ack Then
                                         MsgBox("Calibratura ECU salvata con successo", MsgBoxStyle.Exclamation, max_Comm.Common.PROGRAM_NAME)
                                     End If
                                 End If

@@ -383,7 +383,7 @@ Public Class Form_Common
                     ElseIf (Common.my_cyleza_options And CyleZaOptions.FoDLL) <> 0 Then
                         UploadHexText(currentParam.HexText, Form_UploadHex.UploadMode.FORD, False)
                     ElseIf (Common.my_cyleza_options And CyleZaOptions.ReDLL) <> 0 Then
-                        If Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.Developer Then currentParam.RsaCheckFailIfAppInBoot = False
+                        If Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.Chupacabras Then currentParam.RsaCheckFailIfAppInBoot = False
                         UploadHexText(currentParam.HexText, Form_UploadHex.UploadMode.RENAULT, currentParam.RsaCheckFailIfAppInBoot)
                     ElseIf (Common.my_cyleza_options And CyleZaOptions.UzDLL) <> 0 Then
                         UploadHexText(currentParam.HexText, Form_UploadHex.UploadMode.UZ, False)
@@ -395,7 +395,7 @@ Public Class Form_Common
                 End If
 
             Case Wop.ProgramS19TextRENAULT
-                If Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.Developer Then currentParam.RsaCheckFailIfAppInBoot = False
+                If Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.Chupacabras Then currentParam.RsaCheckFailIfAppInBoot = False
                 UploadS19Text(currentParam.S19TextRENAULT, Form_UploadHex.UploadMode.RENAULT, currentParam.RsaCheckFailIfAppInBoot)
             Case Wop.ProgramS19Text
                 UploadS19LC01(currentParam.HexText)
@@ -404,7 +404,7 @@ Public Class Form_Common
                 If Common.my_cyleza_options <> 0 Then
                     If (Common.my_cyleza_options And CyleZaOptions.UnlockerOn) <> 0 Then
                         If (Common.my_cyleza_options And CyleZaOptions.ReDLL) <> 0 Then
-                            If Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.Developer Then currentParam.RsaCheckFailIfAppInBoot = False
+                            If Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.Chupacabras Then currentParam.RsaCheckFailIfAppInBoot = False
                             UploadGroup(currentParam.GroupName, Form_UploadHex.UploadMode.RENAULT, currentParam.RsaCheckFailIfAppInBoot)
                         End If
                     End If
@@ -1000,7 +1000,7 @@ Public Class Form_Common
 
                 If Not (b.Converter Is Nothing) Then
                     Select Case b.Converter.CurrentMode
-                        Case max_Comm.ConverterMode.VerbalValue, max_Comm.ConverterMode.ExtendedComboBox
+                        Case max_Comm.ConverterMode.VERBAL
                             temp2 = b.Converter.Compute_VerbalTextId(temp)
                     End Select
                 Else
@@ -1025,7 +1025,7 @@ Public Class Form_Common
     Private Sub WorkerConnection_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles WorkerConnection.DoWork
         If Common.UseLC01 Then
             With Common.myLC01
-                .Worker = New max_Comm.WorkerHelper(sender)
+                .Worker = New max_Comm.WorkerHelper(DirectCast(sender, System.ComponentModel.BackgroundWorker))
                 If CType(e.Argument, CommonWorkerConnectParam).Op = CommonWorkerOperation.CheckConnection Then
                     Try
                         Dim ris As New CommonWorkerResult(CType(e.Argument, CommonWorkerConnectParam).Op)
@@ -1061,7 +1061,7 @@ Public Class Form_Common
             End With
         Else
             With Common.myLC02
-                .Worker = New max_Comm.WorkerHelper(sender)
+                .Worker = New max_Comm.WorkerHelper(DirectCast(sender, System.ComponentModel.BackgroundWorker))
                 Select Case CType(e.Argument, CommonWorkerConnectParam).Op
 
                     Case CommonWorkerOperation.TryConnect
@@ -1380,7 +1380,7 @@ Public Class Form_Common
 
             Dim c As max_Comm.LicenseManager.LicenseUploadErrorCodes = Common.lic.LicenseUpload(res_standard, temp)
 
-            If c = max_Comm.LicenseManager.LicenseUploadErrorCodes.NO_ERROR Then
+            If c = max_Comm.LicenseManager.LicenseUploadErrorCodes.OK Then
 
                 Owner.Cursor = Cursors.Arrow
                 MsgBox(Common.max_Lang.GetText_MainText(cb.djw(8272)) & cb.djw(8257) & Common.max_Lang.GetText_MainText(cb.djw(8258)), MsgBoxStyle.Information, max_Comm.Common.PROGRAM_NAME)
@@ -1494,25 +1494,25 @@ Public Class Form_Common
         If (CInt(Common.my_cyleza_options) And 1) <> 0 Then
             boot_mode = 0
             If (CInt(Common.my_cyleza_options) And 8) <> 0 Then
-                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.LF
+                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.BootGm
             End If
             If (Common.my_cyleza_options And CyleZaOptions.PsDLL) <> 0 Then
-                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.WELRATIX
+                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.BootPs
             End If
             If (Common.my_cyleza_options And CyleZaOptions.ReDLL) <> 0 Then
-                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.RENAULT
+                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.BootRe
             End If
 
             If (Common.my_cyleza_options And CyleZaOptions.FoDLL) <> 0 Then
-                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.FORD
+                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.BootFo
             End If
 
             If (Common.my_cyleza_options And CyleZaOptions.UzDLL) <> 0 Then
-                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.UZ
+                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.BootUz
             End If
 
             If (Common.my_cyleza_options And CyleZaOptions.DefaultDLL) <> 0 Then
-                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.UPLOADER
+                boot_mode = boot_mode Or max_Comm.LC02_boot_100_mode.BootDefault
             End If
 
         Else

@@ -187,7 +187,7 @@ Public Class Form_Conv
         ' The new converter copies the values currently on screen, so this duplicates the selected
         ' one.
         set_target_convertion(CurrentConv)
-        If CurrentConv.CurrentMode = ConverterMode.meCalibration Then
+        If CurrentConv.CurrentMode = ConverterMode.VERBAL Then
             Dim append_item As String = InputBox(Form_Conv_Txt_Msg, Form_Conv_Txt_Title, "").Trim
             If Not append_item = "" Then
                 For i As Integer = 0 To CurrentConv.VerbalTextIds.Length - 1
@@ -237,15 +237,15 @@ Public Class Form_Conv
 
     Private Sub set_focused_tab(ByVal m As ConverterMode)
         Select Case m
-            Case ConverterMode.meAdc
+            Case ConverterMode.RATIONAL_FUNC
                 tab.SelectTab(0)
-            Case ConverterMode.meNoConv
+            Case ConverterMode.FUNC_EXT
                 tab.SelectTab(1)
-            Case ConverterMode.meRationalExt
+            Case ConverterMode.FORMULA
                 tab.SelectTab(2)
-            Case ConverterMode.meTable, ConverterMode.meTableInterp
+            Case ConverterMode.TABLE_STEP, ConverterMode.TABLE_INTERP
                 tab.SelectTab(3)
-            Case ConverterMode.meCalibration
+            Case ConverterMode.VERBAL
                 tab.SelectTab(4)
         End Select
     End Sub
@@ -369,19 +369,19 @@ Public Class Form_Conv
         ' different mode than it was saved with.
         Select Case current_tab
             Case 0
-                Return ConverterMode.meAdc
+                Return ConverterMode.RATIONAL_FUNC
             Case 1
-                Return ConverterMode.meNoConv
+                Return ConverterMode.FUNC_EXT
             Case 2
-                Return ConverterMode.meRationalExt
+                Return ConverterMode.FORMULA
             Case 3
                 If Me.lbl_file_read_interp.Checked Then
-                    Return ConverterMode.meTableInterp
+                    Return ConverterMode.TABLE_INTERP
                 Else
-                    Return ConverterMode.meTable
+                    Return ConverterMode.TABLE_STEP
                 End If
             Case 4
-                Return ConverterMode.meCalibration
+                Return ConverterMode.VERBAL
         End Select
     End Function
 

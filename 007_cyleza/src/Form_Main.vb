@@ -156,7 +156,7 @@ Partial Public Class Form_Main
         ' handler. ListBoxUserEmulationItems must therefore list the modes in enum order. After
         ' Clear, setting the index raises SelectedIndexChanged, which resets the emulated mode to
         ' Developer each time this runs.
-        lst_UserEmulation.SelectedIndex = LicenseManager.UserMode.Developer
+        lst_UserEmulation.SelectedIndex = LicenseManager.UserMode.Chupacabras
 
         ' Car config
         If True Then

@@ -102,7 +102,7 @@ Public Class Form_Main_LF
 
         ' Loading hex for flashing is offered only in ReadWrite user mode. Graphs are always
         ' available.
-        Me.Button_Info_Main_Flasher_LoadHex.Enabled = Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.ReadWrite
+        Me.Button_Info_Main_Flasher_LoadHex.Enabled = Common.lic.ModoUtente = max_Comm.LicenseManager.UserMode.Standard
         Me.Button_Info_Main_Graph_LoadGraph.Enabled = True
 
     End Sub

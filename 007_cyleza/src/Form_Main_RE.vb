@@ -126,7 +126,7 @@ Public Class Form_Main_RE
 
         ' Calibration is enabled only in Programmatore user mode, while the maps button is enabled
         ' for every user.
-        Me.Button5.Enabled = (Common.lic.ModoUtente = LicenseManager.UserMode.Programmatore)
+        Me.Button5.Enabled = (Common.lic.ModoUtente = LicenseManager.UserMode.Standard)
         Me.Button6.Enabled = True
 
     End Sub
@@ -182,7 +182,7 @@ Public Class Form_Main_RE
 
                     DelegateMethodSetOnlineButtons(False)
 
-                    Me.Button5.Enabled = (Common.lic.ModoUtente = LicenseManager.UserMode.Programmatore)
+                    Me.Button5.Enabled = (Common.lic.ModoUtente = LicenseManager.UserMode.Standard)
                 Else
                     ' A failed connect also closes the COM port and forgets the last firmware and
                     ' calibration match, so the next connection starts from scratch.
@@ -375,7 +375,7 @@ Public Class Form_Main_RE
                     ' the confirmation box appears only when both checks pass. DefaultButton2
                     ' makes Cancel the default, so Enter does not start programming.
                     If Common.lic.ProgramFirmware = True _
-                        And Common.lic.ModoUtente = LicenseManager.UserMode.Programmatore _
+                        And Common.lic.ModoUtente = LicenseManager.UserMode.Standard _
                         AndAlso MsgBox("" _
                                        & Common.max_Lang.GetText_MainText("Programmare il file") & ": " & Path.GetFileName(file) & " " & " " _
                                        & Common.max_Lang.GetText_MainText("Vuoi procedere ?"), MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, max_Comm.Common.PROGRAM_NAME) = MsgBoxResult.Ok Then
@@ -386,7 +386,7 @@ Public Class Form_Main_RE
                 Case ".s19"
 
                     If Common.lic.ProgramFirmware = True _
-                        And Common.lic.ModoUtente = LicenseManager.UserMode.Programmatore _
+                        And Common.lic.ModoUtente = LicenseManager.UserMode.Standard _
                         AndAlso MsgBox("" _
                                        & Common.max_Lang.GetText_MainText("Programmare il file") & ": " & Path.GetFileName(file) & " " & " " _
                                        & Common.max_Lang.GetText_MainText("Vuoi procedere ?"), MsgBoxStyle.OkCancel Or MsgBoxStyle.DefaultButton2, max_Comm.Common.PROGRAM_NAME) = MsgBoxResult.Ok Then

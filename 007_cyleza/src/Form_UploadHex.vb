@@ -804,7 +804,7 @@ Public Class Form_UploadHex
                 ElseIf CInt(Val(new_fw_name.Substring(5, 3))) >= 30 Then
                     Select Case f_UploadSource
                         Case UploadSource.HexText
-                            res = sc.Upload_Firmware_Byte(f_HexText, ComPort, LC02_operation.HexContentUploadMode.CODEX_EEPROM_BLOCK, LC02_boot_100_mode.Firmware_9600_standard_conditional, False, False, False, False)
+                            res = sc.Upload_Firmware_Byte(f_HexText, ComPort, LC02_operation.HexContentUploadMode.Both, LC02_boot_100_mode.BootPs, False, False, False, False)
                         Case Else
                             Return ExitBworker(-3)
                     End Select
@@ -873,7 +873,7 @@ Public Class Form_UploadHex
                     End If
                     Select Case f_UploadSource
                         Case UploadSource.HexText
-                            res = sc.Upload_Firmware_Byte(f_HexText, ComPort, LC02_operation.HexContentUploadMode.CODEX_EEPROM_BLOCK, LC02_boot_100_mode.Firmware_9600_standard_conditional, False, False, False, False)
+                            res = sc.Upload_Firmware_Byte(f_HexText, ComPort, LC02_operation.HexContentUploadMode.Both, LC02_boot_100_mode.BootPs, False, False, False, False)
                         Case Else
                             Return ExitBworker(-3)
                     End Select
@@ -904,23 +904,23 @@ Public Class Form_UploadHex
                 ElseIf new_fw_name.ToUpper.StartsWith("QF") = False Then
                     Return ExitBworker(21002)
                 Else
-                    Dim ContentMode As LC02_operation.HexContentUploadMode = LC02_operation.HexContentUploadMode.CODEX_BLOCK
+                    Dim ContentMode As LC02_operation.HexContentUploadMode = LC02_operation.HexContentUploadMode.Firmware
                     ' Images with calibration data can also write the EEPROM block. Power-level
                     ' licences and above are asked; lower licences always write it. Images without
                     ' calibration data are code only.
                     If fw.HasCalibData Then
                         If Common.lic.IsPowerOrMore Then
                             If MsgBox(Common.max_Lang.GetText_MainText(26), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, max_Comm.Common.PROGRAM_NAME) = MsgBoxResult.Yes Then
-                                ContentMode = LC02_operation.HexContentUploadMode.CODEX_EEPROM_BLOCK
+                                ContentMode = LC02_operation.HexContentUploadMode.Both
                             End If
                         Else
-                            ContentMode = LC02_operation.HexContentUploadMode.CODEX_EEPROM_BLOCK
+                            ContentMode = LC02_operation.HexContentUploadMode.Both
                         End If
                     End If
 
                     Select Case f_UploadSource
                         Case UploadSource.HexText
-                            res = sc.Upload_Firmware_Byte(f_HexText, ComPort, ContentMode, LC02_boot_100_mode.Firmware_9600_standard_script, False, False, False, False)
+                            res = sc.Upload_Firmware_Byte(f_HexText, ComPort, ContentMode, LC02_boot_100_mode.BootFo, False, False, False, False)
                         Case Else
                             Return ExitBworker(-3)
                     End Select
@@ -942,9 +942,9 @@ Public Class Form_UploadHex
                     Case UploadSource.GroupName
                         ' The GroupName source looks up the latest software by the GroupName
                         ' property and the ECU part number.
-                        res = Upload_Group(sc, "QM", LC02_boot_100_mode.CODEX_MULTI_MODE) '9600 group standard
+                        res = Upload_Group(sc, "QM", LC02_boot_100_mode.BootPs) '9600 group standard
                     Case UploadSource.HexText
-                        res = Upload_Group(sc, "QM", LC02_boot_100_mode.CODEX_MULTI_MODE, f_HexText)
+                        res = Upload_Group(sc, "QM", LC02_boot_100_mode.BootPs, f_HexText)
                     Case Else
                         res = -3
                 End Select
@@ -952,12 +952,12 @@ Public Class Form_UploadHex
             Case UploadMode.RENAULT
                 Select Case f_UploadSource
                     Case UploadSource.GroupName
-                        res = Upload_Group(sc, "", LC02_boot_100_mode.CODEX_MULTI_FORCE_VERIFY_MODE)
+                        res = Upload_Group(sc, "", LC02_boot_100_mode.BootRe)
                     Case UploadSource.HexText
-                        res = Upload_Group(sc, "", LC02_boot_100_mode.CODEX_MULTI_FORCE_VERIFY_MODE, f_HexText)
+                        res = Upload_Group(sc, "", LC02_boot_100_mode.BootRe, f_HexText)
                     Case UploadSource.S19Text
                         ' The S19 source is accepted only in RENAULT mode.
-                        res = Upload_Group_S19(sc, "", LC02_boot_100_mode.CODEX_MULTI_FORCE_VERIFY_MODE, f_S19Text)
+                        res = Upload_Group_S19(sc, "", LC02_boot_100_mode.BootRe, f_S19Text)
                     Case Else
                         res = -3
                 End Select
@@ -965,9 +965,9 @@ Public Class Form_UploadHex
             Case UploadMode.UZ
                 Select Case f_UploadSource
                     Case UploadSource.GroupName
-                        res = Upload_Group(sc, "", LC02_boot_100_mode.CODEX_MULTI_SETUP_MODE_MOD_1)
+                        res = Upload_Group(sc, "", LC02_boot_100_mode.BootUz)
                     Case UploadSource.HexText
-                        res = Upload_Group(sc, "", LC02_boot_100_mode.CODEX_MULTI_SETUP_MODE_MOD_1, f_HexText)
+                        res = Upload_Group(sc, "", LC02_boot_100_mode.BootUz, f_HexText)
                     Case Else
                         res = -3
                 End Select
@@ -1008,7 +1008,7 @@ Public Class Form_UploadHex
         res = sc.Get_Serial_Number(ComPort, serial)
         If res <> 0 Then Return res
         System.Threading.Thread.Sleep(500)
-        res = sc.Upload_Firmware_Byte(f_AppData, ComPort, LC02_operation.HexContentUploadMode.CODEX_BLOCK, CType(255, LC02_boot_100_mode), True, False, False, False)
+        res = sc.Upload_Firmware_Byte(f_AppData, ComPort, LC02_operation.HexContentUploadMode.Firmware, CType(255, LC02_boot_100_mode), True, False, False, False)
         If res <> 0 Then Return res
         res = sc.Upload_Calibration_Byte(f_CalData, ComPort, False)
         Return res
@@ -1073,7 +1073,7 @@ Public Class Form_UploadHex
             ElseIf new_fw_name.ToUpper.StartsWith(group_char) = False Then
                 Return 22002
             Else
-                Return sc.Upload_Firmware_Byte(fw_content, ComPort, LC02_operation.HexContentUploadMode.CODEX_EEPROM_BLOCK, mode, True, False, reset_ee, fail_if_app_present)
+                Return sc.Upload_Firmware_Byte(fw_content, ComPort, LC02_operation.HexContentUploadMode.Both, mode, True, False, reset_ee, fail_if_app_present)
             End If
 
         End If
@@ -1102,7 +1102,7 @@ Public Class Form_UploadHex
             ' Caller-supplied files never request an EEPROM reset; only a manager entry's flag
             ' can.
             Dim reset_ee As Boolean = False
-            Return sc.Upload_Firmware_Byte(hex_content, ComPort, LC02_operation.HexContentUploadMode.CODEX_EEPROM_BLOCK, mode, True, False, reset_ee, fail_if_app_present)
+            Return sc.Upload_Firmware_Byte(hex_content, ComPort, LC02_operation.HexContentUploadMode.Both, mode, True, False, reset_ee, fail_if_app_present)
         End If
     End Function
     Private Function Upload_Group_S19(ByVal sc As LC02_operation, _

@@ -153,8 +153,8 @@ Public Class GraphicalControl
     Public Sub New(ByRef my_events As CalibraEvent, ByRef r As DataRow, is_editing As Boolean)
         X_ = LayoutRowItemGetInt(r, FieldsSectionLayout.X)
         Y_ = LayoutRowItemGetInt(r, FieldsSectionLayout.Y)
-        Width_ = LayoutRowItemGetInt(r, FieldsSectionLayout.W)
-        Height_ = LayoutRowItemGetInt(r, FieldsSectionLayout.H)
+        Width_ = LayoutRowItemGetInt(r, FieldsSectionLayout.WIDTH)
+        Height_ = LayoutRowItemGetInt(r, FieldsSectionLayout.HEIGHT)
         _use_default_size = False
         _m_IsEditing = is_editing
         m_MyEvents = my_events
@@ -488,7 +488,7 @@ Public Class GraphicalControl
             ' GetHelpMessage, which may return "" and then leaves only the comment. Other types
             ' keep just the translated comment.
             Select Case CONTROLLO_MAX.ObjG.TipoComponenteId
-                Case IdControl.Edit, IdControl.Table
+                Case IdControl.UPDOWN, IdControl.Table
                     Dim val_min As String = String.Format("{0" + CONTROLLO_MAX.Formato + "}", CONTROLLO_MAX.BoundsMin)
                     Dim val_max As String = String.Format("{0" + CONTROLLO_MAX.Formato + "}", CONTROLLO_MAX.BoundsMax)
                     Dim et As String = _msg_semplice + _HELP_MSG_VALOR_MIN_INIZIALE + val_min + _HELP_MSG_VALOR_MAX_DIV + val_max + _HELP_MSG_SINGLE_END
@@ -499,7 +499,7 @@ Public Class GraphicalControl
                     testo_commento += et + _HELP_MSG_FINE_RIGA
                     'di default inserisce il valore di default
                     testo_commento += _msg_valore_default + _HELP_MSG_VALORE_DEFAULT_SEP + String.Format("{0" + CONTROLLO_MAX.Formato + "}", CommonLibVB.Utils.String2Double(CONTROLLO_MAX.DefaultValue))
-                Case IdControl.SuperTable
+                Case IdControl.TABLE
                     Dim str_limits As String = Me.GetHelpMessage
                     If str_limits <> "" Then
                         If testo_commento.Trim = "" Then
@@ -513,10 +513,10 @@ Public Class GraphicalControl
         b.Text = ""
         b.AutoSize = False
         If Not a Is Nothing Then
-            b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.LB_f)
-            b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LB_t)
-            b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LB_b)
-            b.TextDrawMode = LayoutRowItemGetTextDirection(a, FieldsSectionLayout.LB_d)
+            b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.LBL_FONT)
+            b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LBL_FORECOLOR)
+            b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LBL_BACKCOLOR)
+            b.TextDrawMode = LayoutRowItemGetTextDirection(a, FieldsSectionLayout.LBL_TEXTDIR)
         Else
             b.Font = _DefaultLabelFont
             b.ForeColor = Color.Navy
@@ -533,9 +533,9 @@ Public Class GraphicalControl
         If Not a Is Nothing Then
             ' With a row, the label position is read from LB_l/LB_tp as form coordinates and p is
             ' ignored, so moving the control does not move its label.
-            pl = Val(LayoutRowItemGetInt(a, FieldsSectionLayout.LB_l))
-            pt = Val(LayoutRowItemGetInt(a, FieldsSectionLayout.LB_tp))
-            b.MiddleGrow = LayoutRowItemGetBool(a, FieldsSectionLayout.LB_0, True)
+            pl = Val(LayoutRowItemGetInt(a, FieldsSectionLayout.LBL_X))
+            pt = Val(LayoutRowItemGetInt(a, FieldsSectionLayout.LBL_Y))
+            b.MiddleGrow = LayoutRowItemGetBool(a, FieldsSectionLayout.LBL_MIDDLEGROW, True)
         Else
             pl = p.X
             ' Without a row, the label sits 4 px above the control: a control at Y 100 with a 20
@@ -560,10 +560,10 @@ Public Class GraphicalControl
             .Text = ""
             .AutoSize = False
             If Not a Is Nothing Then
-                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.LBP_f)
-                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LBP_t)
-                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LBP_b)
-                b.TextDrawMode = LayoutRowItemGetTextDirection(a, FieldsSectionLayout.LBP_d)
+                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.PANEL_LBL_FONT)
+                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.PANEL_LBL_FORECOLOR)
+                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.PANEL_LBL_BACKCOLOR)
+                b.TextDrawMode = LayoutRowItemGetTextDirection(a, FieldsSectionLayout.PANEL_LBL_TEXTDIR)
             Else
                 b.Font = _DefaultLabelFont
                 b.ForeColor = Color.Navy
@@ -579,10 +579,10 @@ Public Class GraphicalControl
             If Not a Is Nothing Then
                 ' LBP_0 holds a text id that is translated at run time. The position comes from
                 ' the same X/Y fields the constructor reads.
-                .LabelText = LayoutRowItemGet(a, FieldsSectionLayout.LBP_0)
+                .LabelText = LayoutRowItemGet(a, FieldsSectionLayout.PANEL_LBL_LABELTEXT)
                 pl = Val(LayoutRowItemGetInt(a, FieldsSectionLayout.X))
                 pt = Val(LayoutRowItemGetInt(a, FieldsSectionLayout.Y))
-                .MiddleGrow = LayoutRowItemGetBool(a, FieldsSectionLayout.LBP_c, True)
+                .MiddleGrow = LayoutRowItemGetBool(a, FieldsSectionLayout.PANEL_LBL_MIDDLEGROW, True)
             Else
                 ' Without a row, _HELP_MSG_DEFALTVALUE is used as the text id.
                 .LabelText = _HELP_MSG_DEFALTVALUE
@@ -633,46 +633,46 @@ Public Class GraphicalControl
         If Not a Is Nothing Then
             ' Fields read with a colour argument fall back to it only when empty or missing.
             ' Fields read without one fall back to black.
-            b.GridColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_00, Color.Beige)
-            b.DotWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.TABL_90)
-            b.DotColorSecondary = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_92, Color.SandyBrown)
-            b.DotColor(CustomGrid.DotLevel.Alto) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_921, Color.WhiteSmoke)
-            b.DotColor(CustomGrid.DotLevel.Alto_L) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_922, Color.WhiteSmoke)
-            b.DotColor(CustomGrid.DotLevel.Medio_H) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_923, Color.WhiteSmoke)
-            b.DotColor(CustomGrid.DotLevel.Medio) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_924, Color.WhiteSmoke)
-            b.DotColor(CustomGrid.DotLevel.Medio_L) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_925, Color.WhiteSmoke)
-            b.DotColor(CustomGrid.DotLevel.Basso_H) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_926, Color.Red)
-            b.DotColor(CustomGrid.DotLevel.Basso) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_927, Color.Yellow)
-            b.DotColor(CustomGrid.DotLevel.Basso_L) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_928, Color.Lime)
-            b.DotColor(CustomGrid.DotLevel.ND) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_929, Color.Magenta)
-            b.DotColor(CustomGrid.DotLevel.Medio_Alto) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_92X, Color.WhiteSmoke)
+            b.GridColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_GRIDCOLOR, Color.Beige)
+            b.DotWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.TABLE_DOTWIDTH)
+            b.DotColorSecondary = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLORSECONDARY, Color.SandyBrown)
+            b.DotColor(CustomGrid.DotLevel.Alto) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR0, Color.WhiteSmoke)
+            b.DotColor(CustomGrid.DotLevel.Alto_L) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR1, Color.WhiteSmoke)
+            b.DotColor(CustomGrid.DotLevel.Medio_H) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR2, Color.WhiteSmoke)
+            b.DotColor(CustomGrid.DotLevel.Medio) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR3, Color.WhiteSmoke)
+            b.DotColor(CustomGrid.DotLevel.Medio_L) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR4, Color.WhiteSmoke)
+            b.DotColor(CustomGrid.DotLevel.Basso_H) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR5, Color.Red)
+            b.DotColor(CustomGrid.DotLevel.Basso) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR6, Color.Yellow)
+            b.DotColor(CustomGrid.DotLevel.Basso_L) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR7, Color.Lime)
+            b.DotColor(CustomGrid.DotLevel.ND) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR8, Color.Magenta)
+            b.DotColor(CustomGrid.DotLevel.Medio_Alto) = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTCOLOR9, Color.WhiteSmoke)
 
-            b.DotGradientMode = LayoutRowItemGetTableDotGrad(a, FieldsSectionLayout.TABL_93)
-            b.DotBorderWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.TABL_94)
-            b.DotBorderColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_95)
-            b.RowsHeaderForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_96)
-            b.RowsHeaderBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_97)
+            b.DotGradientMode = LayoutRowItemGetTableDotGrad(a, FieldsSectionLayout.TABLE_DOTGRADIENTMODE)
+            b.DotBorderWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.TABLE_DOTBORDERWIDTH)
+            b.DotBorderColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_DOTBORDERCOLOR)
+            b.RowsHeaderForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_ROWSHEADERFORECOLOR)
+            b.RowsHeaderBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_ROWSHEADERBACKCOLOR)
 
-            b.ColsHeaderForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_99)
-            b.ColsHeaderBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_880)
-            b.ColsHeaderFont = LayoutRowItemGetFont(a, FieldsSectionLayout.TABL_881)
-            b.RowsHeaderFont = LayoutRowItemGetFont(a, FieldsSectionLayout.TABL_98)
+            b.ColsHeaderForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_COLSHEADERFORECOLOR)
+            b.ColsHeaderBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_COLSHEADERBACKCOLOR)
+            b.ColsHeaderFont = LayoutRowItemGetFont(a, FieldsSectionLayout.TABLE_COLSHEADERFONT)
+            b.RowsHeaderFont = LayoutRowItemGetFont(a, FieldsSectionLayout.TABLE_ROWSHEADERFONT)
 
-            b.CellTouchedColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_882)
+            b.CellTouchedColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_CELLTOUCHEDCOLOR)
             ' Stored as an integer; any nonzero value switches the timeout on.
-            b.CellTouchedTimeout = LayoutRowItemGetInt(a, FieldsSectionLayout.TABL_883) <> 0
-            b.CellTouchedEnabled = LayoutRowItemGetBool(a, FieldsSectionLayout.TABL_84, True)
-            b.CellsForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_840)
-            b.CellsBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_841)
-            b.CellsBackColorAlt = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_842)
-            b.CellsFont = LayoutRowItemGetFont(a, FieldsSectionLayout.TABL_845)
-            b.CellsSfumatoEnabled = LayoutRowItemGetBool(a, FieldsSectionLayout.TABL_95se, True)
-            b.CellsSfumatoColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABL_95tr)
-            b.CellsSfumatoMinGrad = LayoutRowItemGetInt(a, FieldsSectionLayout.TABL_95mg)
-            b.CellsSfumatoMaxGrad = LayoutRowItemGetInt(a, FieldsSectionLayout.TABL_95mx)
-            b.AutoSetupMode = LayoutRowItemGetGridAutoSetupMode(a, FieldsSectionLayout.TABL_asp)
-            b.PointsCollectionMode = LayoutRowItemGetGridPointsCollectionMode(a, FieldsSectionLayout.TABL_pcm)
-            b.EditableHeaders = LayoutRowItemGetEditableHeadersMode(a, FieldsSectionLayout.TABL_eh)
+            b.CellTouchedTimeout = LayoutRowItemGetInt(a, FieldsSectionLayout.TABLE_CELLTOUCHEDTIMEOUT) <> 0
+            b.CellTouchedEnabled = LayoutRowItemGetBool(a, FieldsSectionLayout.TABLE_CELLTOUCHEDENABLED, True)
+            b.CellsForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_CELLSFORECOLOR)
+            b.CellsBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_CELLSBACKCOLOR)
+            b.CellsBackColorAlt = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_CELLSBACKCOLORALT)
+            b.CellsFont = LayoutRowItemGetFont(a, FieldsSectionLayout.TABLE_CELLSFONT)
+            b.CellsSfumatoEnabled = LayoutRowItemGetBool(a, FieldsSectionLayout.TABLE_CELLSSFUMATOENABLED, True)
+            b.CellsSfumatoColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TABLE_CELLSSFUMATOCOLOR)
+            b.CellsSfumatoMinGrad = LayoutRowItemGetInt(a, FieldsSectionLayout.TABLE_CELLSSFUMATOMINGRAD)
+            b.CellsSfumatoMaxGrad = LayoutRowItemGetInt(a, FieldsSectionLayout.TABLE_CELLSSFUMATOMAXGRAD)
+            b.AutoSetupMode = LayoutRowItemGetGridAutoSetupMode(a, FieldsSectionLayout.TABLE_AUTOSETUPMODE)
+            b.PointsCollectionMode = LayoutRowItemGetGridPointsCollectionMode(a, FieldsSectionLayout.TABLE_POINTSCOLLECTIONMODE)
+            b.EditableHeaders = LayoutRowItemGetEditableHeadersMode(a, FieldsSectionLayout.TABLE_EDITABLEHEADERS)
         Else
             b.GridColor = Color.Beige
             b.DotWidth = 20
@@ -712,8 +712,8 @@ Public Class GraphicalControl
             b.CellsSfumatoMinGrad = 0
             b.CellsSfumatoMaxGrad = 40
             b.AutoSetupMode = GridAutoSetupMode.None
-            b.PointsCollectionMode = GridPointsCollectionMode.Rectangular
-            b.EditableHeaders = CustomGrid.EditableHeadersMode.Rows
+            b.PointsCollectionMode = GridPointsCollectionMode.BothAutoGenButton
+            b.EditableHeaders = CustomGrid.EditableHeadersMode.AlwaysEditable
         End If
         ' Design mode forces IsLicensed True and fills the grid with sample headers RH1, RH2… and
         ' CH1, CH2… plus sample cell text.
@@ -810,26 +810,26 @@ Public Class GraphicalControl
             ob.Min = CONTROLLO_MAX.BoundsMin
             ob.Value = ob.Min
             If Not r Is Nothing Then
-                ob.Font = LayoutRowItemGetFont(r, FieldsSectionLayout.MBV_f)
-                ob.ForeColor = LayoutRowItemGetColor(r, FieldsSectionLayout.MBV_t)
-                ob.TextColor = LayoutRowItemGetColor(r, FieldsSectionLayout.MBV_c)
-                ob.BackColor = LayoutRowItemGetColor(r, FieldsSectionLayout.MBV_b)
-                ob.ArrowColor = LayoutRowItemGetColor(r, FieldsSectionLayout.MBV_A)
-                ob.TextDescription = LayoutRowItemGet(r, FieldsSectionLayout.MBV_d)
-                ob.StartAngle = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_rss)
-                ob.StopAngle = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_rst)
-                ob.ArrowAngleSpan = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_rf)
-                ob.BarHeight = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_h)
-                ob.BarInnerMargin = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_iw)
-                ob.BarOuterMargin = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_ow)
-                ob.BorderWidth = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_bo)
-                ob.Decimals = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_NunD)
-                ob.NumBars = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_NumB)
-                ob.NumSubBars = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_NumS)
+                ob.Font = LayoutRowItemGetFont(r, FieldsSectionLayout.VMETER_FONT)
+                ob.ForeColor = LayoutRowItemGetColor(r, FieldsSectionLayout.VMETER_FORECOLOR)
+                ob.TextColor = LayoutRowItemGetColor(r, FieldsSectionLayout.VMETER_TEXTCOLOR)
+                ob.BackColor = LayoutRowItemGetColor(r, FieldsSectionLayout.VMETER_BACKCOLOR)
+                ob.ArrowColor = LayoutRowItemGetColor(r, FieldsSectionLayout.VMETER_ARROWCOLOR)
+                ob.TextDescription = LayoutRowItemGet(r, FieldsSectionLayout.VMETER_TEXTDESCRIPTION)
+                ob.StartAngle = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_STARTANGLE)
+                ob.StopAngle = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_STOPANGLE)
+                ob.ArrowAngleSpan = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_ARROWANGLESPAN)
+                ob.BarHeight = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_BARHEIGHT)
+                ob.BarInnerMargin = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_BARINNERMARGIN)
+                ob.BarOuterMargin = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_BAROUTERMARGIN)
+                ob.BorderWidth = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_BORDERWIDTH)
+                ob.Decimals = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_DECIMALS)
+                ob.NumBars = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_NUMBARS)
+                ob.NumSubBars = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_NUMSUBBARS)
 
-                ob.BackColor_OverTh = LayoutRowItemGetColor(r, FieldsSectionLayout.MBV_bOTh)
-                ob.EnableChangeBackColor = LayoutRowItemGetBool(r, FieldsSectionLayout.MBV_bOThE, True)
-                ob.ThChangeBackColor = LayoutRowItemGetInt(r, FieldsSectionLayout.MBV_ThB)
+                ob.BackColor_OverTh = LayoutRowItemGetColor(r, FieldsSectionLayout.VMETER_BACKCOLOROVERTH)
+                ob.EnableChangeBackColor = LayoutRowItemGetBool(r, FieldsSectionLayout.VMETER_ENABLECHANGEBACKCOLOR, True)
+                ob.ThChangeBackColor = LayoutRowItemGetInt(r, FieldsSectionLayout.VMETER_THCHANGEBACKCOLOR)
             Else
                 ob.Font = New Font("Tahoma", 11, FontStyle.Regular, GraphicsUnit.Point)
                 ob.ForeColor = Color.Black
@@ -865,22 +865,22 @@ Public Class GraphicalControl
             obja.Min = CONTROLLO_MAX.BoundsMin
             obja.Value = obja.Min
             If Not ar Is Nothing Then
-                obja.Font = LayoutRowItemGetFont(ar, FieldsSectionLayout.MBT_f)
-                obja.ForeColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.MBT_t)
-                obja.TextColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.MBT_c)
-                obja.BackColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.MBT_b)
-                obja.ArrowColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.MBT_A)
-                obja.TextDescription = LayoutRowItemGet(ar, FieldsSectionLayout.MBT_d)
-                obja.StartAngle = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_rss)
-                obja.StopAngle = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_rst)
-                obja.ArrowAngleSpan = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_rf)
-                obja.BarHeight = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_h)
-                obja.BarInnerMargin = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_iw)
-                obja.BarOuterMargin = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_ow)
-                obja.BorderWidth = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_bo)
-                obja.Decimals = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_NunD)
-                obja.NumBars = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_NumB)
-                obja.NumSubBars = LayoutRowItemGetInt(ar, FieldsSectionLayout.MBT_NumS)
+                obja.Font = LayoutRowItemGetFont(ar, FieldsSectionLayout.THERMO_FONT)
+                obja.ForeColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.THERMO_FORECOLOR)
+                obja.TextColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.THERMO_TEXTCOLOR)
+                obja.BackColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.THERMO_BACKCOLOR)
+                obja.ArrowColor = LayoutRowItemGetColor(ar, FieldsSectionLayout.THERMO_ARROWCOLOR)
+                obja.TextDescription = LayoutRowItemGet(ar, FieldsSectionLayout.THERMO_TEXTDESCRIPTION)
+                obja.StartAngle = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_STARTANGLE)
+                obja.StopAngle = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_STOPANGLE)
+                obja.ArrowAngleSpan = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_ARROWANGLESPAN)
+                obja.BarHeight = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_BARHEIGHT)
+                obja.BarInnerMargin = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_BARINNERMARGIN)
+                obja.BarOuterMargin = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_BAROUTERMARGIN)
+                obja.BorderWidth = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_BORDERWIDTH)
+                obja.Decimals = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_DECIMALS)
+                obja.NumBars = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_NUMBARS)
+                obja.NumSubBars = LayoutRowItemGetInt(ar, FieldsSectionLayout.THERMO_NUMSUBBARS)
             Else
                 obja.Font = New Font("Book Antiqua", 8, FontStyle.Regular, GraphicsUnit.Point)
                 obja.ForeColor = Color.Black
@@ -913,21 +913,21 @@ Public Class GraphicalControl
             oa.Value = oa.Min
 
             If Not a Is Nothing Then
-                oa.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.MBL_f)
-                oa.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.MBL_t)
-                oa.TextColor = LayoutRowItemGetColor(a, FieldsSectionLayout.MBL_c)
-                oa.ArrowColor = LayoutRowItemGetColor(a, FieldsSectionLayout.MBL_A)
-                oa.StartAngle = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_rss)
-                oa.StopAngle = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_rst)
-                oa.ArrowAngleSpan = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_rf)
-                oa.BarHeight = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_h)
-                oa.BarInnerMargin = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_iw)
-                oa.BarOuterMargin = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_ow)
-                oa.BorderWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_bo)
-                oa.Decimals = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_NunD)
-                oa.NumBars = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_NumB)
-                oa.NumSubBars = LayoutRowItemGetInt(a, FieldsSectionLayout.MBL_NumS)
-                oa.DividerArrowBase = LayoutRowItemGetDouble(a, FieldsSectionLayout.MBL_NumW)
+                oa.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.LEFTMETER_FONT)
+                oa.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LEFTMETER_FORECOLOR)
+                oa.TextColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LEFTMETER_TEXTCOLOR)
+                oa.ArrowColor = LayoutRowItemGetColor(a, FieldsSectionLayout.LEFTMETER_ARROWCOLOR)
+                oa.StartAngle = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_STARTANGLE)
+                oa.StopAngle = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_STOPANGLE)
+                oa.ArrowAngleSpan = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_ARROWANGLESPAN)
+                oa.BarHeight = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_BARHEIGHT)
+                oa.BarInnerMargin = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_BARINNERMARGIN)
+                oa.BarOuterMargin = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_BAROUTERMARGIN)
+                oa.BorderWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_BORDERWIDTH)
+                oa.Decimals = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_DECIMALS)
+                oa.NumBars = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_NUMBARS)
+                oa.NumSubBars = LayoutRowItemGetInt(a, FieldsSectionLayout.LEFTMETER_NUMSUBBARS)
+                oa.DividerArrowBase = LayoutRowItemGetDouble(a, FieldsSectionLayout.LEFTMETER_DIVIDERARROWBASE)
             Else
                 oa.Font = New Font("Microsoft Sans Serif", 10, FontStyle.Regular, GraphicsUnit.Point)
                 oa.ForeColor = Color.Black
@@ -959,12 +959,12 @@ Public Class GraphicalControl
             .Minimum = CONTROLLO_MAX.BoundsMin
             .Value = .Minimum
             If Not c Is Nothing Then
-                .Font = LayoutRowItemGetFont(c, FieldsSectionLayout.EDT_f)
-                .ForeColor = LayoutRowItemGetColor(c, FieldsSectionLayout.EDT_c)
-                .BackColor = LayoutRowItemGetColor(c, FieldsSectionLayout.EDT_b)
-                .TextAlign = LayoutRowItemGetAlign(c, FieldsSectionLayout.EDT_a)
-                .UpDownAlign = LayoutRowItemGetAlign(c, FieldsSectionLayout.EDT_u)
-                .BorderStyle = LayoutRowItemGetBorderStyle(c, FieldsSectionLayout.EDT_t)
+                .Font = LayoutRowItemGetFont(c, FieldsSectionLayout.UPDOWN_FONT)
+                .ForeColor = LayoutRowItemGetColor(c, FieldsSectionLayout.UPDOWN_FORECOLOR)
+                .BackColor = LayoutRowItemGetColor(c, FieldsSectionLayout.UPDOWN_BACKCOLOR)
+                .TextAlign = LayoutRowItemGetAlign(c, FieldsSectionLayout.UPDOWN_TEXTALIGN)
+                .UpDownAlign = LayoutRowItemGetAlign(c, FieldsSectionLayout.UPDOWN_UPDOWNALIGN)
+                .BorderStyle = LayoutRowItemGetBorderStyle(c, FieldsSectionLayout.UPDOWN_BORDERSTYLE)
             Else
                 .Font = New Font("Tahoma", 10, FontStyle.Regular, GraphicsUnit.Point)
                 .ForeColor = Color.Black
@@ -993,11 +993,11 @@ Public Class GraphicalControl
             ' Starts by showing BoundsMin as plain text, without Formato.
             .Text = CONTROLLO_MAX.BoundsMin
             If Not c Is Nothing Then
-                .Font = LayoutRowItemGetFont(c, FieldsSectionLayout.LXTB_f)
-                .ForeColor = LayoutRowItemGetColor(c, FieldsSectionLayout.LXTB_c)
-                .BackColor = LayoutRowItemGetColor(c, FieldsSectionLayout.LXTB_b)
-                .BorderStyle = LayoutRowItemGetBorderStyle(c, FieldsSectionLayout.LXTB_t)
-                .TextAlign = LayoutRowItemGetContentAlignment(c, FieldsSectionLayout.LXTB_a)
+                .Font = LayoutRowItemGetFont(c, FieldsSectionLayout.LABEL_FONT)
+                .ForeColor = LayoutRowItemGetColor(c, FieldsSectionLayout.LABEL_FORECOLOR)
+                .BackColor = LayoutRowItemGetColor(c, FieldsSectionLayout.LABEL_BACKCOLOR)
+                .BorderStyle = LayoutRowItemGetBorderStyle(c, FieldsSectionLayout.LABEL_BORDERSTYLE)
+                .TextAlign = LayoutRowItemGetContentAlignment(c, FieldsSectionLayout.LABEL_TEXTALIGN)
             Else
                 .Font = New Font("Microsoft Sans Serif", 10, FontStyle.Regular, GraphicsUnit.Point)
                 .ForeColor = Color.Black
@@ -1014,11 +1014,11 @@ Public Class GraphicalControl
             ' at run time, raw in design mode.
             Mybx.ReadOnly = True
             If Not c Is Nothing Then
-                Mybx.Font = LayoutRowItemGetFont(c, FieldsSectionLayout.TXTB_f)
-                Mybx.ForeColor = LayoutRowItemGetColor(c, FieldsSectionLayout.TXTB_c)
-                Mybx.BackColor = LayoutRowItemGetColor(c, FieldsSectionLayout.TXTB_b)
-                Mybx.TextAlign = LayoutRowItemGetHAlignment(c, FieldsSectionLayout.TXTB_a)
-                Mybx.BorderStyle = LayoutRowItemGetBorderStyle(c, FieldsSectionLayout.TXTB_t)
+                Mybx.Font = LayoutRowItemGetFont(c, FieldsSectionLayout.TEXTBOX_FONT)
+                Mybx.ForeColor = LayoutRowItemGetColor(c, FieldsSectionLayout.TEXTBOX_FORECOLOR)
+                Mybx.BackColor = LayoutRowItemGetColor(c, FieldsSectionLayout.TEXTBOX_BACKCOLOR)
+                Mybx.TextAlign = LayoutRowItemGetHAlignment(c, FieldsSectionLayout.TEXTBOX_TEXTALIGN)
+                Mybx.BorderStyle = LayoutRowItemGetBorderStyle(c, FieldsSectionLayout.TEXTBOX_BORDERSTYLE)
             Else
                 Mybx.Font = New Font("Microsoft Sans Serif", 11, FontStyle.Regular, GraphicsUnit.Point)
                 Mybx.ForeColor = Color.Black
@@ -1067,8 +1067,8 @@ Public Class GraphicalControl
             .Minimum = CONTROLLO_MAX.BoundsMin
             .Value = .Minimum
             If Not a Is Nothing Then
-                .Color = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_c)
-                .Style = LayoutRowItemGetVBarStyle(a, FieldsSectionLayout.VPB_s)
+                .Color = LayoutRowItemGetColor(a, FieldsSectionLayout.VBAR_COLOR)
+                .Style = LayoutRowItemGetVBarStyle(a, FieldsSectionLayout.VBAR_STYLE)
             Else
                 .Color = Color.Red
                 .Style = CommonLib.ProgressBarVertical.Styles.SIMPLE_BAR
@@ -1095,26 +1095,26 @@ Public Class GraphicalControl
             .CaptionMode = CommonLib.ProgressBarEx.ProgressCaptionMode.ValueCaption
 
             If Not a Is Nothing Then
-                .CaptionColor = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_aC)
-                .CaptionShadowColor = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_aCsw)
-                .Font = LayoutRowItemGetFont(a, FieldsSectionLayout.VPB_Ex_f)
-                .Edge = LayoutRowItemGetExtBarEdge(a, FieldsSectionLayout.VPB_Ex_e)
-                .EdgeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_eC)
-                .EdgeLightColor = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_elC)
-                .EdgeWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.VPB_Ex_eW)
-                .Orientation = LayoutRowItemGetExtBarOrientation(a, FieldsSectionLayout.VPB_Ex_dO)
-                .Invert = LayoutRowItemGetBool(a, FieldsSectionLayout.VPB_Ex_IVR, True)
-                .BarOffset = LayoutRowItemGetInt(a, FieldsSectionLayout.VPB_Ex_bf)
-                .DashSpace = LayoutRowItemGetInt(a, FieldsSectionLayout.VPB_Ex_dSp)
-                .DashWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.VPB_Ex_dW)
-                .FloodPercentage = LayoutRowItemGetDouble(a, FieldsSectionLayout.VPB_Ex_fP)
-                .FloodStyle = LayoutRowItemGetExtBarFloodStyle(a, FieldsSectionLayout.VPB_Ex_fS)
-                .MainColor = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_mC)
-                .MainColorNegative = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_m_C)
-                .ValueTh = LayoutRowItemGetInt(a, FieldsSectionLayout.VPB_Ex_VTH)
-                .SecondColor = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_sC)
-                .ProgressBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.VPB_Ex_pbC)
-                .ProgressBarStyle = LayoutRowItemGetExtBarProgressBarStyle(a, FieldsSectionLayout.VPB_Ex_pbS)
+                .CaptionColor = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_CAPTIONCOLOR)
+                .CaptionShadowColor = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_CAPTIONSHADOWCOLOR)
+                .Font = LayoutRowItemGetFont(a, FieldsSectionLayout.EXTBAR_FONT)
+                .Edge = LayoutRowItemGetExtBarEdge(a, FieldsSectionLayout.EXTBAR_EDGE)
+                .EdgeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_EDGECOLOR)
+                .EdgeLightColor = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_EDGELIGHTCOLOR)
+                .EdgeWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.EXTBAR_EDGEWIDTH)
+                .Orientation = LayoutRowItemGetExtBarOrientation(a, FieldsSectionLayout.EXTBAR_ORIENTATION)
+                .Invert = LayoutRowItemGetBool(a, FieldsSectionLayout.EXTBAR_INVERT, True)
+                .BarOffset = LayoutRowItemGetInt(a, FieldsSectionLayout.EXTBAR_BAROFFSET)
+                .DashSpace = LayoutRowItemGetInt(a, FieldsSectionLayout.EXTBAR_DASHSPACE)
+                .DashWidth = LayoutRowItemGetInt(a, FieldsSectionLayout.EXTBAR_DASHWIDTH)
+                .FloodPercentage = LayoutRowItemGetDouble(a, FieldsSectionLayout.EXTBAR_FLOODPERC)
+                .FloodStyle = LayoutRowItemGetExtBarFloodStyle(a, FieldsSectionLayout.EXTBAR_FLOODSTYLE)
+                .MainColor = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_BARMAINCOLOR)
+                .MainColorNegative = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_BARMAINCOLORNEGATIVE)
+                .ValueTh = LayoutRowItemGetInt(a, FieldsSectionLayout.EXTBAR_VALUETH)
+                .SecondColor = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_BAR2NDCOLOR)
+                .ProgressBackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.EXTBAR_PROGRESSBACKCOLOR)
+                .ProgressBarStyle = LayoutRowItemGetExtBarProgressBarStyle(a, FieldsSectionLayout.EXTBAR_PROGRESSBARSTYLE)
 
             Else
                 .CaptionColor = Color.Black
@@ -1146,8 +1146,8 @@ Public Class GraphicalControl
             ' The LED starts off.
             .Active = False
             If Not a Is Nothing Then
-                b.ColorOff = LayoutRowItemGetColor(a, FieldsSectionLayout.LMP_c)
-                b.ColorOn = LayoutRowItemGetColor(a, FieldsSectionLayout.LMP_cOn)
+                b.ColorOff = LayoutRowItemGetColor(a, FieldsSectionLayout.LED_COLOROFF)
+                b.ColorOn = LayoutRowItemGetColor(a, FieldsSectionLayout.LED_COLORON)
             Else
                 b.ColorOff = Color.Red
                 b.ColorOn = Color.Green
@@ -1164,11 +1164,11 @@ Public Class GraphicalControl
             ' RecommendedValue also starts at MinValue.
             b.RecommendedValue = b.MinValue
             If Not a Is Nothing Then
-                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.PRB_f)
-                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.PRB_c)
-                b.DialColor = LayoutRowItemGetColor(a, FieldsSectionLayout.PRB_dc)
-                b.NoOfDivisions = LayoutRowItemGetInt(a, FieldsSectionLayout.PRB_div)
-                b.NoOfSubDivisions = LayoutRowItemGetInt(a, FieldsSectionLayout.PRB_sdv)
+                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.TACHO_FONT)
+                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TACHO_FORECOLOR)
+                b.DialColor = LayoutRowItemGetColor(a, FieldsSectionLayout.TACHO_DIALCOLOR)
+                b.NoOfDivisions = LayoutRowItemGetInt(a, FieldsSectionLayout.TACHO_NOOFDIV)
+                b.NoOfSubDivisions = LayoutRowItemGetInt(a, FieldsSectionLayout.TACHO_NOOFSUBDIV)
             Else
                 b.Font = New Font("Book Antiqua", 12, FontStyle.Regular, GraphicsUnit.Point)
                 b.ForeColor = Color.Black
@@ -1225,40 +1225,40 @@ Public Class GraphicalControl
 
         If Not a Is Nothing Then
             ' GT_rb sets the visible X range starting at 0; an empty field gives 0.
-            myPane.XAxis.Scale.Max = LayoutRowItemGetInt(a, FieldsSectionLayout.GT_rb)
-            Dim c As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GT_sc)
-            Dim symb As ZedGraph.SymbolType = LayoutRowItemGetZedSymbol(a, FieldsSectionLayout.GT_s)
+            myPane.XAxis.Scale.Max = LayoutRowItemGetInt(a, FieldsSectionLayout.GRAPH_TIMESPAN)
+            Dim c As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GRAPH_CURVECOLOR)
+            Dim symb As ZedGraph.SymbolType = LayoutRowItemGetZedSymbol(a, FieldsSectionLayout.GRAPH_CURVESYMBOL)
             myCurve = myPane.AddCurve(CONTROLLO_MAX.NomeID, list, c, symb)
             myCurve.Symbol.Fill = New ZedGraph.Fill(c)
 
-            Dim fnt As Font = LayoutRowItemGetFont(a, FieldsSectionLayout.GT_xaf)
+            Dim fnt As Font = LayoutRowItemGetFont(a, FieldsSectionLayout.GRAPH_XFONT)
             myPane.XAxis.Title.FontSpec.Family = fnt.FontFamily.Name
             myPane.XAxis.Title.FontSpec.IsBold = fnt.Bold
             myPane.XAxis.Title.FontSpec.IsItalic = fnt.Italic
             myPane.XAxis.Title.FontSpec.IsUnderline = fnt.Underline
             myPane.XAxis.Title.FontSpec.Size = fnt.Size
 
-            Dim xac As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GT_xac)
+            Dim xac As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GRAPH_XCOLOR)
             myPane.XAxis.Title.FontSpec.FontColor = xac
 
-            Dim fnty As Font = LayoutRowItemGetFont(a, FieldsSectionLayout.GT_xyaf)
+            Dim fnty As Font = LayoutRowItemGetFont(a, FieldsSectionLayout.GRAPH_YFONT)
             myPane.YAxis.Title.FontSpec.Family = fnty.FontFamily.Name
             myPane.YAxis.Title.FontSpec.IsBold = fnty.Bold
             myPane.YAxis.Title.FontSpec.IsItalic = fnty.Italic
             myPane.YAxis.Title.FontSpec.IsUnderline = fnty.Underline
             myPane.YAxis.Title.FontSpec.Size = fnty.Size
 
-            Dim xyac As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GT_xyac)
+            Dim xyac As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GRAPH_YCOLOR)
             myPane.YAxis.Title.FontSpec.FontColor = xyac
 
-            Dim bkc1 As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GT_bkc1)
-            Dim bkc2 As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GT_bkc2)
+            Dim bkc1 As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GRAPH_FILLCOLOR1)
+            Dim bkc2 As Color = LayoutRowItemGetColor(a, FieldsSectionLayout.GRAPH_FILLCOLOR2)
             myPane.Chart.Fill = New ZedGraph.Fill(bkc1, bkc2, 45.0)
             myPane.Chart.Fill.SecondaryValueGradientColor = bkc1
 
-            b.BorderStyle = LayoutRowItemGetBorderStyle(a, FieldsSectionLayout.GT_ass)
+            b.BorderStyle = LayoutRowItemGetBorderStyle(a, FieldsSectionLayout.GRAPH_BORDERSTYLE)
 
-            b.Dock = LayoutRowItemGetDock(a, FieldsSectionLayout.GT_cpck)
+            b.Dock = LayoutRowItemGetDock(a, FieldsSectionLayout.GRAPH_DOCK)
 
         Else
             myPane.XAxis.Scale.Max = 30
@@ -1341,16 +1341,16 @@ Public Class GraphicalControl
             ' DropDownList: only listed items can be chosen; nothing can be typed.
             b.DropDownStyle = ComboBoxStyle.DropDownList
             If Not a Is Nothing Then
-                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.ZCMB_f)
-                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.ZCMB_c)
-                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.ZCMB_b)
-                b.FlatStyle = LayoutRowItemGetFlatStyle(a, FieldsSectionLayout.ZCMB_s)
+                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.COMBO_FONT)
+                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.COMBO_FORECOLOR)
+                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.COMBO_BACKCOLOR)
+                b.FlatStyle = LayoutRowItemGetFlatStyle(a, FieldsSectionLayout.COMBO_FLATSTYLE)
 
-                b.myDO.Enabled = LayoutRowItemGetBool(a, FieldsSectionLayout.ZCMB_u, False)
-                b.myDO.Priority = LayoutRowItemGetPriority(a, FieldsSectionLayout.ZCMB_p)
+                b.myDO.Enabled = LayoutRowItemGetBool(a, FieldsSectionLayout.COMBO_DEP_ENABLED, False)
+                b.myDO.Priority = LayoutRowItemGetPriority(a, FieldsSectionLayout.COMBO_DEP_PRIORITY)
                 ' ZCMB_u, ZCMB_p and ZCMB_0 go to myDO. An unparsable enabled flag gives False
                 ' here, unlike the True default used for the other flags.
-                b.myDO.ItemsFromText(LayoutRowItemGet(a, FieldsSectionLayout.ZCMB_0))
+                b.myDO.ItemsFromText(LayoutRowItemGet(a, FieldsSectionLayout.COMBO_DEP_LIST))
 
             Else
                 b.Font = New Font("Microsoft Sans Serif", 10, FontStyle.Regular, GraphicsUnit.Point)
@@ -1386,12 +1386,12 @@ Public Class GraphicalControl
     Private Sub PBTInizializza(ByRef a As DataRow, ByRef b As CustomPushButton) 'pushbutton speciale
         With b
             If Not a Is Nothing Then
-                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.PB_f)
-                b.ForeColorUP = LayoutRowItemGetColor(a, FieldsSectionLayout.PB_ct)
-                b.ForeColorDOWN = LayoutRowItemGetColor(a, FieldsSectionLayout.PB_cl)
-                b.BackColorUP = LayoutRowItemGetColor(a, FieldsSectionLayout.PB_bt)
-                b.BackColorDOWN = LayoutRowItemGetColor(a, FieldsSectionLayout.PB_bl)
-                b.TextAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.PB_a)
+                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.PUSHBUTTON_FONT)
+                b.ForeColorUP = LayoutRowItemGetColor(a, FieldsSectionLayout.PUSHBUTTON_FORECOLORUP)
+                b.ForeColorDOWN = LayoutRowItemGetColor(a, FieldsSectionLayout.PUSHBUTTON_FORECOLORDOWN)
+                b.BackColorUP = LayoutRowItemGetColor(a, FieldsSectionLayout.PUSHBUTTON_BACKCOLORUP)
+                b.BackColorDOWN = LayoutRowItemGetColor(a, FieldsSectionLayout.PUSHBUTTON_BACKCOLORDOWN)
+                b.TextAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.PUSHBUTTON_TEXTALIGN)
             Else
                 b.Font = New Font("Tahoma", 11, FontStyle.Regular, GraphicsUnit.Point)
                 b.ForeColorUP = Color.Black
@@ -1446,10 +1446,10 @@ Public Class GraphicalControl
     Private Sub BtnInizializza(ByRef a As DataRow, ByRef b As Button)
         With b
             If Not a Is Nothing Then
-                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.MC_f)
-                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.MC_t)
-                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.MC_b)
-                b.TextAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.MC_a)
+                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.CMDBUTTON_FONT)
+                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.CMDBUTTON_FORECOLOR)
+                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.CMDBUTTON_BACKCOLOR)
+                b.TextAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.CMDBUTTON_TEXTALIGN)
             Else
                 b.Font = New Font("Tahoma", 11, FontStyle.Regular, GraphicsUnit.Point)
                 b.ForeColor = Color.Black
@@ -1474,12 +1474,12 @@ Public Class GraphicalControl
             Dim vdef As Integer = CONTROLLO_MAX.DefaultValue
             .NormalValue = vdef
             If Not a Is Nothing Then
-                .Font = LayoutRowItemGetFont(a, FieldsSectionLayout.ZREX_f)
-                .ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.ZREX_c)
-                .BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.ZREX_b)
-                .TextAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.ZREX_a)
-                .ResetDelay = LayoutRowItemGetInt(a, FieldsSectionLayout.ZREX_d)
-                .ResetValue = LayoutRowItemGetInt(a, FieldsSectionLayout.ZREX_r)
+                .Font = LayoutRowItemGetFont(a, FieldsSectionLayout.RESET_FONT)
+                .ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.RESET_FORECOLOR)
+                .BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.RESET_BACKCOLOR)
+                .TextAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.RESET_TEXTALIGN)
+                .ResetDelay = LayoutRowItemGetInt(a, FieldsSectionLayout.RESET_DELAY)
+                .ResetValue = LayoutRowItemGetInt(a, FieldsSectionLayout.RESET_VALUE)
             Else
                 .Font = New Font("Arial", 11, FontStyle.Regular, GraphicsUnit.Point)
                 .ForeColor = Color.Black
@@ -1512,15 +1512,15 @@ Public Class GraphicalControl
                 b.Text = max_Lang.GetText_TableLabel(CONTROLLO_MAX.ObjG.NomeID)
             End If
             If Not a Is Nothing Then
-                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.ZSCK_f)
-                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.ZSCK_t)
-                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.ZSCK_b)
-                b.CheckAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.ZSCK_s)
+                b.Font = LayoutRowItemGetFont(a, FieldsSectionLayout.CHECK_FONT)
+                b.ForeColor = LayoutRowItemGetColor(a, FieldsSectionLayout.CHECK_FORECOLOR)
+                b.BackColor = LayoutRowItemGetColor(a, FieldsSectionLayout.CHECK_BACKCOLOR)
+                b.CheckAlign = LayoutRowItemGetContentAlignment(a, FieldsSectionLayout.CHECK_CHECKALIGN)
                 'attiva gli hooking events
 
-                b.myDO.Enabled = LayoutRowItemGetBool(a, FieldsSectionLayout.ZSCK_d, False)
-                b.myDO.Priority = LayoutRowItemGetPriority(a, FieldsSectionLayout.ZSCK_y)
-                b.myDO.ItemsFromText(LayoutRowItemGet(a, FieldsSectionLayout.ZSCK_0))
+                b.myDO.Enabled = LayoutRowItemGetBool(a, FieldsSectionLayout.CHECK_DEP_ENABLED, False)
+                b.myDO.Priority = LayoutRowItemGetPriority(a, FieldsSectionLayout.CHECK_DEP_PRIORITY)
+                b.myDO.ItemsFromText(LayoutRowItemGet(a, FieldsSectionLayout.CHECK_DEP_LIST))
             Else
                 b.Font = New Font("Microsoft Sans Serif", 10, FontStyle.Regular, GraphicsUnit.Point)
                 b.ForeColor = Color.Black
@@ -1654,7 +1654,7 @@ Public Class GraphicalControl
         Try
             Return CType(TypeDescriptor.GetConverter(GetType(CustomGrid.EditableHeadersMode)).ConvertFromString(s), CustomGrid.EditableHeadersMode)
         Catch ex As Exception
-            Return CustomGrid.EditableHeadersMode.Rows
+            Return CustomGrid.EditableHeadersMode.AlwaysEditable
         End Try
     End Function
 
@@ -1672,7 +1672,7 @@ Public Class GraphicalControl
         Try
             Return CType(TypeDescriptor.GetConverter(GetType(GridPointsCollectionMode)).ConvertFromString(s), GridPointsCollectionMode)
         Catch ex As Exception
-            Return GridPointsCollectionMode.Rectangular
+            Return GridPointsCollectionMode.BothAutoGenButton
         End Try
     End Function
 

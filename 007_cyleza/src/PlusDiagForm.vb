@@ -579,7 +579,7 @@ Public Class PlusDiagForm
         Dim old_Offset_type As tag_CONTROLLO_DIAG_List.DiagOffsetType = d.CurrentDiagOffsetType
         ' The flag array is rebuilt only when the offset type is NotDefined. Otherwise it is
         ' kept, so successive VectorMap calls keep adding flags to the same entries.
-        If old_Offset_type = tag_CONTROLLO_DIAG_List.DiagOffsetType.NotDefined Then
+        If old_Offset_type = tag_CONTROLLO_DIAG_List.DiagOffsetType.Standard Then
 
             ' Declaring n - 1 gives n elements. An empty group gives a zero-length array,
             ' because the upper bound is -1.
@@ -603,7 +603,7 @@ Public Class PlusDiagForm
                     ' change only if the row already had ENABLE. Any other offset type adds
                     ' ENABLE (1) and always counts as a change. Example: ENABLE followed by
                     ' DISABLE on the same row leaves 1 + 2 = 3.
-                    If d.CurrentDiagOffsetType = tag_CONTROLLO_DIAG_List.DiagOffsetType.VectorMap Then
+                    If d.CurrentDiagOffsetType = tag_CONTROLLO_DIAG_List.DiagOffsetType.CurrentStatus Then
                         'per ogni riga del gruppo si conserva in CurrentLinesEnabled se l'errore corrente e' attivo
                         If Me.CurrentLinesEnabled(i) = BitManip.ENABLE Then
                             errs_matrix_aff = True
