@@ -3,6 +3,7 @@ Imports System.Reflection
 Imports CommonLibVB
 Imports max_Comm
 
+<Collection("serial ports")>
 Public Class MaxCommTests
 
     Private Shared Function NewTempDir() As String
