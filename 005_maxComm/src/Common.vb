@@ -27,7 +27,7 @@ Public Module Common
     '
 
     Public DOC_TOOL As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments &
-        "\EasyVoyager Tool"
+        "\EasyVoyager Tool\"
 
     Public Function OpenMessaggioURL(ByVal sInURL As String,
                                      ByVal personal_timeout As Integer) As String

@@ -34,7 +34,10 @@ Public Class UserSettings
     Private Sub Save(key As String, value As String)
         Dim doc As XDocument = If(File.Exists(m_file), XDocument.Load(m_file), New XDocument(New XElement("settings")))
         doc.Root.SetElementValue(key, value)
-        doc.Save(m_file)
+        ' Line breaks are written as character references, so that a value keeps its CR LF on load.
+        Using w = Xml.XmlWriter.Create(m_file, New Xml.XmlWriterSettings With {.NewLineHandling = Xml.NewLineHandling.Entitize})
+            doc.Save(w)
+        End Using
     End Sub
 
     Public Function Load_LastValidCom() As String

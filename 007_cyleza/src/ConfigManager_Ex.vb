@@ -969,15 +969,17 @@ Public Class ConfigManager_Ex : Inherits ConfigManager_Base
             Dim cc() As Control = LoadBuildComponents(r, cm_list, my_events)
             If cc Is Nothing Then Continue For
 
-            ' Rows whose NOME_COMPONENTE is not CS.CONTROLNAME are built by LoadBuildComponents
-            ' but not attached to any panel here. SaveLayout writes the floating window's name
-            ' there.
+            ' The rows of a floating window carry CS.CONTEST as panel id and the window's name as
+            ' component type (SaveLayout); their controls go into that window.
             If l.TipoComponente = CS.CONTROLNAME Then
                 If l.IdPanel = CS.PANEL_FIXED Then
                     cmp.LinkControlToPanel(cc, panel_fixed.Name)
                 Else
                     cmp.LinkControlToPanel(cc, CS.PANELNAME & l.IdPanel)
                 End If
+            ElseIf l.IdPanel = CS.CONTEST Then
+                Dim w As Form_Float = float_list.Windows.Find(Function(f) f.Name = l.TipoComponente)
+                If w IsNot Nothing Then w.objs.Controls.AddRange(cc.Where(Function(c) c IsNot Nothing).ToArray())
             End If
 
         Next

@@ -280,80 +280,80 @@ Public Class GraphicalControl
     Private Function New_ControllORI(ByRef a As DataRow, Optional b As Boolean = True) As Control
         _add_label_for_this_control = True
         Select Case CONTROLLO_MAX.ObjG.TipoComponente
-            Case "tag_PLMovez.Z_3DGRAF"
+            Case SysVarCtrl.FindText(IdControl.TABLE)
                 Dim MioGrafico3D = New CustomGrid(lic, max_Lang, max_User, Me.CONTROLLO_MAX)
                 AbilitaControlloORI(MioGrafico3D, 400, 0)
                 Gr3DInizializza(a, MioGrafico3D, b)
                 Return MioGrafico3D
-            Case "tag_PLMovez.Z_MBAR"
+            Case SysVarCtrl.FindText(IdControl.VMETER)
                 'Crea una istanza del controllo verticale
                 Dim trv As New CommonLib.MaxMetersV
                 AbilitaControlloORI(trv, 400, 0)
                 MBarVInizializza(a, trv)
                 Return trv
-            Case "tag_PLMovez.Z_MBAR_TERMO"
+            Case SysVarCtrl.FindText(IdControl.THERMO)
                 Dim trev As New CommonLib.MaxMetersThermo
                 AbilitaControlloORI(trev, 200, 0)
                 MBarTermoInizializza(a, trev)
                 Return trev
-            Case "tag_PLMovez.Z_MBAR_LEFT"
+            Case SysVarCtrl.FindText(IdControl.LEFTMETER)
                 Dim trev As New CommonLib.MaxMetersLeft
                 AbilitaControlloORI(trev, 100, 0)
                 MBarLInizializza(a, trev)
                 Return trev
-            Case "tag_PLMovez.Z_EDT"
+            Case SysVarCtrl.FindText(IdControl.NUMBER)
                 Dim edit_box2 As New NumericUpDown
                 AbilitaControlloORI(edit_box2, 100, 0)
                 EdtInizializza(a, edit_box2)
                 Return edit_box2
-            Case "tag_PLMovez.Z_EDT_SINC"
+            Case SysVarCtrl.FindText(IdControl.UPDOWN)
                 Dim edit_box22 As New NumericUpDown
                 AbilitaControlloORI(edit_box22, 100, 0)
                 EdtInizializza(a, edit_box22)
                 Return edit_box22
-            Case "tag_PLMovez.Z_EXEDT"
+            Case SysVarCtrl.FindText(IdControl.LABEL)
                 Dim edit_box3 As New Label
                 AbilitaControlloORI(edit_box3, 82, 24)
                 LblInizializza(a, edit_box3)
                 Return edit_box3
-            Case "tag_PLMovez.Z_PBAR"
+            Case SysVarCtrl.FindText(IdControl.BAR)
                 Dim my_PBAR As New ProgressBar
                 AbilitaControlloORI(my_PBAR, 0, 0)
                 PBarInizializza(a, my_PBAR)
                 Return my_PBAR
-            Case "tag_PLMovez.Z_PBAR_VERTICAL"
+            Case SysVarCtrl.FindText(IdControl.VBAR)
                 Dim my_PBAR As New CommonLib.ProgressBarVertical
                 AbilitaControlloORI(my_PBAR, 50, 200)
                 PBarVInizializza(a, my_PBAR)
                 Return my_PBAR
 
-            Case "tag_PLMovez.Z_PBAR_VERTICAL_EX"
+            Case SysVarCtrl.FindText(IdControl.EXTBAR)
                 Dim my_PBAR As New CommonLib.ProgressBarEx
                 AbilitaControlloORI(my_PBAR, 50, 200)
                 PBarVExInizializza(a, my_PBAR)
                 Return my_PBAR
 
-            Case "tag_PLMovez.Z_ROT_PBAR"
+            Case SysVarCtrl.FindText(IdControl.TACHO)
                 Dim my_PBAR As New CommonLib.AquaGauge
                 AbilitaControlloORI(my_PBAR, 200, 200)
                 AquaGaugeInizializza(a, my_PBAR)
                 Return my_PBAR
-            Case "tag_PLMovez.Z_LAMPADINA_MAX"
+            Case SysVarCtrl.FindText(IdControl.LED)
                 Dim my_PBAR As New CommonLib.MaxLed
                 AbilitaControlloORI(my_PBAR, 50, 50)
                 MaxLedInizializza(a, my_PBAR)
                 Return my_PBAR
-            Case "tag_PLMovez.Z_GRAF_TEMP"
+            Case SysVarCtrl.FindText(IdControl.GRAPH)
                 Dim my_graf As New ZedGraph.ZedGraphControl()
                 AbilitaControlloORI(my_graf, 400, 200)
                 GrafTempInizializza(a, my_graf)
                 Return my_graf
-            Case "tag_PLMovez.Z_EXTCMB"
+            Case SysVarCtrl.FindText(IdControl.COMBO)
                 Dim cmb As New ExtComboBox
                 AbilitaControlloORI(cmb, 100, 0)
                 CmbInizializza(a, cmb)
                 Return cmb
-            Case "tag_PLMovez.Z_MCHECK"
+            Case SysVarCtrl.FindText(IdControl.CHECK)
                 Dim MyCHK As New ExtCheckBoxPlus
                 AbilitaControlloORI(MyCHK, 0, 0)
                 ChkInizializza(a, MyCHK)
@@ -361,23 +361,23 @@ Public Class GraphicalControl
                 ' added.
                 _add_label_for_this_control = False
                 Return MyCHK
-            Case "tag_PLMovez.Z_CMD_IMAGE"
+            Case SysVarCtrl.FindText(IdControl.PUSHBUTTON)
                 Dim my_bt As New max_Ex.CustomPushButton
                 AbilitaControlloORI(my_bt, 0, 0)
                 PBTInizializza(a, my_bt)
                 Return my_bt
-            Case "tag_PLMovez.Z_CMD"
+            Case SysVarCtrl.FindText(IdControl.CMDBUTTON)
                 Dim my_bt As New Button
                 AbilitaControlloORI(my_bt, 0, 0)
                 BtnInizializza(a, my_bt)
                 _add_label_for_this_control = False
                 Return my_bt
-            Case "tag_PLMovez.Z_TEXTBOX"
+            Case SysVarCtrl.FindText(IdControl.TEXT)
                 Dim myTXTbox As New CustomTextBox
                 AbilitaControlloORI(myTXTbox, 0, 0)
                 txtEDTInizializza(a, myTXTbox)
                 Return myTXTbox
-            Case "tag_PLMovez.Z_RESET_BUTTON_LEVER"
+            Case SysVarCtrl.FindText(IdControl.RESET)
                 Dim my_bt As New max_Ex.CustomResetButton()
                 AbilitaControlloORI(my_bt, 0, 0)
                 ResetExInizializza(a, my_bt)

@@ -599,10 +599,13 @@ Public Class max_Updater_Plus
             zip.Encryption = EncryptionAlgorithm.WinZipAes256
             For i = 0 To zip.Entries.Count - 1
                 Dim e As ZipEntry = zip.Item(i)
-                e.FileName = IO.Path.GetFileName(e.FileName).ToUpper()
+                ' An entry in a folder of the archive (cnv/, lang/, dat/) goes by the folder, one at its top by its name.
+                Dim folder As String = IO.Path.GetDirectoryName(e.FileName).ToUpper()
+                e.FileName = IO.Path.GetFileName(e.FileName)
+                Dim target As String = If(folder = "", e.FileName.ToUpper(), folder)
                 If (isLrIso = True) Then
-                    Select Case e.FileName
-                        Case "CONFIG.TXT"
+                    Select Case target
+                        Case "CONFIG.TXT", CONFIG_NOME_REPORT.ToUpper()
                             e.Extract(LR_ISO__CONFIG_FOLDER, ExtractExistingFileAction.OverwriteSilently)
                         Case "CNV"
                             e.Extract(LR_ISO__CONFIG_FOLDER_CNV, ExtractExistingFileAction.OverwriteSilently)
@@ -612,8 +615,8 @@ Public Class max_Updater_Plus
                             e.Extract(LR_ISO__CONFIG_FOLDER_DAT, ExtractExistingFileAction.OverwriteSilently)
                     End Select
                 Else
-                    Select Case e.FileName
-                        Case "CONFIG.TXT"
+                    Select Case target
+                        Case "CONFIG.TXT", CONFIG_NOME_REPORT.ToUpper()
                             e.Extract(RSA__CONFIG_FOLDER, ExtractExistingFileAction.OverwriteSilently)
                         Case "CNV"
                             e.Extract(RSA__CONFIG_FOLDER_CNV, ExtractExistingFileAction.OverwriteSilently)

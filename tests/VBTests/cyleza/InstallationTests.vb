@@ -1,0 +1,68 @@
+Imports System.IO
+Imports cyleza
+Imports max_Comm
+Imports CommonLibVB
+
+Public Class InstallationTests
+
+    ''' <summary>
+    ''' The first start on a clean machine (ProgramStartup's new-installation steps) with the integrated configuration,
+    ''' in an application domain of its own, so that cyleza.Common builds its paths under a temporary home.
+    ''' </summary>
+    <Fact>
+    Public Sub NewInstallation_PutsTheConfigurationWhereItsReadersOpenIt_AndASecondStartKeepsIt()
+        Dim home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+        Dim d As AppDomain = AppDomain.CreateDomain("install", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            d.SetData("home", home)
+            d.DoCallBack(AddressOf InHome)
+            Assert.True(d.GetData("error") Is Nothing, CStr(d.GetData("error")))
+            ' One tree under the home folder, not folders named after DOC_TOOL's last part.
+            Assert.Equal({"EasyVoyager Tool"}, Directory.GetDirectories(home).Select(Function(x) Path.GetFileName(x)))
+        Finally
+            AppDomain.Unload(d)
+            Directory.Delete(home, True)
+        End Try
+    End Sub
+
+    Private Shared Sub InHome()
+        max_Comm.Common.DOC_TOOL = max_Comm.Common.DOC_TOOL.Replace(My.Computer.FileSystem.SpecialDirectories.MyDocuments, CStr(AppDomain.CurrentDomain.GetData("home")))
+        Try
+            Install()
+        Catch ex As Exception
+            AppDomain.CurrentDomain.SetData("error", ex.ToString())
+        End Try
+    End Sub
+
+    Private Shared Sub Install()
+        cyleza.Common.max_User = New UserSettings(cyleza.Common.TEMP_FOLDER & "settings.xml")
+        Dim up As New max_Updater_Plus(True)
+        Assert.True(up.IsNewInstallation)
+        Assert.True(up.CreateDocToolFolders())
+        Assert.True(up.CopyIntegratedConfig())
+
+        Dim lic As New LicenseManager(CryptEngine.Compress_Encrypt_Text_To_ByteArray("PC_CONFIG ST"), cyleza.Common.TEMP_FOLDER, cyleza.Common.max_User, "", "test", True)
+        lic.Eval()
+        Dim cm As New ConfigManager_Ex("1", cyleza.Common.LR_ISO__CONFIG_FOLDER_DAT, lic)
+        Assert.True(cm.Search("STANDIN_001"))
+        Assert.Equal({"STANDIN_001"}, cm.ConfigAvailable)
+        Dim cnv As New cConverterReader(cyleza.Common.LR_ISO__CONFIG_FOLDER_CNV)
+        cnv.Open()
+        Assert.Equal({"CNV_MODE"}, cnv.ToStrings())
+        Dim menu As New ToolStripDropDownButton
+        Dim lang As New UserLanguageXls(New ImageList, menu, cyleza.Common.LR_ISO__CONFIG_FOLDER_LANG, AddressOf NoTexts, cyleza.Common.max_User, "", False)
+        Assert.True(lang.Open())
+        Assert.Equal(7, menu.DropDownItems.Count)
+        Assert.Equal("P_GAIN", lang.GetText_TableLabel("P_GAIN"))
+        lang.Close()
+        Assert.Equal("STANDIN_001", cyleza.Common.myHex.Check("STANDIN_000").UpgradeToFirmwareName)
+
+        Dim again As New max_Updater_Plus(True)
+        Assert.False(again.IsNewInstallation)
+        Assert.False(again.IsIntegratedConfigMoreRecentThanLastUsed)
+    End Sub
+
+    Private Shared Sub NoTexts()
+    End Sub
+
+End Class
