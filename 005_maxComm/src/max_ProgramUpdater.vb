@@ -20,7 +20,7 @@ Public Class max_ProgramUpdater
 
     Private nome_script As String = ""
 
-    Private linguaggi() As String = {"it", "en"}
+    Private linguaggi() As String = {"IT", "EN"}
 
     Private Sub InitMessaggi(ByVal lang As String)
 

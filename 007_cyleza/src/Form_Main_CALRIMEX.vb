@@ -95,6 +95,7 @@ Public Class Form_Main_CALRIMEX
     Private Sub InterfaceControlsDefault(ByVal enable_flag As Boolean)
         ' The controls' default position is disabled
         Panel_Flasher.Enabled = enable_flag
+        ToolStripDropDownButton1.Enabled = enable_flag
         ToolStripDropDownButton_About.Enabled = enable_flag
         ToolStripDropDownButton2.Enabled = enable_flag
     End Sub
