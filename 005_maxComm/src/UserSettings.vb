@@ -85,7 +85,13 @@ Public Class UserSettings
 
     Public Sub Load_FormLocation(f As Form)
         Dim p() As String = Load("Location_" & f.Name).Split(";"c)
-        If p.Length = 2 Then f.Location = New Point(CInt(p(0)), CInt(p(1)))
+        If p.Length = 2 Then
+            f.Location = New Point(CInt(p(0)), CInt(p(1)))
+        ElseIf Not Screen.PrimaryScreen.WorkingArea.IntersectsWith(f.Bounds) Then
+            ' With no place saved, a window that stands off the screen (Form_Calibra_Base moves
+            ' itself away while it is built) comes to the top left of the screen.
+            f.Location = Screen.PrimaryScreen.WorkingArea.Location
+        End If
     End Sub
 
     Public Sub Save_FormLocation(f As Form)

@@ -205,9 +205,10 @@ End Class
     Private Delegate Sub RefreshGVTable_delegate()
     Private Sub RefreshGVTable()
         ' Calls may come from a non-UI thread. Invoke runs this again on the UI thread and waits
-        ' for it to finish.
-        If dgvDiag.InvokeRequired Then
-            dgvDiag.Invoke(New RefreshGVTable_delegate(AddressOf RefreshGVTable))
+        ' for it to finish. The form is asked, not the grid: under Mono a control without a handle
+        ' yet (the grid is hidden until the first codes arrive) neither requires nor marshals Invoke.
+        If Me.InvokeRequired Then
+            Me.Invoke(New RefreshGVTable_delegate(AddressOf RefreshGVTable))
         Else
             Const COL_STATE_S As Integer = 2, COL_STATE_C As Integer = 3
 

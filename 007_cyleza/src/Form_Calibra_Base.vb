@@ -1341,8 +1341,9 @@ Partial Public Class Form_Calibra_Base
 
     Private Sub ExecuteCommand(ByVal commandName As String)
         Me.Button3.Focus()
+        ' Each command also answers to the toolbar button that ToolbarButton_Click names (by its image).
         Select Case commandName
-            Case "btnLoadParamFromFile"
+            Case "btnLoadParamFromFile", "btnCompleteList"
                 Me.flpCalibraCommand.Enabled = False
                 If Me.OfflineMode Then
                     LoadParamFromFile()
@@ -1350,7 +1351,7 @@ Partial Public Class Form_Calibra_Base
                 Else
                     Me.currentCommand = PendingCommand.LoadFromFile
                 End If
-            Case "btnSaveParamToFile"
+            Case "btnSaveParamToFile", "btnSaveParam"
                 Me.flpCalibraCommand.Enabled = False
                 If Me.OfflineMode Then
                     SaveParamToFile()
@@ -1358,7 +1359,7 @@ Partial Public Class Form_Calibra_Base
                 Else
                     Me.currentCommand = PendingCommand.SaveToFile
                 End If
-            Case "btnRestoreDefault"
+            Case "btnRestoreDefault", "btnResetParam"
                 Me.flpCalibraCommand.Enabled = False
                 If Me.OfflineMode Then
                     RestoreDefault()
@@ -1366,9 +1367,9 @@ Partial Public Class Form_Calibra_Base
                 Else
                     Me.currentCommand = PendingCommand.RestoreDefault
                 End If
-            Case "pnlGearListContent"
+            Case "pnlGearListContent", "btnAnalyze"
                 Me.ReloadEcuParam()
-            Case "btnSaveAllValuesToFile"
+            Case "btnSaveAllValuesToFile", "BtnMMC"
                 Me.flpCalibraCommand.Enabled = False
                 Me.currentCommand = PendingCommand.ForceParamSave
             Case "btnSetup"
@@ -1382,13 +1383,13 @@ Partial Public Class Form_Calibra_Base
                     'Mostro direttamente la FloatForm
                     Me.ToggleForm(Me.floatList.Windows.Item(0))
                 End If
-            Case "btnPlot"
+            Case "btnPlot", "BtnPlot"
                 Me.ToggleForm(Me.plotForm)
             Case "btnViewLoadedParams"
                 Me.ToggleForm(Me.logForm)
             Case "btnDtcMgr"
                 Me.ToggleForm(CType(Me.diagForm, Form))
-            Case "btnStartAll"
+            Case "btnStartAll", "BtnStartAll", "BtnStopAll"
                 If Me.BtnStartAll.ImageKey = "mmplayer-p.png" Then
                     Me.BtnStartAll.Enabled = False
                     Me.BtnStartAll.ImageKey = "mmplayer-p-slow.png"

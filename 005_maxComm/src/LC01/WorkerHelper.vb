@@ -85,7 +85,9 @@ Public Class WorkerHelper
     Dim stepCount As Integer
 
     Private Sub Send(id As Report.ID, msg As String, Optional bytes As Byte() = Nothing)
-        If worker IsNot Nothing AndAlso worker.WorkerReportsProgress Then
+        ' A worker that has ended (the connection worker whose helper the exchanger keeps while the
+        ' calibration window's worker writes) takes no more reports.
+        If worker IsNot Nothing AndAlso worker.WorkerReportsProgress AndAlso worker.IsBusy Then
             worker.ReportProgress(Math.Min(100, stepCount * 100 \ Math.Max(1, stepTotal)), New Report(id, msg, bytes))
         End If
     End Sub

@@ -21,7 +21,7 @@ Public Class InstallationTests
             Assert.Equal({"EasyVoyager Tool"}, Directory.GetDirectories(home).Select(Function(x) Path.GetFileName(x)))
         Finally
             AppDomain.Unload(d)
-            Directory.Delete(home, True)
+            If Directory.Exists(home) Then Directory.Delete(home, True)
         End Try
     End Sub
 
