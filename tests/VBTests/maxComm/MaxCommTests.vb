@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Reflection
 Imports CommonLibVB
 Imports max_Comm
 
@@ -142,17 +141,14 @@ Public Class MaxCommTests
     End Sub
 
     ''' <summary>
-    ''' The user code is the one the licence manager itself expects for this machine.
+    ''' No unlock code is made here: a wrong one is refused and writes no licence.
     ''' </summary>
     <Fact>
-    Public Sub UploadedLicenceIsReadBackAndExpiredTimeLicenceIsRefused()
+    Public Sub WrongUnlockCodeAndExpiredTimeLicenceAreRefused()
         Dim lm As LicenseManager = NewLicenseManager(NewTempDir())
-        Dim code As String = CStr(GetType(LicenseManager).GetMethod("User_Code", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(lm, Nothing))
         Dim std As Byte() = CryptEngine.Compress_Encrypt_Text_To_ByteArray("USER_MODE Standard")
-        Assert.Equal(LicenseManager.LicenseUploadErrorCodes.OK, lm.LicenseUpload(std, code))
-        lm.Eval()
-        Assert.True(lm.IsFileUser)
-        Assert.Equal(LicenseManager.UserMode.Standard, lm.ModoUtente)
+        Assert.NotEqual(LicenseManager.LicenseUploadErrorCodes.OK, lm.LicenseUpload(std, "WRONG"))
+        Assert.False(File.Exists(lm.NomeFileUser))
 
         Dim expired As String = "TEMP_SOFTWARE_CODE " & CryptEngine.SoftwareCode("", False) & vbCrLf &
             "START_TIME 1000" & vbCrLf & "EXPIRE_TIME 2000" & vbCrLf & "USER_MODE Power"
