@@ -8,7 +8,7 @@ Imports CommonLibVB
 ''' </summary>
 Module Start
     Private Const WINDOW_VARIABLE As String = "START_WINDOW"
-    Private Const USAGE As String = "usage: start flasher|flasher-ps|flasher-re|main|calrimex|lf|re|uz|welratix [the window's own options]"
+    Private Const USAGE As String = "usage: start flasher|flasher-ps|flasher-re|main|calrimex|lf|re|uz|welratix|excel [the window's own options]"
     ''' <summary>
     ''' The licences in their plainest form: the user mode and the configurations (by the first two
     ''' letters of their names) that they cover, nothing else (LicenseManager.ManageBasicLic). The
@@ -61,6 +61,10 @@ Module Start
                 Application.Run(New Form_Main_UZ(info, Licence(LICENCE_BASIC), Nothing, CyleZaOptions.UnlockerOn Or CyleZaOptions.UzDLL, ""))
             Case "welratix"
                 Application.Run(New Form_Main_Welratix(info, Licence(LICENCE_BASIC), Nothing, CyleZaOptions.UnlockerOn Or CyleZaOptions.PsDLL, "", Ucf2Archive()))
+            Case "excel"
+                ' FlasherLib's file choice from a workbook: the software and calibration paths of the confirmed row.
+                Dim files As Form_Excel.EcuFiles = New Form_Excel().GetEcuFiles()
+                If files.Ready Then Console.WriteLine(files.HexFile & vbCrLf & files.BinFile)
             Case Else
                 Console.Error.WriteLine(USAGE)
                 Return 1

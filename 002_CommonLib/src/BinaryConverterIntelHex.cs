@@ -51,7 +51,7 @@ namespace CommonLib
                 }
 
                 Byte kk = 0; //до 32 байт данных
-                for (; (j < t) && (kk < 32); )
+                for (; (j < t) && (kk < 32) && (kk == 0 || ((i + kk) & 0xffff) != 0); ) //запись кончается на границе 64K
                     b_1[kk++] = b[j++];
 
                 _check_sum = 0;
@@ -102,7 +102,7 @@ namespace CommonLib
                     adr_s1 = adr_s;
                     Byte kk = 0;
 
-                    for (; adr_s1++ <= block.Range.StopAddress & kk < 32; )
+                    for (; adr_s1++ <= block.Range.StopAddress & kk < 32 & (kk == 0 | ((adr_s + kk) & 0xffff) != 0); ) //запись кончается на границе 64K
                     {
                         if (j < block.Data.Count)
                             b_2[kk++] = block.Data[j++];

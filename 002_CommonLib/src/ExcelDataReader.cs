@@ -14,6 +14,7 @@ namespace CommonLib
             WorkbookData = new DataSet();
             using (IExcelDataReader reader = ExcelReaderFactory.CreateReader(stream, new ExcelReaderConfiguration { LeaveOpen = true }))
             {
+                if (reader.ResultsCount > 0) // a workbook with no sheet gives no table
                 do
                 {
                     DataTable table = WorkbookData.Tables.Add(reader.Name);

@@ -1,5 +1,7 @@
 using System;
+using System.Data;
 using System.IO;
+using System.IO.Compression;
 using System.Linq;
 using System.Text;
 using CommonLib;
@@ -41,6 +43,27 @@ namespace CSharpTests
         }
 
         [Fact]
+        public void IntelHexBlockAcross64KReadsBackAtItsAddresses()
+        {
+            byte[] data = Enumerable.Range(1, 64).Select(i => (byte)i).ToArray();
+            var blocks = new BlockCollection();
+            var block = new Block(0x1FFF0, 0x2002F);
+            block.InitData(data);
+            blocks.Add(block);
+            byte[] image = new byte[0x20030];
+            Array.Copy(data, 0, image, 0x1FFF0, 64);
+            var skipped = new RangeCollection();
+            skipped.Add(new Range(0, 0x1FFEF));
+            foreach (string text in new[] { new BinaryConverterIntelHex(blocks).Text, new BinaryConverterIntelHex(image, skipped).Text })
+            {
+                var hex = new FileFormatIntelHex(Encoding.ASCII.GetBytes(text), 0xEE);
+                Assert.Equal(0x1FFF0u, hex.StartAddress);
+                Assert.Equal(0x2002Fu, hex.StopAddress);
+                Assert.Equal(data, hex.BinaryData(0x1FFF0, 0x2002F, 0xEE));
+            }
+        }
+
+        [Fact]
         public void S19WrittenFromBlocksReadsBackWithItsBlocks()
         {
             string text = new BinaryConverterMotorolaS19(TwoBlocksWithGap()).Text;
@@ -58,6 +81,29 @@ namespace CSharpTests
             lines[1] = lines[1].Substring(0, lines[1].Length - 2) + "00";
             Assert.Throws<FormatException>(() => new FileFormatIntelHex(Encoding.ASCII.GetBytes(string.Join("\r\n", lines))));
             Assert.Throws<FormatException>(() => new FileFormatMotorolaS19(Encoding.ASCII.GetBytes("S1130000ZZ\r\n")));
+        }
+
+        static DataSet Workbook(params string[] nameThenXml)
+        {
+            var ms = new MemoryStream();
+            using (var zip = new ZipArchive(ms, ZipArchiveMode.Create, true))
+                for (int i = 0; i < nameThenXml.Length; i += 2)
+                    using (var w = new StreamWriter(zip.CreateEntry(nameThenXml[i]).Open()))
+                        w.Write(nameThenXml[i + 1]);
+            ms.Position = 0;
+            return new CommonLib.ExcelDataReader(ms).WorkbookData;
+        }
+
+        [Fact]
+        public void WorkbookGivesItsSheetRowsAndNoTableWithoutSheet()
+        {
+            const string ns = " xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\"", rel = "http://schemas.openxmlformats.org/officeDocument/2006/relationships";
+            Assert.Equal(0, Workbook("xl/workbook.xml", "<workbook" + ns + "><sheets/></workbook>").Tables.Count);   // Form_Excel: no sheet
+            DataSet one = Workbook(
+                "xl/workbook.xml", "<workbook" + ns + " xmlns:r=\"" + rel + "\"><sheets><sheet name=\"S\" sheetId=\"1\" r:id=\"rId1\"/></sheets></workbook>",
+                "xl/_rels/workbook.xml.rels", "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"" + rel + "/worksheet\" Target=\"worksheets/sheet1.xml\"/></Relationships>",
+                "xl/worksheets/sheet1.xml", "<worksheet" + ns + "><sheetData><row r=\"1\"><c r=\"H1\" t=\"inlineStr\"><is><t>123456789</t></is></c></row></sheetData></worksheet>");
+            Assert.Equal("123456789", one.Tables[0].Rows[0][7]);   // column 7: the part number
         }
 
         [Fact]
