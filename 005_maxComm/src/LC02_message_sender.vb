@@ -734,7 +734,7 @@ Public Class LC02_message_sender
     Public Function TEST_hello() As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_hello
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 7
         End With
 
@@ -756,7 +756,7 @@ Public Class LC02_message_sender
     Public Function TEST_send_custom_msg(cmd_id As Byte, data As List(Of Byte)) As LC02_serial_command
         With cmd
             .command_name = cmd_id
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 255
         End With
 
@@ -779,7 +779,7 @@ Public Class LC02_message_sender
     Public Function TEST_watchdog_off() As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_watchdog_off
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 5
         End With
 
@@ -797,7 +797,7 @@ Public Class LC02_message_sender
     Public Function TEST_delete_me() As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_delete_me
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 5
         End With
 
@@ -815,7 +815,7 @@ Public Class LC02_message_sender
     Public Function TEST_write_trac(ByRef b As Byte()) As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_write_trac
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 6
         End With
 
@@ -838,7 +838,7 @@ Public Class LC02_message_sender
     Public Function TEST_setup_vref_pwm(ch_num As Byte, set_point_mv As Integer) As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_setup_vref_pwm
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 6
         End With
 
@@ -860,7 +860,7 @@ Public Class LC02_message_sender
     Public Function TEST_setup_ginj_current(ch_num As Byte, ginj_current As Integer) As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_setup_ginj_current
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 6
         End With
 
@@ -881,7 +881,7 @@ Public Class LC02_message_sender
     Public Function TEST__eol_ginj_test_start(rpm As Integer, t As Byte) As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST__eol_ginj_test_start
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 8
         End With
 
@@ -902,7 +902,7 @@ Public Class LC02_message_sender
     Public Function TEST__eol_ginj_test_stop() As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST__eol_ginj_test_stop
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 6
         End With
 
@@ -921,7 +921,7 @@ Public Class LC02_message_sender
     Public Function TEST_write_trac_gm(ByRef b As Byte()) As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_write_trac_gm
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 6
         End With
 
@@ -944,7 +944,7 @@ Public Class LC02_message_sender
     Public Function TEST_jump_in_boot() As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_jump_in_boot
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             ' No reply is expected after this command.
             .bytes_to_read = 0
         End With
@@ -963,7 +963,7 @@ Public Class LC02_message_sender
     Public Function TEST_read_test_status() As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_read_test_status
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 6
         End With
 
@@ -981,7 +981,7 @@ Public Class LC02_message_sender
     Public Function TEST_write_test_status(s As LC02_test_status) As LC02_serial_command
         With cmd
             .command_name = LC02_command_code.TEST_write_test_status
-            .mode = LC02_mode.Boot
+            .mode = LC02_mode.Test
             .bytes_to_read = 6
         End With
 

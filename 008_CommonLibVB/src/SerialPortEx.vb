@@ -15,6 +15,7 @@ Namespace CommonLibVB
 
         Private ReadOnly m_raise As Boolean
         Private m_generation As Integer
+        Private m_pty As Boolean
 
         ''' <summary>
         ''' raise_byte_collection: each Open starts the polling thread, which ends with Close.
@@ -24,10 +25,12 @@ Namespace CommonLibVB
         End Sub
 
         Public Shadows Sub Open()
+            m_pty = False
             Try
                 MyBase.Open()
             Catch ex As IO.IOException When Type.GetType("Mono.Runtime") IsNot Nothing
                 OpenPseudoTerminal()
+                m_pty = True
             End Try
             If m_raise Then
                 Dim gen As Integer = Threading.Interlocked.Increment(m_generation)
@@ -59,6 +62,22 @@ Namespace CommonLibVB
             GetType(SerialPort).GetField("stream", INST).SetValue(Me, stream)
             GetType(SerialPort).GetField("is_open", INST).SetValue(Me, True)
         End Sub
+
+        ''' <summary>
+        ''' A pseudo-terminal has no bit rate, and refuses (ENOTTY) the one that Mono sets for a
+        ''' rate outside its table, such as 500000: it keeps the rate it had.
+        ''' </summary>
+        Public Shadows Property BaudRate As Integer
+            Get
+                Return MyBase.BaudRate
+            End Get
+            Set(ByVal value As Integer)
+                Try
+                    MyBase.BaudRate = value
+                Catch ex As IO.IOException When m_pty
+                End Try
+            End Set
+        End Property
 
         Private Sub Poll(ByVal gen As Integer)
             Dim buf(4095) As Byte

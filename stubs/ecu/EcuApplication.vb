@@ -49,7 +49,7 @@ Public MustInherit Class EcuApplication
     ''' <summary>
     ''' Both protocols end a frame with a 16-bit checksum of the bytes before it, low byte first.
     ''' </summary>
-    Public Function IsValid(f As Byte()) As Boolean
+    Public Overridable Function IsValid(f As Byte()) As Boolean
         Return Checksum(f, f.Length - 2) = f(f.Length - 2) + f(f.Length - 1) * 256
     End Function
 

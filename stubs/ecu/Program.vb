@@ -7,7 +7,7 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 
 Module Program
-    Private Const USAGE As String = "usage: ecu [--link /dev/ttyUSB<n>] [--fw STANDIN_001] [--lc01] [--params image.bin] [--dtc-words 1] [--freeze-bytes 8] [--minutes 30] [--corrupt <command code>]"
+    Private Const USAGE As String = "usage: ecu [--link /dev/ttyUSB<n>] [--fw STANDIN_001] [--lc01] [--params image.bin] [--dtc-words 1] [--freeze-bytes 8] [--minutes 30] [--corrupt <command code>] [--type PS01] [--boot-rev 100] [--key-type NAME] [--lc07]"
     ''' <summary>
     ''' A pause this long in the byte stream ends whatever came before it that was not a frame.
     ''' </summary>
@@ -36,7 +36,8 @@ Module Program
         If opt.ContainsKey("lc01") Then
             ecu = New Lc01Application(fw, corrupt)
         Else
-            ecu = New Lc02Application(fw, corrupt, CInt(value("dtc-words", "1")), CInt(value("freeze-bytes", "8")))
+            ecu = New Lc02BootLoader(fw, corrupt, CInt(value("dtc-words", "1")), CInt(value("freeze-bytes", "8")),
+                                     value("type", "PS01"), value("boot-rev", "100"), value("key-type", Nothing), opt.ContainsKey("lc07"))
         End If
         If opt.ContainsKey("params") Then
             Dim image As Byte() = File.ReadAllBytes(opt("params"))

@@ -1099,16 +1099,16 @@ Public Class MessageSender
     ' Command codes of the LC07-only frames. The receiver acks erase (17) and write (30) at byte 5,
     ' returns byte 5 as ReturnCode for 33 and 35, and copies the data of a read (29) from byte 5.
     Private Const run_ee_save_code As Byte = 13
-    Private Const boot_erase_code As Byte = 17
-    Private Const boot_read_code As Byte = ProtocolCodes.Code38           '29
-    Private Const boot_write_code As Byte = ProtocolCodes.Code39          '30
-    Private Const boot_write_comp_code As Byte = ProtocolCodes.Code40     '31
-    Private Const boot_writecheck_code As Byte = ProtocolCodes.Code45     '33
-    Private Const boot_verify_cal_code As Byte = ProtocolCodes.Code55     '35
-    Private Const boot_super_connect_2_code As Byte = ProtocolCodes.Code47 '64
-    Private Const boot_super_connect_3_code As Byte = ProtocolCodes.Code48 '66
-    Private Const boot_super_connect_4_code As Byte = ProtocolCodes.Code49 '67
-    Private Const boot_verify_cal_app_code As Byte = ProtocolCodes.Code52  '80
+    Public Const boot_erase_code As Byte = 17
+    Public Const boot_read_code As Byte = ProtocolCodes.Code38           '29
+    Public Const boot_write_code As Byte = ProtocolCodes.Code39          '30
+    Public Const boot_write_comp_code As Byte = ProtocolCodes.Code40     '31
+    Public Const boot_writecheck_code As Byte = ProtocolCodes.Code45     '33
+    Public Const boot_verify_cal_code As Byte = ProtocolCodes.Code55     '35
+    Public Const boot_super_connect_2_code As Byte = ProtocolCodes.Code47 '64
+    Public Const boot_super_connect_3_code As Byte = ProtocolCodes.Code48 '66
+    Public Const boot_super_connect_4_code As Byte = ProtocolCodes.Code49 '67
+    Public Const boot_verify_cal_app_code As Byte = ProtocolCodes.Code52  '80
 
     ''' <summary>
     ''' Reply: two length bytes, the command, the boot and the last EEPROM address (4 bytes each,

@@ -8,7 +8,7 @@ Imports max_Comm
 <Collection("serial ports")>
 Public Class StandInTests
 
-    Private Class StandIn
+    Friend Class StandIn
         Implements IDisposable
         Public ReadOnly Port As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Private ReadOnly child As Process
