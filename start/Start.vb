@@ -72,10 +72,14 @@ Module Start
         Return CryptEngine.Compress_Encrypt_Text_To_ByteArray(text)
     End Function
 
-    ''' <summary>An application image that holds only its firmware name, as Intel HEX.</summary>
+    ''' <summary>
+    ''' An application image that holds only its firmware name, as Intel HEX from the calibration
+    ''' start (&amp;H2000), where the group upload (Form_UploadHex.Upload_Group) expects the image.
+    ''' </summary>
     Private Function ApplicationHex() As Byte()
-        Dim image As Byte() = Text.Encoding.ASCII.GetBytes(" " & FIRMWARE & " ")
-        Return Text.Encoding.ASCII.GetBytes(New CommonLib.BinaryConverterIntelHex(image, New CommonLib.Memory.RangeCollection()).Text)
+        Dim image As Byte() = Text.Encoding.ASCII.GetBytes(New String(" "c, &H2000) & " " & FIRMWARE & " ")
+        Dim below As New CommonLib.Memory.RangeCollection() From {New CommonLib.Memory.Range(0, &H1FFF)}
+        Return Text.Encoding.ASCII.GetBytes(New CommonLib.BinaryConverterIntelHex(image, below).Text)
     End Function
 
     ''' <summary>

@@ -252,7 +252,7 @@ Public Class Lc02BootLoader
                 Return Ok(cmd, True)
             Case LC02_command_code.boot_erase_flash_app
                 Erase_(CInt(fw_reader.FLASH_START), CInt(fw_reader.FLASH_SIZE))
-                Console.WriteLine("erase application area (" & (data(0) << 24 Or data(1) << 16 Or data(2) << 8 Or data(3)) & " bytes to come)")
+                Console.WriteLine("erase application area (" & BitConverter.ToUInt32(data.Take(4).Reverse().ToArray(), 0) & " bytes to come)")
                 Return BootReply(cmd, {})
             Case LC02_command_code.boot_erase_flash_cal
                 Erase_(CInt(fw_reader.CALIB_START), CInt(fw_reader.CALIB_MAX_SIZE))
