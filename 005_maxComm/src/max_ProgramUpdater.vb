@@ -206,7 +206,8 @@ Public Class max_ProgramUpdater
 
         Try
 
-            My.Computer.Network.DownloadFile(url_base & file_url, save.FileName, "", "", True, 500, True)
+            ' Without the progress dialog (showUI): Mono's cannot be created and throws.
+            My.Computer.Network.DownloadFile(url_base & file_url, save.FileName, "", "", False, 500, True)
         Catch ex As Exception
             Return ""
         End Try

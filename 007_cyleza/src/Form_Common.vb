@@ -759,7 +759,7 @@ Public Class Form_Common
 
         'verifica presenza nuovo config su server
         '-----------------------------------------
-        If max_updater_p.CheckForNewConfigAvailable() = 0 Then
+        If max_updater_p.CheckForNewConfigAvailable() = 1 Then
             Dim do_download As Boolean = True
 
             If Common.lic.IsAdmin() Then
@@ -1884,7 +1884,7 @@ Public Class Form_Common
         Dim updater As New max_Updater_Plus(Is_LR_ISO_Comp)
         Dim ris As Integer = updater.CheckForNewConfigAvailable
         Select Case ris
-            Case 0
+            Case 1
                 If MsgBox(Common.max_Lang.GetText_MainText(cb.djw(9354)) & cb.djw(9396) & Common.max_Lang.GetText_MainText(cb.djw(9393)), MsgBoxStyle.Information + MsgBoxStyle.YesNo, max_Comm.Common.PROGRAM_TITLE) = MsgBoxResult.Yes Then
                     Dim do_download As Boolean = True
                     If Common.lic.IsAdmin() Then
@@ -1909,7 +1909,7 @@ Public Class Form_Common
                     End If
                 End If
 
-            Case 1
+            Case 0
                 MsgBox(Common.max_Lang.GetText_MainText(cb.djw(9596)), MsgBoxStyle.Information, max_Comm.Common.PROGRAM_TITLE)
 
             Case -1

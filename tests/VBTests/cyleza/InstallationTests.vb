@@ -3,6 +3,7 @@ Imports cyleza
 Imports max_Comm
 Imports CommonLibVB
 
+<Collection("own application domains")>
 Public Class InstallationTests
 
     ''' <summary>
