@@ -7,9 +7,9 @@
 '            write_parameter address block * 256 + offset (the exchanger sends the page index as
 '            block and the first offset of the whole transfer); LC01 READ_PAR and WRITE_PAR address
 '            their index, 0 to 255.
-'   SysVars  system variables. LC02 read_sysvar addresses offset (the exchanger sends the offset of
-'            the page itself), read_multisysvar the Lsb of each variable; LC01 READ_VAR and
-'            WRITE_VAR address their index, 0 to 255.
+'   SysVars  system variables, loaded from --vars when given. LC02 read_sysvar addresses offset
+'            (the exchanger sends the offset of the page itself), read_multisysvar the Lsb of each
+'            variable; LC01 READ_VAR and WRITE_VAR address their index, 0 to 255.
 '     &HE000 the DTC bits read by get_diag_dtc: the stored block (4 bytes per DTC word), then the
 '            current block. DTCs 0 and 2 are stored and DTC 0 is current.
 '     &HE800 the freeze frames read by get_diag_freeze_frame, back to back.

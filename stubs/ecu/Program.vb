@@ -42,6 +42,10 @@ Module Program
             Dim image As Byte() = File.ReadAllBytes(opt("params"))
             Array.Copy(image, ecu.Params, Math.Min(image.Length, ecu.Params.Length))
         End If
+        If opt.ContainsKey("vars") Then
+            Dim image As Byte() = File.ReadAllBytes(opt("vars"))
+            Array.Copy(image, ecu.SysVars, Math.Min(image.Length, ecu.SysVars.Length))
+        End If
 
         Dim master As Integer = posix_openpt(O_RDWR_NOCTTY)
         If master < 0 OrElse grantpt(master) <> 0 OrElse unlockpt(master) <> 0 Then

@@ -49,6 +49,11 @@ Public Class InstallationTests
         Dim cnv As New cConverterReader(cyleza.Common.LR_ISO__CONFIG_FOLDER_CNV)
         cnv.Open()
         Assert.Equal({"CNV_MODE"}, cnv.ToStrings())
+        ' The layout's up-down has its arrows on the right: with them on the left, Mono draws none of its text.
+        cm.Convertitori = cnv.ToList()
+        Dim gain As DataRow = cm._ds.Tables("LAYOUT").Select("NAME LIKE '%PAR_P_GAIN'")(0)
+        Dim ud = ConfigManager_Ex.BuildControlInfo(gain, cm.ToControlloMaxList(), New CalibraEvent(Nothing, Nothing)).GObj
+        Assert.Equal(LeftRightAlignment.Right, CType(ud, NumericUpDown).UpDownAlign)
         Dim menu As New ToolStripDropDownButton
         Dim lang As New UserLanguageXls(New ImageList, menu, cyleza.Common.LR_ISO__CONFIG_FOLDER_LANG, AddressOf NoTexts, cyleza.Common.max_User, "", False)
         Assert.True(lang.Open())
