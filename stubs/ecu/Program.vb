@@ -7,7 +7,7 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 
 Module Program
-    Private Const USAGE As String = "usage: ecu [--link /dev/ttyUSB<n>] [--fw STANDIN_001] [--lc01] [--params image.bin] [--dtc-words 1] [--freeze-bytes 8] [--minutes 30] [--corrupt <command code>] [--type PS01] [--boot-rev 100] [--key-type NAME] [--lc07]"
+    Private Const USAGE As String = "usage: ecu [--link /dev/ttyUSB<n>] [--fw STANDIN_001] [--lc01] [--params image.bin] [--vars image.bin] [--dtc-words 1] [--freeze-bytes 8] [--minutes 30] [--corrupt <command code>] [--type PS01] [--boot-rev 100] [--key-type NAME] [--lc07]"
     ''' <summary>
     ''' A pause this long in the byte stream ends whatever came before it that was not a frame.
     ''' </summary>
