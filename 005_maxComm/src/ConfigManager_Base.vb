@@ -121,7 +121,7 @@ Public Class ConfigManager_Base
 
     Private Function _nomefile(ByVal config_name As String) As String
         ' The folder is joined without a separator, so _config_folder_dat must end with one.
-        Return _config_folder_dat & config_name & ".max"
+        Return _config_folder_dat & config_name & ".dat"
     End Function
 
     ''' <summary>
@@ -167,7 +167,7 @@ Public Class ConfigManager_Base
     ''' <remarks></remarks>
     Public ReadOnly Property ConfigAvailable() As List(Of String)
         Get
-            Dim FileList() As String = IO.Directory.GetFiles(_config_folder_dat, "*.max", System.IO.SearchOption.TopDirectoryOnly)
+            Dim FileList() As String = IO.Directory.GetFiles(_config_folder_dat, "*.dat", System.IO.SearchOption.TopDirectoryOnly)
             Array.Sort(FileList)
             Dim config_list As New List(Of String)
             For Each fname As String In FileList

@@ -144,7 +144,13 @@ End Class
     End Sub
 
 #Region "print diags bytes"
+    Private Delegate Sub printDiags_delegate(ByVal p_bytes() As Byte, ByVal a_state As Boolean)
     Private Sub printDiags(ByVal p_bytes() As Byte, ByVal a_state As Boolean)
+        ' Called from the communication thread: the grid is changed on the UI thread only.
+        If Me.InvokeRequired Then
+            Me.Invoke(New printDiags_delegate(AddressOf printDiags), p_bytes, a_state)
+            Return
+        End If
         ' The buffer holds two bit blocks of equal size, COL_STATE_S first and COL_STATE_C right
         ' after. With 40 items that is 2 words, so 8 bytes per block and 16 bytes in all.
         Dim numbytes As Integer = m_diagItems.GetMaxDiagU32 * 4

@@ -188,6 +188,9 @@ Partial Public Class Form_Advanced
         ' NOME_ID, 1 ETICHETTA, 2 UNITA, 3 ADDR, 4..7 combos, 8 COMPONENTE, 9 VARIABILE, 10
         ' PRECISIONE, 11 VALORE_DEFAULT, 12 MOLTIPLICATORE, 13..16 limits, 17 X_UNIT, 18 Y_UNIT,
         ' 19 CONTROLLO, 20 NOTE, 21 CONVERTITORE, 22..26 axes and 27 DB_TABLE.
+        ' Under Mono clearing the columns keeps the rows, which the automatic sizing set below
+        ' would measure against the new columns: it is switched off until then.
+        Me.DataGridControllo.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
         With DataGridControllo.Columns
             .Clear()
 
@@ -238,6 +241,17 @@ Partial Public Class Form_Advanced
         ' Set Select full row
         Me.DataGridControllo.SelectionMode = DataGridViewSelectionMode.FullRowSelect
 
+    End Sub
+
+    ' ===========================================
+    ' Replace a cell of a row
+    ' ===========================================
+    Private Sub SetCell(ByRef row As DataGridViewRow, ByVal index As Integer, ByVal cell As DataGridViewCell)
+        ' Under Mono the Cells indexer inserts the new cell before the old one instead of
+        ' replacing it, so the old one is removed here.
+        Dim count As Integer = row.Cells.Count
+        row.Cells(index) = cell
+        If row.Cells.Count > count Then row.Cells.RemoveAt(index + 1)
     End Sub
 
     ' ===========================================
@@ -907,10 +921,10 @@ Partial Public Class Form_Advanced
         ' Cell 8 (COMPONENTE) becomes a combo only for parameter rows, and cell 9 (VARIABILE) only
         ' for variable rows. The unused one is a grey read-only text cell. ctrl must lie within
         ' 0..255, or CByte throws.
-        row.Cells(8) = NewComboCell(max_Comm.SysVarCtrl.TextList(True), max_Comm.SysVarCtrl.IdList(True), CByte(ctrl))
+        SetCell(row, 8, NewComboCell(max_Comm.SysVarCtrl.TextList(True), max_Comm.SysVarCtrl.IdList(True), CByte(ctrl)))
         row.Cells(8).ReadOnly = False
         row.Cells(8).Style.BackColor = Color.White
-        row.Cells(9) = New DataGridViewTextBoxCell
+        SetCell(row, 9, New DataGridViewTextBoxCell)
         row.Cells(9).ReadOnly = True
         row.Cells(9).Style.BackColor = Color.LightGray
     End Sub
@@ -919,10 +933,10 @@ Partial Public Class Form_Advanced
     ' Row mode: variable
     ' ===========================================
     Private Sub DataGrid_Update_ComboBox_In_RowMode_ToVariable(ByRef row As DataGridViewRow, Optional ByVal ctrl As Integer = 255)
-        row.Cells(8) = New DataGridViewTextBoxCell
+        SetCell(row, 8, New DataGridViewTextBoxCell)
         row.Cells(8).ReadOnly = True
         row.Cells(8).Style.BackColor = Color.LightGray
-        row.Cells(9) = NewComboCell(max_Comm.SysVarCtrl.TextList(False), max_Comm.SysVarCtrl.IdList(False), CByte(ctrl))
+        SetCell(row, 9, NewComboCell(max_Comm.SysVarCtrl.TextList(False), max_Comm.SysVarCtrl.IdList(False), CByte(ctrl)))
         row.Cells(9).ReadOnly = False
         row.Cells(9).Style.BackColor = Color.White
     End Sub
@@ -936,13 +950,13 @@ Partial Public Class Form_Advanced
         ' table and enables the double-click dialog.
         If isTable Then
             For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_DOT_COLOR_VAR
-                row.Cells(col) = New DataGridViewTextBoxCell
+                SetCell(row, col, New DataGridViewTextBoxCell)
                 row.Cells(col).ReadOnly = True
                 row.Cells(col).Style.BackColor = Color.White
             Next
         Else
             For col As Common.TableColumn = Common.TableColumn.GRID_COLS_HEADER To Common.TableColumn.GRID_DOT_COLOR_VAR
-                row.Cells(col) = New DataGridViewTextBoxCell
+                SetCell(row, col, New DataGridViewTextBoxCell)
                 row.Cells(col).ReadOnly = True
                 row.Cells(col).Style.BackColor = Color.LightGray
             Next
@@ -1122,7 +1136,7 @@ Partial Public Class Form_Advanced
         row.Cells(2).Value = par.Unit
         ' An ADDR that is not a whole number loads as -1.
         Try
-            row.Cells(3).Value = CInt(par.text(3))
+            row.Cells(3).Value = CInt(par.text(tag_CONTROLLO_MAX.CTRL_ID.OFFSET))
         Catch ex As Exception
             row.Cells(3).Value = -1
         End Try
@@ -1130,41 +1144,41 @@ Partial Public Class Form_Advanced
 
         ' The type, sign and operator ids must be numeric text within 0..255, or CByte throws and
         ' the row is not added.
-        row.Cells(4) = NewComboCell(max_Comm.SysVarType.Text, max_Comm.SysVarType.Len, CByte(par.text(4)))
-        row.Cells(5) = NewComboCell(max_Comm.SysVarSign.Text, max_Comm.SysVarSign.Id, CByte(par.text(5)))
-        row.Cells(6) = NewComboCell(max_Comm.SysVarOper.Text, max_Comm.SysVarOper.Id, CByte(par.text(6)))
-        row.Cells(7) = NewComboCell(max_Comm.SysVarMode.Text, max_Comm.SysVarMode.Id, max_Comm.SysVarMode.IdFromBool(par.ObjG.IsParametro))
+        SetCell(row, 4, NewComboCell(max_Comm.SysVarType.Text, max_Comm.SysVarType.Len, CByte(par.text(tag_CONTROLLO_MAX.CTRL_ID.TIPO))))
+        SetCell(row, 5, NewComboCell(max_Comm.SysVarSign.Text, max_Comm.SysVarSign.Id, CByte(par.text(tag_CONTROLLO_MAX.CTRL_ID.SEGNO))))
+        SetCell(row, 6, NewComboCell(max_Comm.SysVarOper.Text, max_Comm.SysVarOper.Id, CByte(par.text(tag_CONTROLLO_MAX.CTRL_ID.OPERATORE))))
+        SetCell(row, 7, NewComboCell(max_Comm.SysVarMode.Text, max_Comm.SysVarMode.Id, max_Comm.SysVarMode.IdFromBool(par.ObjG.IsParametro)))
 
         ' The mode and axis cells are rebuilt here, before the axis values are written at cells
         ' 22..26. Reversing the order would wipe those values.
         If par.ObjG.IsParametro Then
-            DataGrid_Update_ComboBox_In_RowMode_ToParameter(row, CInt(par.text(7)))
+            DataGrid_Update_ComboBox_In_RowMode_ToParameter(row, SysVarCtrl.FindId(par.text(tag_CONTROLLO_MAX.CTRL_ID.COMPONENTE)))
             DataGrid_Update_TableCells(row, par.ObjG.TipoComponente = "TABELLA")
         Else
-            DataGrid_Update_ComboBox_In_RowMode_ToVariable(row, CInt(par.text(7)))
+            DataGrid_Update_ComboBox_In_RowMode_ToVariable(row, SysVarCtrl.FindId(par.text(tag_CONTROLLO_MAX.CTRL_ID.COMPONENTE)))
             DataGrid_Update_TableCells(row, False)
         End If
 
-        row.Cells(10).Value = par.text(19)
-        row.Cells(11).Value = par.text(8)
-        row.Cells(12).Value = par.text(9)
-        row.Cells(13).Value = par.text(10)
-        row.Cells(14).Value = par.text(11)
-        row.Cells(15).Value = par.text(12)
-        row.Cells(16).Value = par.text(13)
-        row.Cells(17).Value = par.text(14)
-        row.Cells(18).Value = par.text(15)
-        row.Cells(19).Value = par.text(16)
-        row.Cells(20).Value = par.text(17)
+        row.Cells(10).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.FORMATO)
+        row.Cells(11).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.DEFAULT_VALUE)
+        row.Cells(12).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.SCALA)
+        row.Cells(13).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.MIN_STD)
+        row.Cells(14).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.MAX_STD)
+        row.Cells(15).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.MIN_POWER)
+        row.Cells(16).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.MAX_POWER)
+        row.Cells(17).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.X_UNIT)
+        row.Cells(18).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.Y_UNIT)
+        row.Cells(19).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.COMPONENTE)
+        row.Cells(20).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.NOTE)
         row.Cells(20).ToolTipText = "Note"
-        row.Cells(21).Value = par.text(18)
+        row.Cells(21).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.CONVERTER)
         row.Cells(21).ToolTipText = "Doppio click per scegliere il convertitore, CTRL+D per cancellarlo"
         ' Axis values are written after DataGrid_Update_TableCells has replaced those cells.
-        row.Cells(22).Value = par.text(20)
-        row.Cells(23).Value = par.text(21)
-        row.Cells(24).Value = par.text(22)
-        row.Cells(25).Value = par.text(23)
-        row.Cells(26).Value = par.text(24)
+        row.Cells(22).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.TABLE_COLS_HEADER)
+        row.Cells(23).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.TABLE_ROWS_HEADER)
+        row.Cells(24).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.TABLE_COL_VAR)
+        row.Cells(25).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.TABLE_ROW_VAR)
+        row.Cells(26).Value = par.text(tag_CONTROLLO_MAX.CTRL_ID.TABLE_DOTCOLOR_VAR)
         row.Cells(27).Value = par.text(25)
         row.Cells(27).ToolTipText = "Tabella DB"
 

@@ -1151,6 +1151,8 @@ Partial Public Class Form_Calibra_Base
                                     Me.Enabled = True
                                 Else
                                     Me.closingStep = 3
+                                    ' Mono ignores Close on a disabled form (FormClosing disabled it).
+                                    Me.Enabled = True
                                     Me.Close()
                                     Return
                                 End If

@@ -52,11 +52,11 @@ Public Class Form_ConfigProp
 
     Private Sub enum_fill()
         ComboBox_FieldBps.Items.Clear()
-        ComboBox_FieldBps.Items.Add("BPS_CONFIG_COMM_BPS_1562")
-        ComboBox_FieldBps.Items.Add("BPS_CONFIG_COMM_BPS_9600")
-        ComboBox_FieldBps.Items.Add("BPS_CONFIG_COMM_BPS_19200")
-        ComboBox_FieldBps.Items.Add("BPS_CONFIG_COMM_BPS_115200")
-        ComboBox_FieldBps.Items.Add("BPS_CONFIG_COMM_BPS_250000")
+        ComboBox_FieldBps.Items.Add("1562")
+        ComboBox_FieldBps.Items.Add("9600")
+        ComboBox_FieldBps.Items.Add("19200")
+        ComboBox_FieldBps.Items.Add("115200")
+        ComboBox_FieldBps.Items.Add("250000")
     End Sub
     Private Sub Buttone_EnumDiagLista_Click(sender As Object, e As EventArgs) Handles Button_EnumDiagLista.Click
         Dim frm = New CommonLibVB.EditTextForm(strEnumDiagLista)

@@ -25,14 +25,15 @@ Public Class Form_ConfigReport
     Private Sub AddLine(str1 As String, str2 As String)
         Dim s1, s2 As String
         Dim c1, c2 As Integer
-        Dim d() As String = {","}
+        Dim d() As String = {"; "}
         Dim g As New DataGridViewRow
         g.CreateCells(DataGridViewConfigReport)
         Dim l1() As String = str1.Split(d, StringSplitOptions.RemoveEmptyEntries)
         Dim l2() As String = str2.Split(d, StringSplitOptions.RemoveEmptyEntries)
         Dim i As Integer = 0
-        ' Only an entry with exactly three comma fields is shown, e.g. "A,5,2" becomes "A at pos.
-        ' 5 channel 2"; anything else leaves the cell empty.
+        ' Only an entry with exactly three fields, as max_Updater_Plus.GetConfigReportString writes
+        ' them ("NAME; size; MD5"), is shown, e.g. "A; 5; 2" becomes "A at pos. 5 channel 2";
+        ' anything else leaves the cell empty.
         If l1.Length = 3 Then
             s1 = l1(2)
             c1 = CInt(l1(1))
@@ -77,10 +78,10 @@ Public Class Form_ConfigReport
         DataGridViewConfigReport.Columns(0).HeaderText = CStr(rev) + " rev. (file 1)"
         DataGridViewConfigReport.Columns(1).HeaderText = CStr(rev) + " rev. (file 2)"
 
-        Dim d() As String = {"[TRANSFORMS]"}
+        Dim d() As String = {vbCrLf}
 
-        ' Each text must split into at least two non-empty parts around "[TRANSFORMS]"; these
-        ' first two parts become the top two rows.
+        ' Each text must hold at least two non-empty lines (the report writer puts the converter
+        ' and language files first); these first two lines become the top two rows.
         AddLine(t1.Split(d, StringSplitOptions.RemoveEmptyEntries)(0), t2.Split(d, StringSplitOptions.RemoveEmptyEntries)(0))
         AddLine(t1.Split(d, StringSplitOptions.RemoveEmptyEntries)(1), t2.Split(d, StringSplitOptions.RemoveEmptyEntries)(1))
 
@@ -104,20 +105,20 @@ Public Class Form_ConfigReport
         Dim s1 As String = ""
         Dim s2 As String = ""
         ' Both lists are sorted, so this walks them as a merge: equal keys make one row, otherwise
-        ' the smaller key gets a row alone and only its side moves on.
-        Do While k < cnt
+        ' the smaller key gets a row alone and only its side moves on, until both are walked.
+        Do While p1 < gl1.Count Or p2 < gl2.Count
 
             Try
                 ' The key is the first 11 characters; an exhausted list or a shorter entry gives
-                ' "(missing)".
+                ' "~(missing)", which sorts after every name.
                 s1 = gl1(p1).Substring(0, 11)
             Catch ex As Exception
-                s1 = "(missing)"
+                s1 = "~(missing)"
             End Try
             Try
                 s2 = gl2(p2).Substring(0, 11)
             Catch ex As Exception
-                s2 = "(missing)"
+                s2 = "~(missing)"
             End Try
 
             If s1 = s2 Then
