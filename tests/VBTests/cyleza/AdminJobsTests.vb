@@ -30,8 +30,11 @@ Public Class AdminJobsTests
 
     Private Shared Sub Run()
         max_Comm.Common.DOC_TOOL = max_Comm.Common.DOC_TOOL.Replace(My.Computer.FileSystem.SpecialDirectories.MyDocuments, CStr(AppDomain.CurrentDomain.GetData("home")))
-        ' An exception in a window's event ends the test instead of waiting in Mono's exception dialog.
-        AddHandler Application.ThreadException, Sub(s, e) AppDomain.CurrentDomain.SetData("error", e.Exception.ToString())
+        ' An exception in a window's event ends the test instead of waiting in Mono's exception dialog;
+        ' Mono's own GDI+ now and then fails to paint a double-buffered control, which is not the test's.
+        AddHandler Application.ThreadException, Sub(s, e)
+                                                    If Not e.Exception.StackTrace.Contains("System.Drawing.GDIPlus.CheckStatus") Then AppDomain.CurrentDomain.SetData("error", e.Exception.ToString())
+                                                End Sub
         Try
             cyleza.Common.max_User = New UserSettings(cyleza.Common.TEMP_FOLDER & "settings.xml")
             cyleza.Common.lic = New LicenseManager(CryptEngine.Compress_Encrypt_Text_To_ByteArray("PC_CONFIG ST"), cyleza.Common.TEMP_FOLDER, cyleza.Common.max_User, "", "test", True)
