@@ -14,46 +14,31 @@ Imports CommonLibVB
 Public Class AdminJobsTests
 
     Private Shared Sub InInstalledProgram(test As String, Optional port As String = "")
-        Dim home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim d As AppDomain = AppDomain.CreateDomain("admin", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Try
-            d.SetData("home", home)
-            d.SetData("test", test)
-            d.SetData("port", port)
-            d.DoCallBack(AddressOf Run)
-            Assert.True(d.GetData("error") Is Nothing, CStr(d.GetData("error")))
-        Finally
-            AppDomain.Unload(d)
-            If Directory.Exists(home) Then Directory.Delete(home, True)
-        End Try
+        Dim failure As String = InTemporaryHome(AddressOf Run, New Dictionary(Of String, Object) From {{"test", test}, {"port", port}})
+        Assert.True(failure Is Nothing, failure)
     End Sub
 
     Private Shared Sub Run()
-        max_Comm.Common.DOC_TOOL = max_Comm.Common.DOC_TOOL.Replace(My.Computer.FileSystem.SpecialDirectories.MyDocuments, CStr(AppDomain.CurrentDomain.GetData("home")))
         ' An exception in a window's event ends the test instead of waiting in Mono's exception dialog;
         ' Mono's own GDI+ now and then fails to paint a double-buffered control, which is not the test's.
         AddHandler Application.ThreadException, Sub(s, e)
                                                     If Not e.Exception.StackTrace.Contains("System.Drawing.GDIPlus.CheckStatus") Then AppDomain.CurrentDomain.SetData("error", e.Exception.ToString())
                                                 End Sub
-        Try
-            cyleza.Common.max_User = New UserSettings(cyleza.Common.TEMP_FOLDER & "settings.xml")
-            cyleza.Common.lic = New LicenseManager(CryptEngine.Compress_Encrypt_Text_To_ByteArray("PC_CONFIG ST"), cyleza.Common.TEMP_FOLDER, cyleza.Common.max_User, "", "test", True)
-            cyleza.Common.lic.Eval()
-            GetType(LicenseManager).GetField("m_LicString_UserMode", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cyleza.Common.lic, "Admin")
-            cyleza.Common.lic.ModoUtenteEmulato = LicenseManager.UserMode.Chupacabras
-            cyleza.Common.ConverterReader = New cConverterReader(cyleza.Common.LR_ISO__CONFIG_FOLDER_CNV)
-            cyleza.Common.ConfigManager = New ConfigManager_Ex("1", cyleza.Common.LR_ISO__CONFIG_FOLDER_DAT, cyleza.Common.lic)
-            Dim up As New max_Updater_Plus(True)
-            up.CreateDocToolFolders()
-            up.CopyIntegratedConfig()
-            cyleza.Common.max_Lang = New UserLanguageXls(New ImageList, New ToolStripDropDownButton, cyleza.Common.LR_ISO__CONFIG_FOLDER_LANG, AddressOf NoTexts, cyleza.Common.max_User, "", True)
-            cyleza.Common.max_Lang.Open()
-            cyleza.Common.Populate_Conv_List()
-            Assert.True(cyleza.Common.ConfigManager.Open("STANDIN_001"))
-            GetType(AdminJobsTests).GetMethod(CStr(AppDomain.CurrentDomain.GetData("test")), BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
-        Catch ex As Exception
-            AppDomain.CurrentDomain.SetData("error", ex.ToString())
-        End Try
+        cyleza.Common.max_User = New UserSettings(cyleza.Common.TEMP_FOLDER & "settings.xml")
+        cyleza.Common.lic = New LicenseManager(CryptEngine.Compress_Encrypt_Text_To_ByteArray("PC_CONFIG ST"), cyleza.Common.TEMP_FOLDER, cyleza.Common.max_User, "", "test", True)
+        cyleza.Common.lic.Eval()
+        GetType(LicenseManager).GetField("m_LicString_UserMode", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(cyleza.Common.lic, "Admin")
+        cyleza.Common.lic.ModoUtenteEmulato = LicenseManager.UserMode.Chupacabras
+        cyleza.Common.ConverterReader = New cConverterReader(cyleza.Common.LR_ISO__CONFIG_FOLDER_CNV)
+        cyleza.Common.ConfigManager = New ConfigManager_Ex("1", cyleza.Common.LR_ISO__CONFIG_FOLDER_DAT, cyleza.Common.lic)
+        Dim up As New max_Updater_Plus(True)
+        up.CreateDocToolFolders()
+        up.CopyIntegratedConfig()
+        cyleza.Common.max_Lang = New UserLanguageXls(New ImageList, New ToolStripDropDownButton, cyleza.Common.LR_ISO__CONFIG_FOLDER_LANG, AddressOf NoTexts, cyleza.Common.max_User, "", True)
+        cyleza.Common.max_Lang.Open()
+        cyleza.Common.Populate_Conv_List()
+        Assert.True(cyleza.Common.ConfigManager.Open("STANDIN_001"))
+        GetType(AdminJobsTests).GetMethod(CStr(AppDomain.CurrentDomain.GetData("test")), BindingFlags.NonPublic Or BindingFlags.Static).Invoke(Nothing, Nothing)
     End Sub
 
     Private Shared Sub NoTexts()

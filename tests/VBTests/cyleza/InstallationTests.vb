@@ -12,27 +12,9 @@ Public Class InstallationTests
     ''' </summary>
     <Fact>
     Public Sub NewInstallation_PutsTheConfigurationWhereItsReadersOpenIt_AndASecondStartKeepsIt()
-        Dim home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim d As AppDomain = AppDomain.CreateDomain("install", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Try
-            d.SetData("home", home)
-            d.DoCallBack(AddressOf InHome)
-            Assert.True(d.GetData("error") Is Nothing, CStr(d.GetData("error")))
-            ' One tree under the home folder, not folders named after DOC_TOOL's last part.
-            Assert.Equal({"EasyVoyager Tool"}, Directory.GetDirectories(home).Select(Function(x) Path.GetFileName(x)))
-        Finally
-            AppDomain.Unload(d)
-            If Directory.Exists(home) Then Directory.Delete(home, True)
-        End Try
-    End Sub
-
-    Private Shared Sub InHome()
-        max_Comm.Common.DOC_TOOL = max_Comm.Common.DOC_TOOL.Replace(My.Computer.FileSystem.SpecialDirectories.MyDocuments, CStr(AppDomain.CurrentDomain.GetData("home")))
-        Try
-            Install()
-        Catch ex As Exception
-            AppDomain.CurrentDomain.SetData("error", ex.ToString())
-        End Try
+        ' One tree under the home folder, not folders named after DOC_TOOL's last part.
+        Dim failure As String = InTemporaryHome(AddressOf Install, inspect:=Sub(home) Assert.Equal({"EasyVoyager Tool"}, Directory.GetDirectories(home).Select(Function(x) Path.GetFileName(x))))
+        Assert.True(failure Is Nothing, failure)
     End Sub
 
     Private Shared Sub Install()

@@ -15,25 +15,8 @@ Public Class PlotTests
     ''' </summary>
     <Fact>
     Public Sub Plot_SavedRecordingOpensAgainWithTheSamePoints()
-        Dim home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim d As AppDomain = AppDomain.CreateDomain("plot", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Try
-            d.SetData("home", home)
-            d.DoCallBack(AddressOf InHome)
-            Assert.True(d.GetData("error") Is Nothing, CStr(d.GetData("error")))
-        Finally
-            AppDomain.Unload(d)
-            If Directory.Exists(home) Then Directory.Delete(home, True)
-        End Try
-    End Sub
-
-    Private Shared Sub InHome()
-        max_Comm.Common.DOC_TOOL = max_Comm.Common.DOC_TOOL.Replace(My.Computer.FileSystem.SpecialDirectories.MyDocuments, CStr(AppDomain.CurrentDomain.GetData("home")))
-        Try
-            RecordSaveAndOpen()
-        Catch ex As Exception
-            AppDomain.CurrentDomain.SetData("error", ex.ToString())
-        End Try
+        Dim failure As String = InTemporaryHome(AddressOf RecordSaveAndOpen)
+        Assert.True(failure Is Nothing, failure)
     End Sub
 
     Private Shared Sub RecordSaveAndOpen()

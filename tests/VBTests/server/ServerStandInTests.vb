@@ -90,29 +90,12 @@ Public Class ServerStandInTests
     ''' is the first to touch cyleza.Common) and the stand-in as the proxy; returns the failure, if any.
     ''' </summary>
     Private Shared Function InHome(proxy As String, check As CrossAppDomainDelegate) As String
-        Dim home As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
-        Dim d As AppDomain = AppDomain.CreateDomain("server", Nothing, AppDomain.CurrentDomain.SetupInformation)
-        Try
-            d.SetData("home", home)
-            d.SetData("proxy", proxy)
-            d.SetData("check", check)
-            d.DoCallBack(AddressOf RunInHome)
-            Return CStr(d.GetData("error"))
-        Finally
-            AppDomain.Unload(d)
-            If Directory.Exists(home) Then Directory.Delete(home, True)
-        End Try
+        Return InTemporaryHome(AddressOf WithProxy, New Dictionary(Of String, Object) From {{"proxy", proxy}, {"proxied", check}})
     End Function
 
-    Private Shared Sub RunInHome()
-        Dim d As AppDomain = AppDomain.CurrentDomain
-        max_Comm.Common.DOC_TOOL = max_Comm.Common.DOC_TOOL.Replace(My.Computer.FileSystem.SpecialDirectories.MyDocuments, CStr(d.GetData("home")))
-        WebRequest.DefaultWebProxy = New WebProxy(CStr(d.GetData("proxy")))
-        Try
-            CType(d.GetData("check"), CrossAppDomainDelegate)()
-        Catch ex As Exception
-            d.SetData("error", ex.ToString())
-        End Try
+    Private Shared Sub WithProxy()
+        WebRequest.DefaultWebProxy = New WebProxy(CStr(AppDomain.CurrentDomain.GetData("proxy")))
+        CType(AppDomain.CurrentDomain.GetData("proxied"), CrossAppDomainDelegate)()
     End Sub
 
     ''' <summary>The program updater reads the version that the server announces.</summary>
@@ -130,12 +113,4 @@ Public Class ServerStandInTests
         End Using
     End Sub
 
-End Class
-
-''' <summary>
-''' Tests that make application domains of their own run alone: under Mono, two domains that start Windows Forms at
-''' once can crash the process.
-''' </summary>
-<CollectionDefinition("own application domains", DisableParallelization:=True)>
-Public Class OwnApplicationDomains
 End Class
