@@ -15,6 +15,6 @@ namespace ASAP2Lib.Sections
             ProcessParams<Fields>();
         }
 
-        public UInt32 P_Mask { get { return Convert.ToUInt32((Params)[(int)Fields.F_Mask].Remove(0, 2), 16); } }
+        public UInt32 P_Mask { get { String s = (Params)[(int)Fields.F_Mask]; return s.StartsWith("0x", StringComparison.OrdinalIgnoreCase) ? Convert.ToUInt32(s.Remove(0, 2), 16) : Convert.ToUInt32(s, 10); } }
     }
 }
