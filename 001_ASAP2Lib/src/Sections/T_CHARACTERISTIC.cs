@@ -428,16 +428,17 @@ namespace ASAP2Lib.Sections
         public class C_CURVE : I_BASE_MAP
         {
             private M_AXIS m_X = null;
+            private M_FIXED_AXIS m_FIXED_X = null;
             private M_CELLS m_C = null;
 
             public M_AXIS X { get { return m_X; } }
             public M_AXIS Y { get { return null; } }
-            public M_FIXED_AXIS FIXED_X { get { return null; } }
+            public M_FIXED_AXIS FIXED_X { get { return m_FIXED_X; } }
             public M_FIXED_AXIS FIXED_Y { get { return null; } }
             public M_CELLS C { get { return m_C; } }
 
             public UInt16 NumRows { get { return (UInt16)1; } }
-            public UInt16 NumCols { get { return (UInt16) (m_X == null ? 0 : m_X.NumPoints); } }
+            public UInt16 NumCols { get { if (m_X != null) return (UInt16)m_X.NumPoints; if (m_FIXED_X != null) return (UInt16)m_FIXED_X.NumPoints; return (UInt16) 0; } }
 
             public C_CURVE(T_CHARACTERISTIC s)
             {
@@ -445,7 +446,7 @@ namespace ASAP2Lib.Sections
                 switch (adescr[0].P_Attribute)
                 {
                     case E_AxisPointsType.Values.T_COM_AXIS: m_X = new M_AXIS(adescr[0]); break;
-                    case E_AxisPointsType.Values.T_FIX_AXIS: m_X = null; break;
+                    case E_AxisPointsType.Values.T_FIX_AXIS: m_FIXED_X = new M_FIXED_AXIS(adescr[0]); break;
                     default: throw new Exception("Not supported");
                 }
                 m_C = new M_CELLS(s, (UInt16)(this.NumRows * this.NumCols));
@@ -455,9 +456,9 @@ namespace ASAP2Lib.Sections
             public byte MaxLength()
             {
                 byte res = 0;
-                byte m = X.MaxLength();
+                byte m = X == null ? (byte)0 : X.MaxLength();
                 if (res < m) { res = m; }
-                byte n = Y.MaxLength();
+                byte n = Y == null ? (byte)0 : Y.MaxLength();
                 if (res < n) { res = n; }
                 byte l = C.MaxLength();
                 if (res < l) { res = l; }
@@ -466,8 +467,8 @@ namespace ASAP2Lib.Sections
 
             public override string ToString()
             {
-                this.X.RefreshPhysValues();
-                this.Y.RefreshPhysValues();
+                if (this.X != null) this.X.RefreshPhysValues();
+                if (this.Y != null) this.Y.RefreshPhysValues();
                 this.C.RefreshPhysValues();
                 byte caption_len = MaxLength();
                 string fs = "{0,-" + caption_len.ToString() + "}" + "\x009";
@@ -480,11 +481,11 @@ namespace ASAP2Lib.Sections
                     {
                         if (row_index == 0)
                         {
-                            if (col_index == 0) res = string.Format(fs, "COL-ATTR+COL"); else res += string.Format(fs, X.PhysValues[col_index - 1]);
+                            if (col_index == 0) res = string.Format(fs, "COL-ATTR+COL"); else res += string.Format(fs, X == null ? (object)"" : X.PhysValues[col_index - 1]);
                         }
                         else
                         {
-                            if (col_index == 0) res += string.Format(fs, Y.PhysValues[row_index - 1]);
+                            if (col_index == 0) res += string.Format(fs, Y == null ? (object)"" : Y.PhysValues[row_index - 1]);
                             else
                             {
                                 res += string.Format(fs, C.PhysValues[cell_index]);
@@ -540,9 +541,9 @@ namespace ASAP2Lib.Sections
             public byte MaxLength()
             {
                 byte res = 0;
-                byte m = X.MaxLength();
+                byte m = X == null ? (byte)0 : X.MaxLength();
                 if (res < m) { res = m; }
-                byte n = Y.MaxLength();
+                byte n = Y == null ? (byte)0 : Y.MaxLength();
                 if (res < n) { res = n; }
                 byte l = C.MaxLength();
                 if (res < l) { res = l; }
@@ -551,8 +552,8 @@ namespace ASAP2Lib.Sections
 
             public override string ToString()
             {
-                this.X.RefreshPhysValues();
-                this.Y.RefreshPhysValues();
+                if (this.X != null) this.X.RefreshPhysValues();
+                if (this.Y != null) this.Y.RefreshPhysValues();
                 this.C.RefreshPhysValues();
                 byte caption_len = MaxLength();
                 string fs = "{0,-" + caption_len.ToString() + "}" + "\x009";
@@ -565,11 +566,11 @@ namespace ASAP2Lib.Sections
                     {
                         if (row_index == 0)
                         {
-                            if (col_index == 0) res = string.Format(fs, "COL-ATTR+COL"); else res += string.Format(fs, X.PhysValues[col_index - 1]);
+                            if (col_index == 0) res = string.Format(fs, "COL-ATTR+COL"); else res += string.Format(fs, X == null ? (object)"" : X.PhysValues[col_index - 1]);
                         }
                         else
                         {
-                            if (col_index == 0) res += string.Format(fs, Y.PhysValues[row_index - 1]);
+                            if (col_index == 0) res += string.Format(fs, Y == null ? (object)"" : Y.PhysValues[row_index - 1]);
                             else
                             {
                                 res += string.Format(fs, C.PhysValues[cell_index]);
@@ -607,8 +608,17 @@ namespace ASAP2Lib.Sections
 
             public C_VAL_BLK(T_CHARACTERISTIC s)
             {
-                m_NumRows = s.GetParam_MATRIX_DIM().P_yDim;
-                m_NumCols = s.GetParam_MATRIX_DIM().P_xDim;
+                T_MATRIX_DIM md = s.GetParam_MATRIX_DIM();
+                if (md != null)
+                {
+                    m_NumRows = md.P_yDim;
+                    m_NumCols = md.P_xDim;
+                }
+                else
+                {
+                    m_NumRows = 1;
+                    m_NumCols = s.GetParam_NUMBER().P_Number;
+                }
                 m_C = new M_CELLS(s, (UInt16)(this.NumRows * this.NumCols));
                 return;
             }
