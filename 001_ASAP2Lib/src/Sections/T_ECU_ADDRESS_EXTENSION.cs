@@ -18,7 +18,10 @@ namespace ASAP2Lib.Sections
         {
             get
             {
-                return System.Convert.ToInt16(Params[(int)Fields.F_Extension].Remove(0, 2), 16);
+                string s = Params[(int)Fields.F_Extension];
+                if (s.StartsWith("0x", System.StringComparison.OrdinalIgnoreCase))
+                    return System.Convert.ToInt16(s.Remove(0, 2), 16);
+                return System.Convert.ToInt16(s, 10);
             }
         }
     }
