@@ -20,7 +20,8 @@ namespace CommonLib
         {
             try
             {
-                _process_file(b);
+                if (_process_file(b) < 0)
+                    throw new InvalidDataException();
             }
             catch
             {
@@ -33,7 +34,8 @@ namespace CommonLib
             try
             {
                 Byte[] b = File.ReadAllBytes(file_name);
-                _process_file(b);
+                if (_process_file(b) < 0)
+                    throw new InvalidDataException();
             }
             catch
             {
