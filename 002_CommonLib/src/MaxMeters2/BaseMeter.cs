@@ -78,6 +78,16 @@ namespace CommonLib.MaxMeters2
             animateTimer.AutoReset = true;
             animateTimer.Start();
         }
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+            {
+                animateTimer.Stop();
+                animateTimer.Elapsed -= animationTimer_Tick;
+                animateTimer.Dispose();
+            }
+            base.Dispose(disposing);
+        }
         #endregion
         #region Color Properties
         [Browsable(true)]
