@@ -64,7 +64,9 @@ namespace CommonLib
 		{
 			try {
 				using ( System.IO.MemoryStream mem = new System.IO.MemoryStream( b ) ) {
-					return new Bitmap( mem );
+					using ( Bitmap tmp = new Bitmap( mem ) ) {
+						return new Bitmap( tmp );
+					}
 				}
 			} catch { }
 			return null;
