@@ -43,6 +43,7 @@ namespace CommonLib
         Label mStatusLabel;
         string mProgClass = "";
         SetupData mSetupData;
+        int mPendingDownloads;
 
         void LoadLanguage(SoftwareUpdaterLanguage lang)
         {
@@ -219,6 +220,7 @@ namespace CommonLib
                 string uri_to_download_exe = this.mHost + @"/Releases/" + file_name;
                 string uri_to_download = this.mHost + @"/Releases/" + file_name.Replace(@".exe", @".txt");
                 mSetupData = new SetupData();
+                mPendingDownloads = 2;
 
                 // Download
                 WebClient client_exe = new WebClient();
@@ -710,7 +712,14 @@ namespace CommonLib
         void WebClientExe_DownloadCompleted(object sender, DownloadDataCompletedEventArgs e)
         {
             // Salva file
-            mSetupData.ExeFile = e.Result;
+            mSetupData.ExeFile = (e.Error == null && !e.Cancelled) ? e.Result : null;
+            NotifyDownloadCompleteWhenReady();
+        }
+
+        void NotifyDownloadCompleteWhenReady()
+        {
+            if (Interlocked.Decrement(ref mPendingDownloads) != 0)
+                return;
 
             if (DownloadComplete != null)
             {
@@ -728,7 +737,8 @@ namespace CommonLib
         void WebClientTxt_DownloadCompleted(object sender, DownloadDataCompletedEventArgs e)
         {
             // Salva file
-            mSetupData.TxtFile = e.Result;
+            mSetupData.TxtFile = (e.Error == null && !e.Cancelled) ? e.Result : null;
+            NotifyDownloadCompleteWhenReady();
         }
     }
 }
