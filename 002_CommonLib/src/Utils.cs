@@ -320,7 +320,9 @@ namespace CommonLib
             if (majorVersion >= 4)
             {
                 key = @"SOFTWARE\Microsoft\NET Framework Setup\NDP\v4.0";
-                install_types = Registry.LocalMachine.OpenSubKey(key).GetSubKeyNames();
+                RegistryKey setup_key = Registry.LocalMachine.OpenSubKey(key);
+                if (setup_key == null) return false;
+                install_types = setup_key.GetSubKeyNames();
                 foreach (var s in install_types)
                 {
                     if (s == "1033")
@@ -333,11 +335,11 @@ namespace CommonLib
                             {
                                 if (client && s_str == "Client")
                                 {
-                                    return (int)Registry.GetValue(key + @"\" + s + @"\" + s_str, "Install", null) == 1 ? true : false;
+                                    return (int)Registry.GetValue(@"HKEY_LOCAL_MACHINE\" + key + @"\" + s + @"\" + s_str, "Install", null) == 1 ? true : false;
                                 }
                                 else if (!client && s_str == "Full")
                                 {
-                                    return (int)Registry.GetValue(key + @"\" + s + @"\" + s_str, "Install", null) == 1 ? true : false;
+                                    return (int)Registry.GetValue(@"HKEY_LOCAL_MACHINE\" + key + @"\" + s + @"\" + s_str, "Install", null) == 1 ? true : false;
                                 }
 
                             }
@@ -349,7 +351,7 @@ namespace CommonLib
                                 }
                                 else
                                 {
-                                    is_install = Registry.GetValue(key + s, "Release", null) == null ? false : true;
+                                    is_install = Registry.GetValue(@"HKEY_LOCAL_MACHINE\" + key + @"\" + s, "Release", null) == null ? false : true;
                                     return is_install;
                                 }
                             }
@@ -602,7 +604,8 @@ namespace CommonLib
             {
                 if (order == ByteOrder.BigEndian)
                 {
-                    System.Array.Reverse(value, index, 4);
+                    value = new byte[] { value[index + 3], value[index + 2], value[index + 1], value[index + 0] };
+                    index = 0;
                 }
 
                 return
@@ -622,7 +625,8 @@ namespace CommonLib
             {
                 if (order == ByteOrder.BigEndian)
                 {
-                    System.Array.Reverse(value, index, 4);
+                    value = new byte[] { value[index + 3], value[index + 2], value[index + 1], value[index + 0] };
+                    index = 0;
                 }
 
                 return ToSingle(value, index);
