@@ -40,7 +40,7 @@ namespace ASAP2Lib.Sections
 
         public String P_Name { get { return Params[(int)Fields.F_Name]; } }
         public string P_LongIdentifier { get { return Params[(int)Fields.F_LongIdentifier]; } }
-        public UInt32 P_Address { get { return Convert.ToUInt32(Params[(int)Fields.F_Address].Remove(0, 2), 16); } }
+        public UInt32 P_Address { get { String s = Params[(int)Fields.F_Address]; return s.StartsWith("0x", StringComparison.OrdinalIgnoreCase) ? Convert.ToUInt32(s.Remove(0, 2), 16) : Convert.ToUInt32(s, 10); } }
         public string P_InputQuantity { get { return Params[(int)Fields.F_InputQuantity]; } }
         public String P_Deposit { get { return Params[(int)Fields.F_Deposit]; } }
         public double P_MaxDiff { get { return Double.Parse(Params[(int)Fields.F_MaxDiff], CultureInfo.InvariantCulture); } }

@@ -57,7 +57,7 @@ namespace ASAP2Lib.Sections
         }
 
         public E_Type.Values P_Type { get { return E_Type.ToValue(Params[(int)Fields.F_Type]); } }
-        public UInt32 P_Address { get { return Convert.ToUInt32(Params[(int)Fields.F_Address].Remove(0, 2), 16); } }
+        public UInt32 P_Address { get { String s = Params[(int)Fields.F_Address]; return s.StartsWith("0x", StringComparison.OrdinalIgnoreCase) ? Convert.ToUInt32(s.Remove(0, 2), 16) : Convert.ToUInt32(s, 10); } }
 
         public string P_Deposit { get { return Params[(int)Fields.F_Deposit]; } }
 
