@@ -742,6 +742,16 @@ namespace CommonLib.MaxMeters2
             _refresh_timer.AutoReset = true;
             _refresh_timer.Start();
         }
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing)
+            {
+                _refresh_timer.Stop();
+                _refresh_timer.Elapsed -= OnTimerElapsed;
+                _refresh_timer.Dispose();
+            }
+            base.Dispose(disposing);
+        }
         void OnTimerElapsed(object sender, EventArgs e)
         {
             if (_max_value_hold_counter > 0) {
