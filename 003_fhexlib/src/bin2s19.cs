@@ -20,12 +20,12 @@ namespace fhex_lib
                 return;
             }
             byte[] file_read = File.ReadAllBytes(nome_file);
-            Array.Copy(file_read, memory, MAX_MEM_SIZE);
+            Array.Copy(file_read, memory, Math.Min(file_read.Length, MAX_MEM_SIZE));
         }
 
         public bin2s19(byte[] byte_array)
         {
-            Array.Copy(byte_array, memory, MAX_MEM_SIZE);
+            Array.Copy(byte_array, memory, Math.Min(byte_array.Length, MAX_MEM_SIZE));
         }
         
         private string one_byte( byte value )
