@@ -23,6 +23,11 @@ ASAP2_VERSION 1 60
     /begin CHARACTERISTIC Limit """" VALUE 0x1000 RL_UWORD 0 CM_HALF 0 1000 /end CHARACTERISTIC
     /begin CHARACTERISTIC Offset """" VALUE 0x1002 RL_SWORD 0 NO_COMPU_METHOD -100 100 /end CHARACTERISTIC
     /begin CHARACTERISTIC Mode """" VALUE 0x1004 RL_UBYTE 0 NO_COMPU_METHOD 0 3 BIT_MASK 0x30 /end CHARACTERISTIC
+    /begin CHARACTERISTIC Flag """" VALUE 4102 RL_UBYTE 0 NO_COMPU_METHOD 0 1 BIT_MASK 64 /end CHARACTERISTIC
+    /begin CHARACTERISTIC Curve """" CURVE 0x1010 RL_UBYTE 0 NO_COMPU_METHOD 0 255
+      /begin AXIS_DESCR COM_AXIS Speed CM_HALF 8 0 1000 AXIS_PTS_REF SpeedAxis /end AXIS_DESCR
+    /end CHARACTERISTIC
+    /begin CHARACTERISTIC Block """" VAL_BLK 0x1020 RL_UBYTE 0 NO_COMPU_METHOD 0 255 NUMBER 3 /end CHARACTERISTIC
     /begin AXIS_PTS SpeedAxis """" 0x3000 Speed RL_AXIS 0 CM_HALF 8 0 1000 /end AXIS_PTS
     /begin FUNCTION F1 """"
       /begin DEF_CHARACTERISTIC Limit /end DEF_CHARACTERISTIC
@@ -64,6 +69,18 @@ ASAP2_VERSION 1 60
             Assert.Equal(new byte[] { 0xFF, 0xFE }, a.AdjustableObjects["Offset"].PHYS_to_Bytes("-2"));
             Assert.Equal("3", a.AdjustableObjects["Mode"].Bytes_to_PHYS(new byte[] { 0xF0 }, 0));
             Assert.Equal(3m, a.AdjustableObjects["Mode"].Get_UpperLimit());
+            Assert.Equal(4102u, a.AdjustableObjects["Flag"].P_Address);   // decimal, as the format permits
+            Assert.Equal(64u, a.AdjustableObjects["Flag"].Get_BitMask());
+        }
+
+        [Fact]
+        public void CurveTextAndValueBlockByNumber()
+        {
+            ASAP2 a = Parse(A2L);
+            var curve = a.AdjustableObjects["Curve"].O_CURVE;
+            Assert.Equal(8, curve.C.PhysValues.Length);
+            Assert.Equal(2, curve.ToStrings().Length);
+            Assert.Equal(3, a.AdjustableObjects["Block"].O_VAL_BLK.C.PhysValues.Length);
         }
 
         [Fact]

@@ -81,6 +81,9 @@ namespace CSharpTests
             lines[1] = lines[1].Substring(0, lines[1].Length - 2) + "00";
             Assert.Throws<FormatException>(() => new FileFormatIntelHex(Encoding.ASCII.GetBytes(string.Join("\r\n", lines))));
             Assert.Throws<FormatException>(() => new FileFormatMotorolaS19(Encoding.ASCII.GetBytes("S1130000ZZ\r\n")));
+            string[] records = new BinaryConverterMotorolaS19(TwoBlocksWithGap()).Text.Split(new[] { "\r\n" }, StringSplitOptions.None);
+            records[1] = records[1].Substring(0, records[1].Length - 2) + "00";
+            Assert.Throws<ArgumentException>(() => new FileFormatMotorolaS19Blocks(Encoding.ASCII.GetBytes(string.Join("\r\n", records))));
         }
 
         static DataSet Workbook(params string[] nameThenXml)
@@ -147,6 +150,12 @@ namespace CSharpTests
                 Assert.True(new fhex_lib.bin2hex(image).save_hex_range(hex, 0x8000, 0x80FF));
                 Assert.Equal(new byte[] { 0x5A, 0xA5 }, new FileFormatIntelHex(hex).BinaryData(0x8000, 0x8001, 0xFF));
                 Assert.True(new fhex_lib.bin2s19(image).save_s19(s19, 0x8000, 0x80FF));
+                Assert.Equal(new byte[] { 0x5A, 0xA5 }, new FileFormatMotorolaS19(s19).BinaryData(0x8000, 0x8001, 0xFF));
+                byte[] shorter = new byte[0x8002];       // an image smaller than the converters' memory
+                Array.Copy(image, shorter, shorter.Length);
+                Assert.True(new fhex_lib.bin2hex(shorter).save_hex_range(hex, 0x8000, 0x80FF));
+                Assert.Equal(new byte[] { 0x5A, 0xA5 }, new FileFormatIntelHex(hex).BinaryData(0x8000, 0x8001, 0xFF));
+                Assert.True(new fhex_lib.bin2s19(shorter).save_s19(s19, 0x8000, 0x80FF));
                 Assert.Equal(new byte[] { 0x5A, 0xA5 }, new FileFormatMotorolaS19(s19).BinaryData(0x8000, 0x8001, 0xFF));
             }
             finally { Directory.Delete(dir, true); }
