@@ -1,406 +1,619 @@
-Imports System.Drawing.Drawing2D
 Imports CommonLibVB
+Imports max_Comm
+Imports max_Comm.Common
 
-Public Class CustomPictureBox
-    Inherits PictureBox
-    Private bgd As Color = SystemColors.Window
-    Private bge As Color = SystemColors.Window
-    Private bgf As max_Comm.LinearGradientMode = max_Comm.LinearGradientMode.None
-    Private bgg As System.Windows.Forms.BorderStyle = System.Windows.Forms.BorderStyle.None
-    Private bgh As Color = SystemColors.WindowFrame
-    Private bgi As Integer = 1
-    Private bgj As Integer = 0
-    Private bgk As CornerCurveMode = CornerCurveMode.All
+Public Module Common
+
+#Region "Constants"
+    Public FORM_STARTUP_TOP As Integer = 10000
+
+    Public Const FILE_DATE_FORMAT As String = " yyyy-MM-dd HHmm"
+
+    Public LOG_FILE As String = DOC_TOOL & "cyleza\max.log"
+
+    Public TEMP_FOLDER As String = DOC_TOOL & "cyleza\temp\"
+
+    Public Const FILE_DAT_EXT As String = ".da2"
+
+    ''' <summary>
+    ''' Module fields are initialised in declaration order, so TEMP_FOLDER must stay above this line
+    ''' or the path loses its folder prefix.
+    ''' </summary>
+    Public TIME_FILE_BASE As String = TEMP_FOLDER & "temp"
+    Public TIME_FILE_EXT As String = ".bin"
+
+    Public HEX_FOLDER As String = DOC_TOOL & "ACS_Project\data\"
+
+    Public S19_FOLDER As String = DOC_TOOL & "ACS_Project\data\"
+
+    Public CAL_FOLDER As String = DOC_TOOL & "ACS_Project\production\"
+
+    Public GRAPH_FOLDER As String = DOC_TOOL & "cyleza\grafici\"
+
+    Public UPDATER_FOLDER As String = DOC_TOOL & "cyleza\updater\"
+
+    Public AUTO_COMPARE_FOLDER As String = DOC_TOOL & "cyleza\autocompare\"
+
+    ' Configuration archives (max_Updater_Plus): the name of the uploaded list, the prefix of an archive's
+    ' name (resource <prefix>NNNNNN, server NNNNNN.zip) for each kind of configuration, and their password.
+    Public Const DOC_TOOL__CONFIG As String = "config"
+    Public Const DOC_TOOL__CONFIG_PREFIX As String = "config_"
+    Public Const DOC_TOOL__CONFIG_PREFIX_LR_ISO As String = "config_lriso_"
+    Public Const DOC_TOOL__CONFIG_PREFIX_RSA As String = "config_rsa_"
+    Public Const CONFIG_ZIP__PASSWORD As String = "cyleza-config"
+
+    Public LICENSE_FOLDER_TALTANOR As String = DOC_TOOL & "cyleza\license\taltanor\"
+    Public LICENSE_FOLDER_PELTENIX As String = DOC_TOOL & "cyleza\license\peltenix\"
+
+    Public LICENSE_FOLDER_WELRATIX As String = DOC_TOOL & "cyleza\license\welratix\"
+
+    Public LICENSE_FOLDER_LF As String = DOC_TOOL & "cyleza\license\taltanor\rsa\"
+    Public LICENSE_FOLDER_RE As String = DOC_TOOL & "cyleza\license\jalberex\rsa\"
+    Public LICENSE_FOLDER_VP As String = DOC_TOOL & "cyleza\license\vp\rsa\"
+    Public LICENSE_FOLDER_JALLENIA As String = DOC_TOOL & "cyleza\license\jallenia\rsa\"
+    Public LICENSE_FOLDER_ECUTEST As String = DOC_TOOL & "cyleza\license\ECUTest\rsa\"
+    Public LICENSE_FOLDER_CALRIMEX As String = DOC_TOOL & "cyleza\license\calrimex\rsa\"
+    Public LICENSE_FOLDER_UZ As String = DOC_TOOL & "cyleza\license\uz\rsa\"
+
+    '* Cartella dove vengono cercati i file di configurazione RSA e LR ISO
+    Public RSA__CONFIG_FOLDER As String = DOC_TOOL & "cyleza\config\"
+    '* Sottocartella dove vengono cercati i file dat
+    Public Const CONFIG_SUB_DAT As String = "dat\"
+    ''' <summary>
+    ''' These derived paths are built once at start-up. Reassigning RSA__CONFIG_FOLDER later does
+    ''' not update them, and the same holds for the LR_ISO paths below.
+    ''' </summary>
+    Public RSA__CONFIG_FOLDER_DAT As String = RSA__CONFIG_FOLDER & CONFIG_SUB_DAT
+    '* Sottocartella dove vengono cercati i file cnv
+    Public Const CONFIG_SUB_CNV As String = "cnv\"
+    Public RSA__CONFIG_FOLDER_CNV As String = RSA__CONFIG_FOLDER & CONFIG_SUB_CNV
+    '* Sottocartella dove vengono cercati i file lang
+    Public Const CONFIG_SUB_LANG As String = "lang\"
+    Public RSA__CONFIG_FOLDER_LANG As String = RSA__CONFIG_FOLDER & CONFIG_SUB_LANG
+    '* Nome dei file lang e cnv cercati
+    Public CONFIG_NOME_CNV As String = "_config_0190.bin"
+    Public CONFIG_NOME_LANG As String = "_lang_ita_new.xls"
+    '* Percorso completo dei file lang e cnv
+    Public RSA__CONFIG_FILE_CNV As String = RSA__CONFIG_FOLDER_CNV & CONFIG_NOME_CNV
+    Public RSA__CONFIG_FILE_LANG As String = RSA__CONFIG_FOLDER_LANG & CONFIG_NOME_LANG
+
+    '* Nome del file di configurazione report cercato
+    Public CONFIG_NOME_REPORT As String = "_config_report.xml"
+    '* Percorso completo del file di configurazione report
+    Public RSA__CONFIG_FILE_REPORT As String = RSA__CONFIG_FOLDER & CONFIG_NOME_REPORT
+
+    '* Cartella dove vengono cercati i file di configurazione LR ISO
+    Public LR_ISO__CONFIG_FOLDER As String = DOC_TOOL & "cyleza\LR_ISO\"
+    Public LR_ISO__CONFIG_FOLDER_DAT As String = LR_ISO__CONFIG_FOLDER & CONFIG_SUB_DAT
+    Public LR_ISO__CONFIG_FOLDER_CNV As String = LR_ISO__CONFIG_FOLDER & CONFIG_SUB_CNV
+    Public LR_ISO__CONFIG_FOLDER_LANG As String = LR_ISO__CONFIG_FOLDER & CONFIG_SUB_LANG
+    '* Nome dei file lang e cnv cercati
+    Public LR_ISO__CONFIG_NOME_CNV As String = "_config_0190.bin"
+    Public LR_ISO__CONFIG_NOME_LANG As String = "_lang_ita_new.xls"
+    '* Percorso completo dei file lang e cnv
+    Public LR_ISO__CONFIG_FILE_CNV As String = LR_ISO__CONFIG_FOLDER_CNV & CONFIG_NOME_CNV
+    Public LR_ISO__CONFIG_FILE_LANG As String = LR_ISO__CONFIG_FOLDER_LANG & CONFIG_NOME_LANG
+
+    '* Percorso completo del file di configurazione report
+    Public LR_ISO__CONFIG_FILE_REPORT As String = LR_ISO__CONFIG_FOLDER & CONFIG_NOME_REPORT
+
+    ' Name shown in the calibration file filters, and the extension of calibration files.
+    Public Const NAME_PROGRAM As String = "cyleza"
+    Public Const CalibFiles_Extension As String = "cal"
+
+    ' Filters for OpenFileDialogs.
+    Public CAL_FILE_DIALOG_FILTER As String = NAME_PROGRAM & " (*.cal,*.cx3)|*.cal;*.cx3"
+    Public BIN_FILE_DIALOG_FILTER As String = NAME_PROGRAM & " (*.bin)|*.bin|" & _
+                                              "Binary (*.bin)|*.bin|" & _
+                                              "All files (*.*)|*.*"
+    Public XML_FILE_DIALOG_FILTER As String = "Xml documents (*.xml)|*.xml"
+    Public HEX_FILE_DIALOG_FILTER As String = "Hex Intel Files (*.hex)|*.hex|" & _
+                                              "All files (*.*)|*.*"
+    Public S19_FILE_DIALOG_FILTER As String = "SREC Motorola Files (*.s19)|*.s19|" & _
+                                              "Hex Intel Files (*.hex)|*.hex|" & _
+                                              "All files (*.*)|*.*"
+
+    Public LIC_FILE_DIALOG_FILTER As String = "Licenses (*.mlic)|*.mlic"
+
+    Public SET_FILE_DIALOG_FILTER As String = "cyleza (*.cylezaSettings)|*.cylezaSettings|" & _
+                                                "All files (*.*)|*.*"
+
+    ''' <summary>
+    ''' T_1_SEC = 100 makes one unit 10 ms, so T_02_SEC is 0.2 s and T_5_SEC is 5 s.
+    ''' </summary>
+    Public Const T_01_SEC As Integer = 10
+    Public Const T_02_SEC As Integer = 20
+    Public Const T_1_SEC As Integer = 100
+    Public Const T_5_SEC As Integer = 500
+
+#End Region
+
+#Region "Enum"
+    ''' <summary> Enum che contiene TUTTE le colonne di TUTTE le liste </summary>
+    ''' <remarks> Contiene tutte le costanti che servono all'esterno per specificare le colonne </remarks>
+
+
+    Public Enum TableColumn
         ''' <summary>
-        ''' Like every property here, the setter repaints only in the designer. At run time the
-        ''' caller must Invalidate after a change.
+        ''' Members after NOMEID are numbered implicitly from 0, so inserting or removing one shifts
+        ''' the value of every member after it.
         ''' </summary>
-        <System.ComponentModel.DefaultValue(GetType(Color), "Window"),
-        System.ComponentModel.Category("Appearance"),
-        System.ComponentModel.Description("The primary background color used to display text and graphics in the control.")>
-        Shadows Property BackColor() As Color
-            Get
-            Return bgd
-        End Get
-            Set(ByVal value As Color)
-            bgd = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
+        NOMEID = 0
+        TESTO
+        UNIT
 
-        End Set
-        End Property
-        <System.ComponentModel.DefaultValue(GetType(Color), "Window"),
-        System.ComponentModel.Category("Appearance"),
-        System.ComponentModel.Description("The secondary background color used to paint the control.")>
-    Property BackColor2() As Color
-        Get
-            Return bge
-        End Get
-        Set(ByVal value As Color)
-            bge = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
-        End Set
-    End Property
-    <System.ComponentModel.DefaultValue(GetType(max_Comm.LinearGradientMode), "None"),
-    System.ComponentModel.Category("Appearance"),
-    System.ComponentModel.Description("The gradient direction used to paint the control.")>
-    Property GradientMode() As max_Comm.LinearGradientMode
-        Get
-            Return bgf
-        End Get
-        Set(ByVal value As max_Comm.LinearGradientMode)
-            bgf = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
-        End Set
-    End Property
-    <System.ComponentModel.DefaultValue(GetType(BorderStyle), "None"),
-     System.ComponentModel.Category("Appearance"),
-     System.ComponentModel.Description("The border style used to paint the control.")>
-    Overloads Property BorderStyle() As BorderStyle
-        Get
-            Return bgg
-        End Get
-        Set(ByVal value As BorderStyle)
-            bgg = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
-        End Set
-    End Property
-    <System.ComponentModel.DefaultValue(GetType(Color), "WindowFrame"),
-     System.ComponentModel.Category("Appearance"),
-     System.ComponentModel.Description("The border color used to paint the control.")>
-    Property BorderColor() As Color
-        Get
-            Return bgh
-        End Get
-        Set(ByVal value As Color)
-            bgh = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
-        End Set
-    End Property
-    <System.ComponentModel.DefaultValue(GetType(Integer), "1"),
-     System.ComponentModel.Category("Appearance"),
-     System.ComponentModel.Description("The width of the border used to paint the control.")>
-    Property BorderWidth() As Integer
-        Get
-            Return bgi
-        End Get
-        Set(ByVal value As Integer)
-            bgi = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
-        End Set
-    End Property
-    <System.ComponentModel.DefaultValue(GetType(Integer), "0"),
-     System.ComponentModel.Category("Appearance"),
-     System.ComponentModel.Description("The radius of the curve used to paint the corners of the control.")>
-    Property Curvature() As Integer
-        Get
-            Return bgj
-        End Get
-        Set(ByVal value As Integer)
-            bgj = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
-        End Set
-    End Property
-    <System.ComponentModel.DefaultValue(GetType(CornerCurveMode), "All"),
-     System.ComponentModel.Category("Appearance"),
-     System.ComponentModel.Description("The style of the curves to be drawn on the control.")>
-    Property CurveMode() As CornerCurveMode
-        Get
-            Return bgk
-        End Get
-        Set(ByVal value As CornerCurveMode)
-            bgk = value
-            If Me.DesignMode Then
-                Me.Invalidate()
-            End If
-        End Set
-    End Property
-    Private ReadOnly Property Radius As Integer
-        Get
-            Dim i As Integer = 0
+        '* Colonne della tabella livello base.
+        '* Rimosse colonne FAMIGLIA e CHECKSUM_FLAG (li e' fatti vedere a partire dall' 04-04-2016)
+        OFFSET
+        TIPO
+        SEGNO
+        OPERATORE
+        CONTROLLO
+        CONTROLLO_PAR
+        CONTROLLO_VAR
+        LEN
+        DEFAULT_VALUE
+        FORMAT
+        MIN
+        MAX
+        POWER_MIN
+        POWER_MAX
+        INC
+        SCALA
+        MASK
 
-            Select Case bgk
-                ' With CurveMode None the radius is 0, and GetPath draws a plain rectangle
-                ' whatever Curvature holds.
-                Case CornerCurveMode.None
-                    Return i
-                Case Else
-                    Dim r As Integer
+        '* colonna abbinata al tasto autolog, non al controllo
+        AUTOLOG_GROUPS
 
-                    ' The requested radius is clamped to half the width, then to half the height,
-                    ' so two opposite arcs never overlap. With Curvature 40 on a 60x50 client
-                    ' area, the radius becomes 30, then 25.
-                    If bgj > Me.ClientRectangle.Width / 2 Then
-                        r = DoubleToInt(Me.ClientRectangle.Width / 2)
-                    Else
-                        r = bgj
-                    End If
+        CONVERTER
 
-                    If r > Me.ClientRectangle.Height / 2 Then
-                        r = DoubleToInt(Me.ClientRectangle.Height / 2)
-                    End If
-
-                    Return r
-            End Select
-        End Get
-    End Property
-
-    Public Sub New()
+        '* Colonne della tabella GRID.
+        GRID_COLS_HEADER
+        GRID_ROWS_HEADER
+        GRID_COL_VAR
+        GRID_ROW_VAR
+        GRID_DOT_COLOR_VAR
+        CALLBACK_FUNC
+    End Enum
 
 
-        bgm()
-        bgn()
-    End Sub
+    ''' <summary> Enum che contiene TUTTE le colonne di TUTTE le liste </summary>
+    ''' <remarks> Contiene tutte le costanti che servono all'esterno per specificare le colonne </remarks>
+    Public Enum DiagColumn
+
+        ''' <summary>
+        ''' As with TableColumn, members are numbered implicitly and their order fixes their values.
+        ''' </summary>
+        NOMEID = 0
+
+        OFFSET
+
+        CURRENT_STATUS_OFFSET
+
+        LOG_BOOK_OFFSET
+
+        TIPO
+        SEGNO
+        OPERATORE
+        MODO
+        LEN
+        DEFAULT_VALUE
+
+        VECTOR_MAP
+
+        CONVERTER
+
+        AZIONE
+
+    End Enum
+
+#End Region
+
+#Region "Variables"
+    '* Opzioni globali del programma.
+    Public my_cyleza_options As CyleZaOptions
+    '* Sottocartella lingua corrente del programma.
+    Public my_lang_subset As String = ""
+    '* Dati per il comm_lib.
+    Public my_prog_data() As Byte
+    Public my_ucf2_data() As Byte
+    '* Oggetto del programma.
+    Public my_ecu_update_manager As EcuUpdateManager
+    '* Titolo della Calibra.
+    Public my_calibra_title As String = ""
+    '* Informazioni sul firmware caricato (diag o app regio).
+    Public my_fw_info As CALRIMEX.FirmwareInfo = New CALRIMEX.FirmwareInfo()
+
+    '* Flag usato quando: 
+    '   - partita la cailbra (su tutti i canali); 
+    '   - al termine della cablibra principale del canale RSA; 
+    '   - al termine della sequenza speciale Taltanor che prevede scambio di informazioni di calibrazione.    
+    '* In questi caso il flag è a True: in tale forma im modo tale che:
+    '   - al caricamento della calibra venga letto LR_ISO solo dal canale RSA e vengano copiate le informazione
+    '     utili lettwe dagli altri canali.
+    Public force_reload_current_config As Boolean = True
+
+    ''' <summary> Indica se sono connesso all'hardware tramite: LC01 (oppure CL02) </summary>
+    Public UseLC01 As Boolean = False
+#End Region
+
+#Region "Screen Proportions"
+
+    '* DPI default e' 96. Le due seguenti variabili indicano il rapporto tra il DPI attuale e quello di default: 96
+    Public ApproxDpiRatioX As Double = 1.0
     ''' <summary>
-    ''' SupportsTransparentBackColor must be set before bgn assigns Color.Transparent to the base
-    ''' BackColor, because Control rejects a transparent back color without it. Keep bgm ahead of
-    ''' bgn.
+    ''' Ratio of the current DPI to 96. For example, 144 DPI gives 1.5, and 1.0 means no scaling.
     ''' </summary>
-    Private Sub bgm()
-        Me.SetStyle(ControlStyles.DoubleBuffer, True)
-        Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
-        Me.SetStyle(ControlStyles.ResizeRedraw, True)
-        Me.SetStyle(ControlStyles.UserPaint, True)
-        Me.SetStyle(ControlStyles.SupportsTransparentBackColor, True)
-    End Sub
+    Public ApproxDpiRatioY As Double = 1.0
+#End Region
 
-    Private Sub bgn()
-        Me.SuspendLayout()
-        ' The base back color stays transparent. The shadowed BackColor only feeds the gradient
-        ' brush, so code that reads BackColor through a Control reference sees Transparent.
-        MyBase.BackColor = Color.Transparent
-        Me.BorderStyle = BorderStyle.None
-        Me.ResumeLayout(False)
-    End Sub
+#Region "Variabili di Config"
 
-    Protected Overrides Sub OnPaintBackground(ByVal e As System.Windows.Forms.PaintEventArgs)
-        MyBase.OnPaintBackground(e)
+    ''' <summary> Lista con gli header delle colonne della tabella che dovranno resttare tutto all destra.
+    '''  <para> NB - La costante NOME_CONTROLLO e' definita in tag_Costanti e puo' cambiare a seconda delle 
+    '''         definizioni fatte in INI del programma </para>
+    ''' </summary>
+    Public ConfigNameList As List(Of String)
 
-        e.Graphics.SmoothingMode = SmoothingMode.AntiAlias
-        Dim gp As GraphicsPath = Me.GetPath()
+    ''' <summary> Gestore del config per cyleza </summary>
+    Public ConfigManager As ConfigManager_Ex
 
-        Dim r As Rectangle = Me.ClientRectangle
+#End Region
 
-        ' LinearGradientBrush throws on a rectangle with zero width or height, so an empty client
-        ' area is widened to 1 pixel.
-        If Me.ClientRectangle.Width = 0 Then
-            r.Width += 1
-        End If
-        If Me.ClientRectangle.Height = 0 Then
-            r.Height += 1
-        End If
+#Region "Global Object"
 
-        Dim b As LinearGradientBrush
+    Public ConverterReader As cConverterReader
+    Public myLC02 As LC02_exchanger = New LC02_exchanger(Nothing)
+    Public myLC01 As LC01.Exchanger = New LC01.Exchanger(Nothing)
+    Public max_User As UserSettings
+    Public max_Lang As UserLanguageXls
 
-        ' A brush with the same color at both ends gives a solid fill in BackColor.
-        If bgf = max_Comm.LinearGradientMode.None Then
-            b = New LinearGradientBrush(r, bgd, bgd, LinearGradientMode.Vertical)
+    Public lic As LicenseManager
+
+    Public copy_prop As max_CopyProp = New max_CopyProp
+
+    Public myHex As HexWarningUpgradeInfoChecker = New HexWarningUpgradeInfoChecker(My.Resources.dof)
+
+#End Region
+
+#Region "Liste"
+    '* Tabella convertitori.
+    Public cvList As tag_ConverterList
+    '* Tabella parametri controllo
+    Public cmList As tag_CONTROLLO_MAX_List
+    '* Tabella variabili diagnosi
+    Public cdList As tag_CONTROLLO_DIAG_List
+#End Region
+
+    ''' <summary>
+    ''' A caret must be created for a window before ShowCaret can display it.
+    ''' </summary>
+    Public Declare Function CreateCaret Lib "user32.dll" (ByVal hwnd As IntPtr, _
+                                                        ByVal hbmp As IntPtr, _
+                                                        ByVal width As Integer, _
+                                                        ByVal height As Integer) As Boolean
+
+    Public Declare Function ShowCaret Lib "user32.dll" (ByVal hwnd As IntPtr) As Boolean
+
+    Public DraggingFromForm As Form_VarList = Nothing
+    Public DesignCurrentForm As Form_Float = Nothing
+    '* Puntatore al controllo attivo.
+    Public DesignCurrentControl As Control = Nothing
+    '* Puntatore alla label del controllo attivo.
+    Public DesignCurrentControl_Label As Control = Nothing
+
+    Public DesignCurrentBar As MaxTabbedPanelBase
+    Public DesignCurrentMainPanel As Panel
+    Public DesignCurrentFixdPanel As CustomPanel
+    Public DesignCurrentFloatList As Form_FloatList
+
+    Public obj_Form_Advanced As Form_Advanced = New Form_Advanced
+    Public obj_Form_Diag As Form_Diagnosi_Editor = New Form_Diagnosi_Editor
+    Public obj_Form_Report As Form_Report = New Form_Report()
+    Public obj_Form_ObjProp As Form_ObjProp
+    Public obj_Form_Dep As Form_Dep
+    Public obj_Form_Common As Form_Common = New Form_Common()
+
+    Private Const SNAP_STEP As Integer = 4
+
+#Region "Common Functions"
+    '* Verifica se si trova al primo avvio.
+    Public Function FormLocationFirst(ByRef f As Form) As Boolean
+        ' True while Top is above 9000, meaning the form still lies near the FORM_STARTUP_TOP
+        ' placeholder of 10000 rather than at a position the user set.
+        If (f.Top > (FORM_STARTUP_TOP - 1000)) Then
+            Return True
         Else
-            ' The cast maps by numeric value onto System.Drawing.Drawing2D.LinearGradientMode.
-            b = New LinearGradientBrush(r, bgd, bge, CType(bgf, LinearGradientMode))
+            Return False
+        End If
+    End Function
+
+    Public Sub NewExchanger()
+        ' Only the exchanger for the link chosen by UseLC01 is replaced, and never while its
+        ' application is connected. The other exchanger is left as it is.
+        If UseLC01 Then
+            If myLC01.IsAppConnected Then Exit Sub
+            myLC01 = New LC01.Exchanger(Nothing)
+        Else
+            If myLC02.IsAppConnected Then Exit Sub
+            myLC02 = New LC02_exchanger(Nothing)
+        End If
+    End Sub
+
+    Public Sub SetupMaxBar(ByRef b As MaxTabbedPanelBase)
+        Dim col As Color = Color.FromArgb(65, 65, 65)
+
+        b.ButtonWidth = 160
+        b.ButtonHeight = 60
+
+        b.ButtonsSpace = 2
+        b.ButtonsBorderSize = 0
+        b.ButtonsBorderColor = Color.FromArgb(0, 0, 0)
+        b.ButtonsBackColor = Color.FromArgb(0, 36, 72)
+        b.InternalBorderColor = col
+        b.InternalBorderSize = 0
+        b.ButtonsPanelBackColor = col
+        b.ButtonsForeColor = Color.White
+
+        b.ButtonsCheckedBackColor = Color.FromArgb(255, 140, 0)
+        b.ButtonsMouseOverBackColor = Color.FromArgb(255, 140, 0)
+        b.ButtonsMouseDownBackColor = Color.FromArgb(255, 140, 0)
+
+        b.Visible = True
+        b.Dock = DockStyle.Fill
+
+        b.TitleBackColor = Color.White
+        b.TitleBackColor2 = Color.White
+
+
+        b.ButtonsFont = New Drawing.Font("Calibri", 11, FontStyle.Bold, GraphicsUnit.Point)
+        b.ButtonsImageAlign = ContentAlignment.TopCenter
+        b.ButtonsTextAlign = ContentAlignment.TopCenter
+
+        b.ButtonsTextImageRelation = TextImageRelation.ImageAboveText
+
+        b.TitlePanelVisible = False
+
+        Exit Sub ' Non aggiungere altro.
+    End Sub
+
+    Public Sub ELogAdd(ByVal msg As String)
+        '* Metto in append il messaggio al file.
+        Dim s2 As String = ""
+        ' The whole log is read, the file deleted and then rewritten on every call, so each call
+        ' costs time in proportion to the log size. Entries are separated by CRLF and the last
+        ' entry has no trailing newline.
+        If System.IO.File.Exists(LOG_FILE) Then
+            s2 = System.IO.File.ReadAllText(LOG_FILE) & vbCrLf
+            System.IO.File.Delete(LOG_FILE)
         End If
 
-        e.Graphics.FillPath(b, gp)
+        Dim dtf As String
+        Dim dts As DateTime
+        dts = DateTime.Now
+        ' FILE_DATE_FORMAT starts with a space and stops at minutes, so entries written in the
+        ' same minute carry the same stamp.
+        dtf = dts.ToString(FILE_DATE_FORMAT)
 
-        b.Dispose()
-
-        Select Case Me.bgg
-            Case System.Windows.Forms.BorderStyle.FixedSingle
-                Dim p As New Pen(bgh, bgi)
-                e.Graphics.DrawPath(p, gp)
-                p.Dispose()
-            Case System.Windows.Forms.BorderStyle.Fixed3D
-                DrawBorder3D(e.Graphics, Me.ClientRectangle)
-            Case System.Windows.Forms.BorderStyle.None
-        End Select
-        b.Dispose()
-        gp.Dispose()
+        s2 = s2 & dtf & vbTab & vbTab & msg
+        System.IO.File.WriteAllText(LOG_FILE, s2)
     End Sub
-    ''' <summary>
-    ''' The right and bottom edges use Width and Height as coordinates, so the rectangle must start
-    ''' at 0,0, as ClientRectangle does. The dark pair is drawn on the top and left and the light
-    ''' pair on the bottom and right, which gives a sunken look.
-    ''' </summary>
-    Public Shared Sub DrawBorder3D(ByVal graphics As Graphics, ByVal rectangle As Rectangle)
 
-        ' Anti-aliasing is turned off for crisp 1-pixel lines. This stays in effect on the
-        ' Graphics after the call.
-        graphics.SmoothingMode = SmoothingMode.Default
-
-        graphics.DrawLine(SystemPens.ControlDark, rectangle.X, rectangle.Y, rectangle.Width - 1, rectangle.Y)
-        graphics.DrawLine(SystemPens.ControlDark, rectangle.X, rectangle.Y, rectangle.X, rectangle.Height - 1)
-        graphics.DrawLine(SystemPens.ControlDarkDark, rectangle.X + 1, rectangle.Y + 1, rectangle.Width - 1, rectangle.Y + 1)
-        graphics.DrawLine(SystemPens.ControlDarkDark, rectangle.X + 1, rectangle.Y + 1, rectangle.X + 1, rectangle.Height - 1)
-        graphics.DrawLine(SystemPens.ControlLight, rectangle.X + 1, rectangle.Height - 2, rectangle.Width - 2, rectangle.Height - 2)
-        graphics.DrawLine(SystemPens.ControlLight, rectangle.Width - 2, rectangle.Y + 1, rectangle.Width - 2, rectangle.Height - 2)
-        graphics.DrawLine(SystemPens.ControlLightLight, rectangle.X, rectangle.Height - 1, rectangle.Width - 1, rectangle.Height - 1)
-        graphics.DrawLine(SystemPens.ControlLightLight, rectangle.Width - 1, rectangle.Y, rectangle.Width - 1, rectangle.Height - 1)
-
+    Public Sub Populate_Conv_List()
+        ConverterReader.Open()
+        cvList = ConverterReader.ToList()
     End Sub
-    ''' <summary>
-    ''' The shape is shared by the fill and the FixedSingle border, so both follow the same corners.
-    ''' </summary>
-    Protected Function GetPath() As GraphicsPath
-        Dim gp As New GraphicsPath
 
-        ' The 3D border is drawn as square lines, so the fill stays rectangular to match it.
-        If bgg = BorderStyle.Fixed3D Then
-            gp.AddRectangle(Me.ClientRectangle)
-            Return gp
-        End If
+    Public Sub Populate_Ecu_Lists()
+        ConfigManager.Convertitori = cvList
+        cmList = ConfigManager.ToControlloMaxList()
+        cdList = ConfigManager.ToControlloDiagList()
+    End Sub
 
-        Try
-            Dim r As Integer = 0
-            Dim rect As Rectangle = Me.ClientRectangle
-            Dim d As Integer = 0
-
-            Select Case Me.bgg
-                Case BorderStyle.FixedSingle
-                    ' A pen is centred on the path, so a wide border is inset by half its width to
-                    ' keep the stroke inside the control. BorderWidth 5 gives an inset of 2.
-                    If bgi > 1 Then
-                        d = DoubleToInt(Me.BorderWidth / 2)
-                    End If
-                    r = Me.Radius
-                Case BorderStyle.None
-                    r = Me.Radius
-                Case BorderStyle.Fixed3D
+    Public Function Decripta_File(ByRef nome As String) As Boolean
+        ' EndsWith is case-sensitive, so a name ending in ".CAL" is still sent to Decrypt.
+        If Not nome.EndsWith(".cal") Then
+            Dim cr As Crypto.Crypto = New Crypto.Crypto(TEMP_FOLDER)
+            Dim errz As Integer = cr.Decrypt(nome)
+            ' Decrypt results: negative means an invalid file, 0 means success, and any positive
+            ' value is a decryption error. A message box is shown for each failure.
+            Select Case errz
+                Case Is < 0
+                    MsgBox("File not valid", MsgBoxStyle.Critical, PROGRAM_NAME)
+                    Decripta_File = False
+                Case 0
+                    ' nome is ByRef, so the caller's variable now ends in ".cal". Calling again
+                    ' with it returns True without decrypting again.
+                    nome = nome & ".cal"
+                    Decripta_File = True
+                Case Else
+                    MsgBox("File Decryption Error !", MsgBoxStyle.Critical, PROGRAM_NAME)
+                    Decripta_File = False
             End Select
-            If r = 0 Then
-                gp.AddRectangle(Rectangle.Inflate(rect, 0 - d, 0 - d))
-            Else
-                Dim ex As Integer = rect.Width - 1 - d
-                Dim ey As Integer = rect.Height - 1 - d
-                ' A corner left out of CurveMode gets a 1-pixel arc, which renders as a square
-                ' corner while the figure stays one continuous path.
-                Dim ww As Integer = 1
+        Else
+            Decripta_File = True
+        End If
 
-                If (bgk And CornerCurveMode.TopRight) <> 0 Then
-                    ww = r * 2
-                Else
-                    ww = 1
-                End If
-                ' The arcs run clockwise from top-right to top-left, and CloseFigure joins them
-                ' with straight edges.
-                gp.AddArc(ex - ww, d, ww, ww, 270, 90)
+    End Function
 
-                If (bgk And CornerCurveMode.BottomRight) <> 0 Then
-                    ww = r * 2
-                Else
-                    ww = 1
-                End If
-                gp.AddArc(ex - ww, ey - ww, ww, ww, 0, 90)
+    Public Function AddRootTagToXmlFile(ByVal nome As String) As String
+        ' A blank or whitespace-only name returns "". This is the same value returned on any read
+        ' or write failure, so callers test for "".
+        If (nome.Trim = "") Then Return ""
 
-                If (bgk And CornerCurveMode.BottomLeft) <> 0 Then
-                    ww = r * 2
-                Else
-                    ww = 1
-                End If
-                gp.AddArc(d, ey - ww, ww, ww, 90, 90)
+        ' Work is done on a copy at "<name>.temp" beside the original, so the source file is never
+        ' modified.
+        Dim s2 = nome & ".temp"
+        Try
+            FileCopy(nome, s2)
+            Dim s1 As String
+            s1 = IO.File.ReadAllText(s2)
 
-                If (bgk And CornerCurveMode.TopLeft) <> 0 Then
-                    ww = r * 2
-                Else
-                    ww = 1
-                End If
-                gp.AddArc(d, d, ww, ww, 180, 90)
+            ' Wrapping in one <Root> element lets a file with several top-level elements load as a
+            ' single XML document.
+            s1 = "<Root>" & s1 & "</Root>"
 
-                gp.CloseFigure()
-            End If
+            IO.File.WriteAllText(s2, s1)
+
+            AddRootTagToXmlFile = s2
         Catch ex As Exception
-            ' If the path cannot be built, the control falls back to the full client rectangle.
-            gp.AddRectangle(Me.ClientRectangle)
+            MessageBox.Show("Error reading the file: " & ex.Message)
+            AddRootTagToXmlFile = ""
         End Try
-
-        Return gp
     End Function
 
-    ''' <summary>
-    ''' VB's "/" always yields a Double, so this floors halves back to pixels: 7 / 2 = 3.5 becomes
-    ''' 3. The value goes through its string form before flooring.
-    ''' </summary>
-    Public Shared Function DoubleToInt(ByVal value As Double) As Integer
-        Return Decimal.ToInt32(Decimal.Floor(Decimal.Parse(value.ToString)))
+    '* Torna le coordinate {c}, del punto più vicino con coord/4/4+2.
+    Public Function SnapCoord(ByVal c As Integer) As Integer
+        ' Returns the middle of the 4-pixel cell that holds c, not the nearest grid point: 12, 13,
+        ' 14 and 15 all give 14, and 16 gives 18. Integer division truncates toward zero, so -3
+        ' gives 2. SNAP_STEP / 2 is a Double (2.0), so the sum is converted back to Integer.
+        Return (c \ SNAP_STEP * SNAP_STEP + SNAP_STEP / 2)
     End Function
-End Class
 
-Public Class Form_Calibra_Horiz
-    Inherits Form_Calibra_Base
+    Public Function SnapPoint(ByVal p As Point) As Point
+        ' Uses the same cell-centre rule as SnapCoord on each axis. For example, (13, 7) becomes
+        ' (14, 6). Point is a structure, so the caller's value is not changed.
+        p.X = (p.X \ SNAP_STEP * SNAP_STEP + SNAP_STEP / 2)
+        p.Y = (p.Y \ SNAP_STEP * SNAP_STEP + SNAP_STEP / 2)
+        Return p
+    End Function
 
-    Private horizontalBar As MaxTabbedPanelHoriz
+    Public Sub AddControlPlusCorrectBounds(ByRef container As Control, ByRef obj As Control)
+        If IsNothing(obj) Then Exit Sub
 
-    Sub New(ByVal load_ecu_content As Boolean, ByRef current_ecu_content() As Byte)
-        MyBase.New(load_ecu_content, current_ecu_content, True)
+        '* Si esegue sempre il controllo sui perimetri prima di inserire qualsiasi 
+        '* componente nel pannello.
 
-        horizontalBar = New MaxTabbedPanelHoriz
-        Common.SetupMaxBar(horizontalBar)
-        horizontalBar.PanelSplitter.Panel1Collapsed = False
-        horizontalBar.PanelSplitter.Panel1MinSize = 0
-        ' Fixing Panel1 keeps the button strip's height when the form resizes, and MinSize 0 lets
-        ' it shrink to nothing.
-        horizontalBar.PanelSplitter.FixedPanel = FixedPanel.Panel1
-        horizontalBar.PanelSplitter.IsSplitterFixed = True
-        Me.pnlMain.Controls.Add(horizontalBar)
-        ' The content panel starts just below the button strip. For example, ButtonHeight 24,
-        ' ButtonsSpace 2, ButtonsBorderSize 1 and InternalBorderSize 1 give 24 + 4 + 2 + 2 = 32.
-        Me.flpCalibraCommand.Top = horizontalBar.ButtonHeight + horizontalBar.ButtonsSpace * 2 + horizontalBar.ButtonsBorderSize * 2 + horizontalBar.InternalBorderSize * 2
+        Dim r As New Rectangle(obj.Left, obj.Top, obj.Width, obj.Height)
+        If (r <> New Rectangle(obj.Left, obj.Top, obj.Width, obj.Height)) Then
+            obj.SetBounds(r.Left, r.Top, r.Width, r.Height)
+        End If
 
-        IsHorizontal = True
-        Barra = horizontalBar
+        obj.BringToFront()
+
+        ' The control is added after BringToFront, so it ends up on top among the container's
+        ' controls.
+        container.Controls.Add(obj)
+
+        Dim m As maxObjG = New maxObjG(obj.Name)
+        If m.IsTable And Not m.IsEtichetta Then
+            ' Runs only for tables that are not labels. The container must sit exactly five
+            ' parents below a MaxTabbedPanelBase; any other nesting makes DirectCast throw.
+            DirectCast(obj, CustomGrid).SetSelectedBarKey(DirectCast(container.Parent.Parent.Parent.Parent.Parent, MaxTabbedPanelBase).SelectedKey)
+        End If
     End Sub
 
-End Class
+#End Region
 
-Public Class Form_Design_Ex
-    Inherits Form_Design_Base
+    ''' <summary> Funzione ricorsiva che torna tutti i controlli max che hanno un dato nome ID. Li cerca in fixed (se esiste) ,
+    '''           main e tutte le finestre precedenti.</summary>
+    Public Function TrovaControlliMax(ByRef panel_main As Panel, ByRef panel_fixed As Panel, ByRef float_list As Form_FloatList,
+                                 ByVal nome_controllo As String) As List(Of Control)
+        ' Search order is main panel, then fixed panel, then each floating window in list order.
+        ' Matches at every depth are included, and the result is empty when nothing matches.
+        ' panel_main and float_list must not be Nothing; only panel_fixed may be.
+        Dim ctrls_out() As Control
+        Dim result As New List(Of Control)
 
-    Private verticalBar As MaxTabbedPanelVert
+        '* Ricerco ricorsivamente i controlli 
+        ctrls_out = panel_main.Controls.Find(nome_controllo, True)
 
-    Sub New()
-        MyBase.New(False)
+        result.AddRange(ctrls_out)
 
-        verticalBar = New MaxTabbedPanelVert
-        Common.SetupMaxBar(verticalBar)
-        ' The vertical bar shows only its button column, with no upper panel.
-        verticalBar.PanelSplitter.Panel1Collapsed = True
-        Me.pnl_top.Controls.Add(verticalBar)
-        Me.pnl_mode.Top = Me.pnl_top.Width - Me.pnl_mode.Width - Me.pnl_mode.Left - 1
-        MaxBar1 = verticalBar
+        If (Not IsNothing(panel_fixed)) Then
+            '* Ricerco ricorsivamente i controlli 
+            ctrls_out = panel_fixed.Controls.Find(nome_controllo, True)
+
+            result.AddRange(ctrls_out)
+        End If
+
+        For k As Integer = 0 To float_list.Windows.Count - 1
+            '* Ricerco ricorsivamente i controlli 
+            ctrls_out = float_list.Windows(k).objs.Controls.Find(nome_controllo, True)
+
+            result.AddRange(ctrls_out)
+        Next
+
+        Return result
+    End Function
+
+
+End Module
+
+#Region "class tag_ActiveControl"
+
+Public Class tag_ActiveControl
+
+    Private Dim_ObjG As maxObjG
+
+    Private Dim_NomeId As String
+    Private Dim_ActiveMode As ActiveModeEnum
+    Private Dim_Operatore As Byte
+    Private Dim_Travasato As Boolean = False
+    '* Proprieta'
+    Public CurrentControl As Control
+
+    '* Costruttore
+    Public Sub New(ByRef cm_list As tag_CONTROLLO_MAX_List, ByRef c As Control, o As maxObjG, nome_id As String,
+                   active_mode As ActiveModeEnum)
+        CurrentControl = c
+        Me.Dim_ObjG = o
+        Me.Dim_NomeId = nome_id
+        Me.Dim_ActiveMode = active_mode
+
+        ' If nome_id is not in cm_list, Operatore stays 0.
+        Dim k As Integer = cm_list.SearchIndexWithOffset(nome_id)
+        If (k <> -1) Then
+            Dim rc As tag_CONTROLLO_MAX = cm_list.Items(k)
+
+            Dim_Operatore = rc.Operatore
+        End If
+
     End Sub
 
+    Public Property Travasato As Boolean
+        Get
+            Return Dim_Travasato
+        End Get
+        Set(ByVal value As Boolean)
+            Dim_Travasato = value
+        End Set
+    End Property
+
+
+    ''' <summary> Proprieta' che definisce la variabile associata 
+    '''    <para> Es.: LOAD_RX_CTLSTS.CLLTCHCTL.BIT5 </para></summary>
+    Public ReadOnly Property NomeId As String
+        Get
+            Return Dim_NomeId
+        End Get
+    End Property
+
+    Public ReadOnly Property Operatore As Byte
+        Get
+            Return Dim_Operatore
+        End Get
+    End Property
+
+    Public ReadOnly Property ParentName As String
+        Get
+            ' Throws if CurrentControl has no parent.
+            Return CurrentControl.Parent.Name
+        End Get
+    End Property
+
+    Public ReadOnly Property ActiveMode As ActiveModeEnum
+        Get
+            Return Dim_ActiveMode
+        End Get
+    End Property
+
+    Public ReadOnly Property ObjG As maxObjG
+        Get
+            Return Dim_ObjG
+        End Get
+    End Property
+
 End Class
-Public Class Form_Design_Horiz
-    Inherits Form_Design_Base
 
-    Private horizontalBar As MaxTabbedPanelHoriz
-
-    Sub New()
-        MyBase.New(True)
-
-
-        horizontalBar = New MaxTabbedPanelHoriz
-        Common.SetupMaxBar(horizontalBar)
-        horizontalBar.PanelSplitter.Panel1Collapsed = False
-        horizontalBar.PanelSplitter.Panel1MinSize = 0
-        horizontalBar.PanelSplitter.FixedPanel = FixedPanel.Panel1
-        horizontalBar.PanelSplitter.IsSplitterFixed = False
-        Me.pnl_top.Controls.Add(horizontalBar)
-        Me.pnl_mode.Top = horizontalBar.ButtonHeight + horizontalBar.ButtonsSpace * 2 + horizontalBar.ButtonsBorderSize * 2 + Me.pnl_top.Width - Me.pnl_mode.Width - Me.pnl_mode.Left - 1
-        MaxBar1 = horizontalBar
-
-    End Sub
-
-End Class
+#End Region

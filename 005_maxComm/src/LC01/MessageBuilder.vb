@@ -1,263 +1,247 @@
 Namespace LC01
+''' <summary>
+''' Holds the last built frame with the command it belongs to and the total reply length expected.
+''' Each build call replaces all three.
+''' </summary>
+Public Class MessageBuilder
+
+    '// BOOT --------------------------------------------------------------------
+
+    Public Enum BootCmd As Byte
+        _NONE___________ = 0
+        START_DOWNLOAD__ = 64
+        DOWNLOAD________ = 65
+        DOWNLOAD_VECT___ = 66
+        STOP_DOWNLOAD___ = 67
+    End Enum
+
+    '// Private member
+
+    Private _command_name As CommandNames = CommandNames.NONE
+    Private _bytes_to_rx As UShort = 0
+    Private _data As New List(Of Byte)     ' byte string to transmit
+
+    '// Methods
+
+    Public Sub Reset()
+        _command_name = CommandNames.NONE
+        _bytes_to_rx = 0
+        _data.Clear()
+    End Sub
+
+    Public ReadOnly Property CommandName As Byte
+        Get
+            Return CType(_command_name, Byte)
+        End Get
+    End Property
     ''' <summary>
-    ''' Builds one request in Data: the command code first, then its arguments. Command sends Data
-    ''' as it is.
+    ''' Only the low byte is returned, so expected reply lengths must stay at or below 255.
     ''' </summary>
-    Public Class MessageBuilder
-        Dim bytesToReadCount As Integer
-        Dim position As Integer
-        Dim commandCode As Commands.CommandNames
-        Dim buffer As List(Of Byte) = New List(Of Byte)
-        Public ReadOnly Property Data() As List(Of Byte)
-            Get
-                Return buffer
-            End Get
-        End Property
-
-        Public Property BytesToRead() As Integer
-
-            Get
-
-                Return bytesToReadCount
-
-            End Get
-
-            Set(ByVal Value As Integer)
-
-                bytesToReadCount = Value
-
-            End Set
-
-        End Property
-
-        Public ReadOnly Property CommandName() As Commands.CommandNames
-
-            Get
-
-                Return commandCode
-
-            End Get
-
-        End Property
-
-        Public Sub Reset()
-
-            position = 0
-            bytesToReadCount = 0
-            buffer.Clear()
-
-        End Sub
-
-        ''' <summary>
-        ''' Each pass reads the 16-bit value at byte offset 2*i of the buffer built so far and
-        ''' appends it back as one byte. A value above 255 throws. num_data 0 leaves the buffer
-        ''' unchanged. Returns the new byte count.
-        ''' </summary>
-        Public Function AssembleMessage(num_data As Integer) As Integer
-
-            Dim i As Integer
-
-            ' Append data bytes to the header
-            For i = 0 To num_data - 1
-
-                buffer.Add(CommonLib.MyBuffer.GetUShort(Data.ToArray, 2 * i))
-
-            Next
-
-            Return buffer.Count
-
-        End Function
-
-
-        ''' <summary>
-        ''' Use this routine.
-        ''' </summary>
-        ''' <param name="c"></param>
-        ''' <remarks></remarks>
-        Sub BuildMessage(c As Commands.CommandNames)
-            ' Appends without clearing. The buffer is emptied only by Reset, which Command calls
-            ' once a reply is complete. The code is kept so the checker knows which command the
-            ' reply answers.
-            commandCode = c
-            ' Add command code
-            buffer.Add(c)
-        End Sub
-
-#Region "LC01"
-
-        Sub BOOT_BuildStartDownload(start_addr As UShort, stop_addr As UShort, pc As UShort)
-
-            Dim i As Integer
-
-            ' The start, stop and execute addresses follow as two big-endian bytes each, e.g.
-            ' &H1234 gives 12 34.
-            BuildMessage(Commands.CommandNames.CMD_UART_CMD_BOOT_START_DOWNLOAD)
-
-            ' Download start address
-            Data.AddRange(ConvToBuffer(start_addr))
-
-            ' Download stop address
-            Data.AddRange(ConvToBuffer(stop_addr))
-
-            ' Start execute address
-            Data.AddRange(ConvToBuffer(pc))
-
-            ' The settings block is appended three times in identical form.
-            For i = 0 To 2
-
-                Data.Add(81)
-                Data.Add(Commands.BOOT_BAUDRATE_VALUE_9600_DEFAULT.BPS_H)
-                Data.Add(Commands.BOOT_BAUDRATE_VALUE_9600_DEFAULT.BPS_L)
-
-                Data.Add(83)
-                Data.Add(Commands.BOOT_NUM_STOP_BITS_VALUE_2_DEFAULT.NBITS)
-
-                Data.Add(87)
-                Data.Add(Commands.BOOT_NUM_PARITY_BITS_VALUE_NONE_DEFAULT.PAR)
-
-                Data.Add(85)
-                Data.Add(Commands.BOOT_TIMEOUT_RX_UART_VALUE_500MSEC_DEFAULT.TOUT_H)
-                Data.Add(Commands.BOOT_TIMEOUT_RX_UART_VALUE_500MSEC_DEFAULT.TOUT_L)
-
-                Data.Add(Commands.BOOT_ADDR_CMD_PAGE_TRANSFER.CMD)
-                Data.Add(Commands.BOOT_ADDR_CMD_PAGE_TRANSFER.PT0)
-                Data.Add(Commands.BOOT_ADDR_CMD_PAGE_TRANSFER.PT1)
-                Data.Add(Commands.BOOT_ADDR_CMD_PAGE_TRANSFER.PT2)
-                Data.Add(Commands.BOOT_ADDR_CMD_PAGE_TRANSFER.PT3)
-
-                Data.Add(Commands.BOOT_ADDR_CMD_PAGE_TRANSFER_ACCESS.CMD)
-
-                Data.Add(Commands.BOOT_ADDR_UART_UART_DISABLE.CMD_ANS)
-                Data.Add(Commands.BOOT_ADDR_UART_UART_DISABLE.EXEC_OK)
-
-                Data.Add(Commands.BOOT_ADDR_CMD_UART_DISABLE_SAVE.CMD_ANS)
-                Data.Add(Commands.BOOT_ADDR_CMD_UART_DISABLE_SAVE.EXEC_OK)
-
-                Data.Add(Commands.BOOT_ADDR_CMD_EEPROM_ERASE.CMD)
-                Data.Add(Commands.BOOT_ADDR_CMD_EEPROM_ERASE.PAGE_0)
-
-                Data.Add(Commands.BOOT_ADDR_CMD_EEPROM_ERASE_ACCESS.CMD)
-
-                Data.Add(Commands.BOOT_ADDR_UART_UART_REQ_ENABLE.CMD_ANS)
-                Data.Add(Commands.BOOT_ADDR_UART_UART_REQ_ENABLE.EXEC_OK)
-
-                Data.Add(Commands.BOOT_ADDR_CMD_UART_REQ_SAVE.CMD_ANS)
-                Data.Add(Commands.BOOT_ADDR_CMD_UART_REQ_SAVE.EXEC_OK)
-
-            Next
-
-            AssembleMessage(0)
-
-        End Sub
-
-        Sub BOOT_BuildDownload(write_addr As UShort, b_data As Byte())
-
-            Dim i As Integer
-
-            BuildMessage(Commands.CommandNames.CMD_UART_CMD_BOOT_DOWNLOAD)
-
-            ' Sector address to write to
-            Data.AddRange(ConvToBuffer(write_addr))
-
-            ' Data buffer
-            If b_data IsNot Nothing Then
-                For i = 0 To b_data.Length - 1
-
-                    Data.Add(b_data(i))
-
-                Next
-            End If
-
-            ' The word count is rounded up, e.g. 5 data bytes give 3. The division yields a Double
-            ' that is exact because the count is made even first.
-            Dim manips = b_data.Length
-            AssembleMessage(If(manips Mod 2 = 0, manips, manips + 1) / 2)
-
-        End Sub
-
-        Sub BOOT_BuildDownloadVect(b_data As Byte())
-
-            Dim i As Integer
-
-            BuildMessage(Commands.CommandNames.CMD_UART_CMD_BOOT_DW_VECT)
-
-            ' Data buffer
-            If b_data IsNot Nothing Then
-                For i = 0 To b_data.Length - 1
-
-                    Data.Add(b_data(i))
-
-                Next
-            End If
-
-            Dim manips = b_data.Length
-            AssembleMessage(If(manips Mod 2 = 0, manips, manips + 1) / 2)
-
-        End Sub
-
-        Sub BOOT_BuildStopDownload(checksum As UInteger)
-
-            BuildMessage(Commands.CommandNames.CMD_UART_CMD_BOOT_STOP_DOWNLOAD)
-
-            ' Checksum
-            Data.Add(checksum)
-
-            AssembleMessage(0)
-
-        End Sub
-
-#End Region
-
-#Region "Default App"
-
-        Sub BuildMessageReadPar(par_code As Byte)
-
-            BuildMessage(Commands.CommandNames.CMD_UART_APP_READ_PARAM)
-
-            ' Command data
-            Data.Add(par_code)
-
-            AssembleMessage(1)
-
-        End Sub
-
-        Sub BuildMessageReadVar(var_code As Byte, num As Byte)
-
-            BuildMessage(Commands.CommandNames.CMD_UART_APP_READ_VAR)
-
-            ' Command data
-            Data.Add(var_code)
-            Data.Add(num)
-
-            AssembleMessage(2)
-
-        End Sub
-
-        Sub BuildMessageWritePar(index As Byte, value As Byte)
-
-            BuildMessage(Commands.CommandNames.CMD_UART_APP_WRITE_PARAM)
-
-            ' Command data
-            Data.Add(index)
-            Data.Add(value)
-
-            AssembleMessage(2)
-
-        End Sub
-
-        Sub BuildMessageWriteVar(index As Byte, value As Byte)
-
-            BuildMessage(Commands.CommandNames.CMD_UART_APP_WRITE_VAR)
-
-            ' Command data
-            Data.Add(index)
-            Data.Add(value)
-
-            AssembleMessage(2)
-
-        End Sub
-
-#End Region
-
-    End Class
+    Public ReadOnly Property BytesToRead As Byte
+        Get
+            Return CType(_bytes_to_rx, Byte)
+        End Get
+    End Property
+    Public ReadOnly Property Data As List(Of Byte)
+        Get
+            Return _data
+        End Get
+    End Property
+
+    '// Public methods to build the messages
+
+    Public Sub BuildMessageReadPar(ByVal index As Byte)
+        Const len As Integer = 2
+
+        ' The first byte is the total frame length including the two CRC bytes: three bytes here
+        ' plus CRC gives 5.
+        Dim read_par() As Byte = {5, 1, index}
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.READ_PAR
+        ' A reply is 2 header bytes, the data, then 2 CRC bytes, so READ_PAR expects 6 bytes.
+        ' MessageChecker strips the same 4 bytes.
+        _bytes_to_rx = len + 4
+
+        '// build the message
+        _data.Clear()
+        _data.AddRange(read_par)
+
+        '// add the crc to the message
+        _data.AddRange((New CommonLib.Checksum.CRC_16_IBM).ComputeBytes(_data.ToArray, _data.Count, True))
+    End Sub
+
+    Public Sub BuildMessageReadVar(ByVal index As Byte, ByVal num As Byte)
+        ' Keep num at or below 250, or the expected length (num + 5) no longer fits BytesToRead.
+        Dim len As Integer = 1 + num
+
+        ' 4 bytes plus CRC gives the leading 6.
+        Dim read_var() As Byte = {6, 5, index, num}
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.READ_VAR
+        _bytes_to_rx = len + 4
+
+        '// build the message
+        _data.Clear()
+        _data.AddRange(read_var)
+
+        '// add the crc to the message
+        _data.AddRange((New CommonLib.Checksum.CRC_16_IBM).ComputeBytes(_data.ToArray, _data.Count, True))
+    End Sub
+
+    Public Sub BuildMessageWritePar(ByVal index As Byte, ByVal value As Byte)
+        Const len As Integer = 1
+
+        ' 5 bytes plus CRC gives the leading 7.
+        Dim read_par() As Byte = {7, 2, index, 0, value}    ' 0 means I don't want feedback
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.WRITE_PAR
+        _bytes_to_rx = len + 4
+
+        '// build the message
+        _data.Clear()
+        _data.AddRange(read_par)
+
+        '// add the crc to the message
+        _data.AddRange((New CommonLib.Checksum.CRC_16_IBM).ComputeBytes(_data.ToArray, _data.Count, True))
+    End Sub
+
+    Public Sub BuildMessageWriteVar(ByVal index As Byte, ByVal value As Byte)
+        Const len As Integer = 1
+
+        Dim read_var() As Byte = {7, 6, index, 0, value}    ' 0 means I don't want feedback
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.WRITE_VAR
+        _bytes_to_rx = len + 4
+
+        '// build the message
+        _data.Clear()
+        _data.AddRange(read_var)
+
+        '// add the crc to the message
+        _data.AddRange((New CommonLib.Checksum.CRC_16_IBM).ComputeBytes(_data.ToArray, _data.Count, True))
+    End Sub
+
+    ''' <summary>
+    ''' A command not listed below leaves the frame as the CRC of nothing and expects a 4-byte
+    ''' reply.
+    ''' </summary>
+    Public Sub BuildMessage(ByVal command_name As CommandNames)
+        Dim msg() As Byte = {}
+        Dim len As Integer = 0
+
+        Select Case command_name
+            Case CommandNames.CONNECT
+                msg = {5, 9, 1} : len = 1
+            Case CommandNames.VERSION
+                ' The 11 data bytes give a 15-byte reply, which MessageChecker checks as &HF.
+                msg = {4, 7} : len = 11
+            Case CommandNames.RESET
+                msg = {4, 8} : len = 1
+
+        End Select
+
+        '// save the command name and the number of bytes to receive
+        _command_name = command_name
+        _bytes_to_rx = len + 4
+
+        '// build the message
+        _data.Clear()
+        _data.AddRange(msg)
+
+        '// add the crc to the message
+        _data.AddRange((New CommonLib.Checksum.CRC_16_IBM).ComputeBytes(_data.ToArray, _data.Count, True))
+    End Sub
+
+    '// BOOT methods
+
+    Public Sub BOOT_BuildStartDownload(ByVal start_addr As UShort, _
+                                       ByVal stop_addr As UShort, _
+                                       ByVal pc As UShort)
+        Const len As Integer = 5
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.BOOT_START_DOWNLOAD
+        ' Bootloader replies are always 5 bytes in total, so no header/CRC allowance is added
+        ' here.
+        _bytes_to_rx = len
+
+        '// build the message
+        _data.Clear()
+        ' 14 is 3 header bytes, 4 zero bytes, 6 address bytes and 1 checksum byte. &H40 matches
+        ' BootCmd.START_DOWNLOAD.
+        _data.AddRange(New Byte() {14, &H40, 1})
+        _data.AddRange(New Byte(3) {})
+        ' Addresses go high byte first.
+        _data.AddRange(New Byte() {CType(((start_addr >> 8) And 255), Byte), CType((start_addr And 255), Byte)})
+        _data.AddRange(New Byte() {CType(((stop_addr >> 8) And 255), Byte), CType((stop_addr And 255), Byte)})
+        _data.AddRange(New Byte() {CType(((pc >> 8) And 255), Byte), CType((pc And 255), Byte)})
+
+        '// add the checksum to the message
+        _data.Add(CommonLib.Checksum.Checksum_8.Compute(_data.ToArray, _data.Count))
+    End Sub
+
+    Public Sub BOOT_BuildDownload(ByVal write_addr As UShort, _
+                                  ByVal data() As Byte)
+        Const len As Integer = 5
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.BOOT_DOWNLOAD
+        _bytes_to_rx = len
+
+        '// build the message
+        Dim msg_len As Int32 = 6 + data.Length + 1
+        _data.Clear()
+        _data.AddRange(New Byte() {CType(msg_len, Byte), &H41, 1})
+        _data.AddRange(New Byte() {CType(((write_addr >> 8) And 255), Byte), CType((write_addr And 255), Byte)})
+        ' This byte holds the payload length only, without the header or checksum.
+        _data.Add(CType(data.Length, Byte))
+        _data.AddRange(data)
+
+        '// add the checksum to the message
+        _data.Add(CommonLib.Checksum.Checksum_8.Compute(_data.ToArray, _data.Count))
+    End Sub
+
+    Public Sub BOOT_BuildDownloadVect(ByVal data() As Byte)
+        Const len As Integer = 5
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.BOOT_DOWNLOAD_VECT
+        _bytes_to_rx = len
+
+        '// build the message
+        Dim msg_len As Int32 = 3 + 48 + 1
+
+        _data.Clear()
+        ' The length is fixed at 52, so data must be exactly 48 bytes or the length byte disagrees
+        ' with the frame.
+        _data.AddRange(New Byte() {CType(msg_len, Byte), &H42, 1})
+        _data.AddRange(data)
+
+        '// add the checksum to the message
+        _data.Add(CommonLib.Checksum.Checksum_8.Compute(_data.ToArray, _data.Count))
+    End Sub
+
+    Public Sub BOOT_BuildStopDownload(ByVal checksum As UShort)
+        Const len As Integer = 5
+
+        '// save the command name and the number of bytes to receive
+        _command_name = CommandNames.BOOT_STOP_DOWNLOAD
+        _bytes_to_rx = len
+
+        '// build the message
+        Dim msg_len As Int32 = 3 + 2 + 1
+        _data.Clear()
+        _data.AddRange(New Byte() {CType(msg_len, Byte), &H43, 1})
+        ' The image checksum goes high byte first, like the addresses.
+        _data.AddRange(New Byte() {CType(((checksum >> 8) And 255), Byte), CType((checksum And 255), Byte)})
+
+        '// add the checksum to the message
+        _data.Add(CommonLib.Checksum.Checksum_8.Compute(_data.ToArray, _data.Count))
+    End Sub
+
+End Class
 End Namespace
