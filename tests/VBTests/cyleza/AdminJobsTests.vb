@@ -55,7 +55,7 @@ Public Class AdminJobsTests
         End While
     End Sub
 
-    ''' <summary>J3: with power limits, the shipped parameter keeps its default inside its range.</summary>
+    ''' <summary>With power limits, the shipped parameter keeps its default inside its range.</summary>
     <Fact>
     Public Sub DeveloperMode_ShippedParameterGetsARangeThatHoldsItsDefault()
         InInstalledProgram(NameOf(ParameterRange))
@@ -70,7 +70,7 @@ Public Class AdminJobsTests
     End Sub
 
     ''' <summary>
-    ''' J4: closing the online calibration window, connected to the ECU stand-in (stubs/ecu), hides it
+    ''' Closing the online calibration window, connected to the ECU stand-in (stubs/ecu), hides it
     ''' once the window's scheduler has run the close.
     ''' </summary>
     <Fact>
@@ -106,7 +106,7 @@ Public Class AdminJobsTests
         Assert.True(f.Enabled)
     End Sub
 
-    ''' <summary>J5: DTC words handed in on the communication thread change the grid on the window's thread.</summary>
+    ''' <summary>DTC words handed in on the communication thread change the grid on the window's thread.</summary>
     <Fact>
     Public Sub EnumDiag_CodesFromTheCommunicationThreadAreDrawnOnTheWindowThread()
         InInstalledProgram(NameOf(DtcFromCommunicationThread))
@@ -128,7 +128,7 @@ Public Class AdminJobsTests
     End Sub
 
     ''' <summary>
-    ''' J10 edit current configuration: the editor lists the configuration's rows, and lists them
+    ''' Edit current configuration: the editor lists the configuration's rows, and lists them
     ''' again when the layout designer closes.
     ''' </summary>
     <Fact>
@@ -155,7 +155,7 @@ Public Class AdminJobsTests
         f.Close()
     End Sub
 
-    ''' <summary>J10 report: the last installed report against the current one, as the report writer makes both.</summary>
+    ''' <summary>Report: the last installed report against the current one, as the report writer makes both.</summary>
     <Fact>
     Public Sub ConfigReport_ComparesTheReportWriterTextsWithANewConfiguration()
         InInstalledProgram(NameOf(ConfigDiff))
@@ -170,7 +170,7 @@ Public Class AdminJobsTests
     End Sub
 
     ''' <summary>
-    ''' J10 configuration list: what New, Copy, Rename and Delete do through ConfigManager is what
+    ''' Configuration list: what New, Copy, Rename and Delete do through ConfigManager is what
     ''' the list shows, and Properties keeps the rate.
     ''' </summary>
     <Fact>
