@@ -1279,7 +1279,7 @@ Public Class Form_Common
     Private Sub MenuObjProperties_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuObjProperties.Click
         If Common.obj_Form_ObjProp.IsDisposed Then
             Common.obj_Form_ObjProp = New Form_ObjProp
-            bm.cmm(Common.DesignCurrentControl)
+            ObjectRows.ShowControlRows(Common.DesignCurrentControl)
         Else
             If Common.obj_Form_ObjProp.WindowState <> FormWindowState.Normal Then
                 Common.obj_Form_ObjProp.WindowState = FormWindowState.Normal
@@ -1328,10 +1328,10 @@ Public Class Form_Common
         If MsgBox(cb.djw(16319), MsgBoxStyle.Information + MsgBoxStyle.YesNo, max_Comm.Common.PROGRAM_NAME) = MsgBoxResult.Yes Then
             If Not Common.DesignCurrentControl Is Nothing Then
                 Dim panel_container As CustomPanel = CType(Common.DesignCurrentControl.Parent, CustomPanel)
-                bn.cns()
+                FieldDesigner.DeleteCurrentField()
                 panel_container.DeleteSelectedLines()
                 panel_container.DeleteSelectedObjs()
-                bn.cnx()
+                FieldDesigner.ClearDesignSelection()
             End If
         End If
     End Sub
@@ -1352,7 +1352,7 @@ Public Class Form_Common
                     End If
                 End If
             End With
-            bl.cmh(panel_container)
+            CaptionLabels.LinkToSelectedField(panel_container)
             MsgBox(cb.djw(16347), 64, max_Comm.Common.PROGRAM_NAME)
         End If
     End Sub

@@ -326,10 +326,10 @@ Public Partial Class Form_Design_Base
 
         If (chk_dep.Checked) Then
             Depender.OffAllDep()
-            bn.cnx()
+            FieldDesigner.ClearDesignSelection()
         Else
             Depender.LoadAllDep()
-            bn.cnx()
+            FieldDesigner.ClearDesignSelection()
 
         End If
     End Sub
@@ -365,7 +365,7 @@ Public Partial Class Form_Design_Base
                 Dim c2() As Control = ge2.ToControlloConEtichetta()
                 For Each ctl As Control In c2
                     AddControlPlusCorrectBounds(cpanel, ctl)
-                    bn.cnn(ctl)
+                    FieldDesigner.AttachDesignHandlers(ctl)
                 Next
 
             End If
@@ -382,7 +382,7 @@ Public Partial Class Form_Design_Base
 
 
     Private Sub PanelMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
-        bn.cnx()
+        FieldDesigner.ClearDesignSelection()
     End Sub
 
     Private Sub PanelMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
@@ -405,7 +405,7 @@ Public Partial Class Form_Design_Base
             Dim objects() As Control = newGE.ToPanelLabel(nome2.NomePanelLabel)
             For Each nuovo As Control In objects
                 AddControlPlusCorrectBounds(cpanel, nuovo)
-                bn.cnn(nuovo)
+                FieldDesigner.AttachDesignHandlers(nuovo)
             Next
         End If
 
@@ -465,7 +465,7 @@ Public Partial Class Form_Design_Base
 
         Next
 
-        bn.cnp(cpanel, p, index_to_be_toggled)
+        FieldDesigner.SelectNearest(cpanel, p, index_to_be_toggled)
 
     End Sub
 
@@ -490,7 +490,7 @@ Public Partial Class Form_Design_Base
                 AddHandler .MouseUp, AddressOf PanelMouseUp
                 AddHandler .RectSelectionEnd, AddressOf UpdateSelectedControls
                 For Each c As Control In .Controls
-                    bn.cnn(c)
+                    FieldDesigner.AttachDesignHandlers(c)
                 Next
             End With
         End If
@@ -548,7 +548,7 @@ Public Partial Class Form_Design_Base
             AddHandler TestPanel.MouseUp, AddressOf PanelMouseUp
             AddHandler TestPanel.RectSelectionEnd, AddressOf UpdateSelectedControls
             For Each c As Control In TestPanel.Controls
-                bn.cnn(c)
+                FieldDesigner.AttachDesignHandlers(c)
             Next
 
         End If
@@ -1029,7 +1029,7 @@ Public Partial Class Form_Design_Base
             obj_Form_ObjProp.WindowState = FormWindowState.Normal
         End If
 
-        bm.cmm(Common.DesignCurrentControl)
+        ObjectRows.ShowControlRows(Common.DesignCurrentControl)
 
         obj_Form_ObjProp.Show()
         obj_Form_ObjProp.Focus()
@@ -1568,7 +1568,7 @@ Public Partial Class Form_Design_Base
 
             If Not c2(i2) Is Nothing Then
                 AddControlPlusCorrectBounds(cp_, c2(i2))
-                bn.cnn(c2(i2))
+                FieldDesigner.AttachDesignHandlers(c2(i2))
             End If
 
         Next

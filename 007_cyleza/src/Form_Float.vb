@@ -82,7 +82,7 @@ Public Class Form_Float
             Case &HA1
                 If Me.EditMode Then
                     Common.DesignCurrentForm = Me
-                    bm.cml(Me)
+                    ObjectRows.ShowFormRows(Me)
                 End If
             Case &HA3
         End Select
@@ -133,11 +133,11 @@ Public Class Form_Float
     Private Sub Form_Float_MouseDown(sender As Object, e As MouseEventArgs) Handles MyBase.MouseDown
         If Not EditMode Then Exit Sub
         Common.DesignCurrentForm = Me
-        bm.cml(Me)
+        ObjectRows.ShowFormRows(Me)
     End Sub
     Public Sub objs_SetEditProp()
         For Each ctrl As Control In objs.Controls
-            bn.cnn(ctrl)
+            FieldDesigner.AttachDesignHandlers(ctrl)
         Next
     End Sub
     Private selectedctrl As Boolean = False
@@ -191,7 +191,7 @@ Public Class Form_Float
         Dim addedctrls() As Control = gctrl.ToControlloConEtichetta(DSrow, False, False)
         For Each ctr As Control In addedctrls
             Common.AddControlPlusCorrectBounds(sndr, ctr)
-            bn.cnn(ctr)
+            FieldDesigner.AttachDesignHandlers(ctr)
         Next
     End Sub
 
@@ -204,7 +204,7 @@ Public Class Form_Float
 
     Private Sub objs_MouseClick(sender As Object, e As MouseEventArgs) Handles objs.MouseClick
         If EditMode Then
-            bn.cnx()
+            FieldDesigner.ClearDesignSelection()
         End If
     End Sub
     Private Sub SetPanDrawProp()
@@ -371,6 +371,6 @@ Public Class Form_Float
             End If
         Next
         If pID < 0 Then Exit Sub
-        bn.cnq(objs.SelectedObjs(pID), New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
+        FieldDesigner.Field_MouseDown(objs.SelectedObjs(pID), New MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0))
     End Sub
 End Class

@@ -27,9 +27,9 @@ Module PanelClipboard
             End If
         Next
 
-        paste_zero = bn.cno()
+        paste_zero = FieldDesigner.MoveHandleLocation()
 
-        bn.cnx()
+        FieldDesigner.ClearDesignSelection()
 
         panel.Invalidate()
     End Sub
@@ -86,7 +86,7 @@ Module PanelClipboard
         ' Clearing the source makes a second paste exit at once.
         paste_source = ""
 
-        bn.cnp(panel, paste_zero, -1)
+        FieldDesigner.SelectNearest(panel, paste_zero, -1)
     End Sub
 
 End Module

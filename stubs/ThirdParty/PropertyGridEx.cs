@@ -1,5 +1,5 @@
 // Replacement for the third-party library PropertyGridEx, written for this project from its callers
-// (007_cyleza/src/Form_ObjProp.vb, Form_ObjProp.designer.vb, bm.vb): a PropertyGrid that lists a collection of
+// (007_cyleza/src/Form_ObjProp.vb, Form_ObjProp.designer.vb, ObjectRows.vb): a PropertyGrid that lists a collection of
 // custom rows. Only the members those files use.
 using System;
 using System.Collections.Generic;

@@ -9,7 +9,7 @@ Imports CommonLibVB
 ''' down on a handle and cleared on mouse up; the mouse-move handlers do nothing while they are
 ''' False.
 ''' </summary>
-Friend Module bn
+Friend Module FieldDesigner
   Private panelColorSaver As New PanelColors
   Private isStretching As Boolean = False
   Private isMoving As Boolean = False
@@ -67,20 +67,20 @@ Friend Module bn
   ''' Check boxes return early, so they get the mouse handler on their ExtCheckBoxPlus type but no
   ''' block caret.
   ''' </summary>
-  Public Sub cnn(ByRef ctrl As Control)
+  Public Sub AttachDesignHandlers(ByRef ctrl As Control)
     Dim objInfo As New max_Comm.maxObjG(ctrl.Name)
     Dim isLabel As Boolean = objInfo.IsEtichetta
     If Not isLabel AndAlso objInfo.IsCheckBox Then
-      AddHandler CType(ctrl, ExtCheckBoxPlus).MouseDown, AddressOf cnq
+      AddHandler CType(ctrl, ExtCheckBoxPlus).MouseDown, AddressOf Field_MouseDown
       Exit Sub
     End If
-    AddHandler ctrl.MouseDown, AddressOf cnq
+    AddHandler ctrl.MouseDown, AddressOf Field_MouseDown
     AddHandler ctrl.GotFocus, AddressOf ShowBlockCaret
   End Sub
   ''' <summary>
   ''' Returns (0,0) while no move handle has been created.
   ''' </summary>
-  Public Function cno() As Point
+  Public Function MoveHandleLocation() As Point
     Dim moveHandle As PictureBox = frameHandles(8)
     Dim result As Point
     If moveHandle Is Nothing Then
@@ -94,10 +94,10 @@ Friend Module bn
 
   ''' <summary>
   ''' With index -1, picks the selected object whose midpoint is nearest to clickPoint, skipping
-  ''' caption labels. It then selects that object through cnq as a left click, so no context menu
+  ''' caption labels. It then selects that object through Field_MouseDown as a left click, so no context menu
   ''' opens.
   ''' </summary>
-  Public Sub cnp(ByRef panel As CustomPanel, ByVal clickPoint As Point, Optional ByVal index As Integer = -1)
+  Public Sub SelectNearest(ByRef panel As CustomPanel, ByVal clickPoint As Point, Optional ByVal index As Integer = -1)
     Dim i As Integer
     Dim minDistance As Integer
     Dim distance As Integer
@@ -117,10 +117,10 @@ Friend Module bn
           End If
 Continua: Next
       End If
-      cnq(panel.SelectedObjs(index), New MouseEventArgs(MouseButtons.Left, 1, clickPoint.X, clickPoint.Y, 0))
+      Field_MouseDown(panel.SelectedObjs(index), New MouseEventArgs(MouseButtons.Left, 1, clickPoint.X, clickPoint.Y, 0))
     End If
   End Sub
-  Public Sub cnq(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+  Public Sub Field_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
     Dim ctrl As Control
     Dim panel As CustomPanel
     Dim isSelected As Boolean
@@ -178,7 +178,7 @@ Continua: Next
 
     CreateHandles(DesignCurrentControl, panel.SelectedObjs.Count > 0)
     ' Menu items are enabled according to the kind of object before the menu opens at the click
-    ' point in field coordinates. A right click on an invalid object exits before bm.cmm; a left
+    ' point in field coordinates. A right click on an invalid object exits before ObjectRows.ShowControlRows; a left
     ' click always reaches it.
     If e.Button = MouseButtons.Right Then
       If objInfo.IsValid Then
@@ -222,7 +222,7 @@ Continua: Next
       End If
     End If
 
-    bm.cmm(DesignCurrentControl)
+    ObjectRows.ShowControlRows(DesignCurrentControl)
   End Sub
   ''' <summary>
   ''' Gives a focused field a 5x5 black block caret through the Win32 CreateCaret and ShowCaret
@@ -243,7 +243,7 @@ Continua: Next
   ''' Caption labels are not deleted here. A panel label is removed alone; any other field takes its
   ''' caption label with it, and the handles are removed afterwards.
   ''' </summary>
-  Public Sub cns()
+  Public Sub DeleteCurrentField()
     Dim objInfo As max_Comm.maxObjG
     If DesignCurrentControl Is Nothing Then Exit Sub
     objInfo = New max_Comm.maxObjG(DesignCurrentControl.Name)
@@ -252,12 +252,12 @@ Continua: Next
       Else
         If objInfo.IsPanelLabel Then
           DesignCurrentControl.Dispose()
-          cnx()
+          ClearDesignSelection()
           Exit Sub
         Else
           If DesignCurrentControl_Label IsNot Nothing Then DesignCurrentControl_Label.Dispose()
           DesignCurrentControl.Dispose()
-          cnx()
+          ClearDesignSelection()
           Exit Sub
         End If
       End If
@@ -363,9 +363,9 @@ Continua: Next
       frameHandles(i).Dispose()
     Next
   End Sub
-  Public Sub cnx()
+  Public Sub ClearDesignSelection()
     DisposeHandles()
-    bm.cmk()
+    ObjectRows.ClearRows()
   End Sub
 
   ''' <summary>

@@ -6,10 +6,10 @@ Imports ZedGraph
 Imports CommonLibVB
 
 
-Module bm
+Module ObjectRows
     ''' <summary>
     ''' Name of the object whose rows are in the grid. A call for the same name returns early, so
-    ''' the grid is rebuilt only when the selection changes or after cmk empties this. Forms and
+    ''' the grid is rebuilt only when the selection changes or after ClearRows empties this. Forms and
     ''' controls share this one value, keyed by name alone.
     ''' </summary>
     Dim objSelected As String = ""
@@ -18,7 +18,7 @@ Module bm
     ''' Forgets the selection and empties the grid. The name is reset even when the panel is already
     ''' disposed, so the next selection always rebuilds.
     ''' </summary>
-    Public Sub cmk()
+    Public Sub ClearRows()
         objSelected = ""
 
         If Common.obj_Form_ObjProp.IsDisposed = False Then
@@ -31,7 +31,7 @@ Module bm
     ''' Shows the rows of a floating window. A window whose name lacks the required prefix is
     ''' ignored and leaves the current rows and selection untouched.
     ''' </summary>
-    Public Sub cml(ByRef frm As Form_Float)
+    Public Sub ShowFormRows(ByRef frm As Form_Float)
         ' With the panel gone there is nothing to fill. Resetting the name makes the first call
         ' after the panel is recreated rebuild the grid.
         If Common.obj_Form_ObjProp.IsDisposed Then
@@ -50,7 +50,7 @@ Module bm
 
 
                     ' The third argument marks a row read-only. The name here and the identifier
-                    ' rows in cmm cannot be edited, and every other row can.
+                    ' rows in ShowControlRows cannot be edited, and every other row can.
                     pg.Item.Add(cb.djw(57756), frm.Name, True, cb.djw(57751), frm.Name, True)
                     pg.Item.Add(cb.djw(57743), frm.Location, False, cb.djw(57751), cb.djw(57734), True)
                     pg.Item.Add(cb.djw(57766), frm.Size, False, cb.djw(57751), cb.djw(57821), True)
@@ -74,9 +74,9 @@ Module bm
     ''' Shows the rows of a dashboard control. Its name must parse into a valid maxObjG, otherwise
     ''' nothing changes. Common rows come first, then the rows for its kind.
     ''' </summary>
-    Public Sub cmm(ByRef obj As Control)
+    Public Sub ShowControlRows(ByRef obj As Control)
 
-        ' Same reset as in cml when the panel is disposed.
+        ' Same reset as in ShowFormRows when the panel is disposed.
         If Common.obj_Form_ObjProp.IsDisposed Then
             objSelected = ""
         Else
@@ -84,7 +84,7 @@ Module bm
             If m.IsValid Then
                 ' From here objSelected already holds the new name and the grid is empty. If a
                 ' cast below throws, a later call for the same control returns at this test with
-                ' the grid partly filled until cmk resets the name.
+                ' the grid partly filled until ClearRows resets the name.
                 If (objSelected <> obj.Name) Then
                     objSelected = obj.Name
                     Common.obj_Form_ObjProp.PropMode = Form_ObjProp.PropModeList.Control

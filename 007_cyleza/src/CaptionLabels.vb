@@ -1,12 +1,12 @@
 ''' <summary>
 ''' Links caption labels to their field in the layout designer.
 ''' </summary>
-Friend Module bl
+Friend Module CaptionLabels
     ''' <summary>
     ''' Gives each caption label among the selected objects of the panel the label name of the field
     ''' selected with it, the name by which the designer finds a field's label and moves it along.
     ''' </summary>
-    Public Sub cmh(ByVal panel As CustomPanel)
+    Public Sub LinkToSelectedField(ByVal panel As CustomPanel)
         Dim field As max_Comm.maxObjG = Nothing
         For Each c As Control In panel.SelectedObjs
             Dim g As New max_Comm.maxObjG(c.Name)
