@@ -75,24 +75,24 @@ Public Class LC02_message_received
         Dim ii As Integer
         Select Case c.mode
             Case LC02_mode.Test
-                If (rx_buffer(0) <> 2) Then Return arb(-200)
-                If (rx_buffer(1) <> c.command_name) Then Return arb(-201)
-                If (rx_buffer(2) <> 0) Then Return arb(-202)
+                If (rx_buffer(0) <> 2) Then Return set_is_ok(-200)
+                If (rx_buffer(1) <> c.command_name) Then Return set_is_ok(-201)
+                If (rx_buffer(2) <> 0) Then Return set_is_ok(-202)
                 ii = rx_buffer(3)
                 ' The checksum byte sits at index rx_buffer(3)+4 and is computed with length
                 ' rx_buffer(3)+4. With rx_buffer(3)=3, the byte is at index 7 and the length is 7.
-                If (rx_buffer(ii + 5 - 1) <> m_crc_test.ComputeChecksum(rx_buffer, CUInt(ii + 5 - 1))) Then Return arb(-203)
+                If (rx_buffer(ii + 5 - 1) <> m_crc_test.ComputeChecksum(rx_buffer, CUInt(ii + 5 - 1))) Then Return set_is_ok(-203)
             Case LC02_mode.Boot
-                If (rx_buffer(0) <> c.command_name) Then Return arb(-10)                            'Ritorna command
+                If (rx_buffer(0) <> c.command_name) Then Return set_is_ok(-10)                            'Ritorna command
                 ii = c.bytes_to_read
                 ' The CRC is 16-bit, low byte first, in the last two of bytes_to_read bytes. With
                 ' 12 bytes, it is at indexes 10 and 11 and covers 0 to 9. bytes_to_read must be at
                 ' least 2.
-                If CUShort(rx_buffer(ii - 1) * 256 + rx_buffer(ii - 2)) <> m_crc_boot_belrero.ComputeChecksum(rx_buffer, CUInt(ii - 2)) Then Return arb(-100)    'CRC Match
-                If (rx_buffer(3) <> 1) Then Return arb(-101)                                        'Not First msg of sequence
+                If CUShort(rx_buffer(ii - 1) * 256 + rx_buffer(ii - 2)) <> m_crc_boot_belrero.ComputeChecksum(rx_buffer, CUInt(ii - 2)) Then Return set_is_ok(-100)    'CRC Match
+                If (rx_buffer(3) <> 1) Then Return set_is_ok(-101)                                        'Not First msg of sequence
                 Select Case c.command_name
                     Case 1  'Fix case: Ack to reboot
-                        If Not (rx_buffer(5) = &HAA And rx_buffer(6) = &H55 And rx_buffer(7) = &HAA And rx_buffer(8) = &H55) Then Return arb(-20)
+                        If Not (rx_buffer(5) = &HAA And rx_buffer(6) = &H55 And rx_buffer(7) = &HAA And rx_buffer(8) = &H55) Then Return set_is_ok(-20)
                     Case 0, 4, 7, 8, 9, 13, 17, 20, 22
                         ' Any other value leaves ReturnCode at 0, but check still succeeds.
                         If (rx_buffer(5) = 1) Then  'ACK OK
@@ -101,7 +101,7 @@ Public Class LC02_message_received
                     Case 28
                         ' This skips 5 header bytes and the 2 CRC bytes. With bytes_to_read=20, it
                         ' copies 13 bytes from index 5.
-                        If Not fits_local(ii - 7) Then Return arb(-12)
+                        If Not fits_local(ii - 7) Then Return set_is_ok(-12)
                         System.Array.Copy(rx_buffer, 5, local_buffer, local_buffer_len, ii - 7)
                         local_buffer_len += CUShort(ii - 7)
                 End Select
@@ -109,15 +109,15 @@ Public Class LC02_message_received
                 ' The length is big-endian in bytes 0 and 1 and counts the whole frame, including
                 ' the CRC, so it must equal bytes_to_read exactly.
                 ii = rx_buffer(0) * 256 + rx_buffer(1)
-                If ii <> c.bytes_to_read Then Return arb(-11)
-                If (rx_buffer(2) <> c.command_name) Then Return arb(-10)                            'Ritorna command
-                If CUShort(rx_buffer(ii - 1) * 256 + rx_buffer(ii - 2)) <> m_crc_app.ComputeChecksum(rx_buffer, ii - 2) Then Return arb(-100)
+                If ii <> c.bytes_to_read Then Return set_is_ok(-11)
+                If (rx_buffer(2) <> c.command_name) Then Return set_is_ok(-10)                            'Ritorna command
+                If CUShort(rx_buffer(ii - 1) * 256 + rx_buffer(ii - 2)) <> m_crc_app.ComputeChecksum(rx_buffer, ii - 2) Then Return set_is_ok(-100)
                 Select Case c.command_name
                     Case 9, 27
                         ' Any byte value is stored, including ones that are not AckValues members.
                         AckValue = CType(rx_buffer(3), AckValues)
                     Case 1, 3, 5
-                        If Not fits_local(c.num_data) Then Return arb(-12)
+                        If Not fits_local(c.num_data) Then Return set_is_ok(-12)
                         ' start_offset is taken only from the first chunk after
                         ' clear_local_buffer, so chunks appended later keep the origin of the
                         ' first.
@@ -128,16 +128,16 @@ Public Class LC02_message_received
                             local_buffer_len += 1US
                         Next
                     Case 2
-                        If Not fits_local(5) Then Return arb(-12)
+                        If Not fits_local(5) Then Return set_is_ok(-12)
                         For jj As Integer = 0 To 4
                             local_buffer(local_buffer_len) = rx_buffer(3 + jj)
                             local_buffer_len += 1US
                         Next
                         ' The five bytes are already appended when this fails, so local_buffer_len
                         ' has grown even on -50.
-                        If (rx_buffer(7) <> 0) Then Return arb(-50)
+                        If (rx_buffer(7) <> 0) Then Return set_is_ok(-50)
                     Case 11
-                        If Not fits_local(c.num_data) Then Return arb(-12)
+                        If Not fits_local(c.num_data) Then Return set_is_ok(-12)
                         ' Bytes 4 to 7 go to read_time, and the data follows from index 8.
                         For jj As Integer = 0 To 3
                             read_time(jj) = rx_buffer(4 + jj)
@@ -147,7 +147,7 @@ Public Class LC02_message_received
                             local_buffer_len += 1US
                         Next
                     Case 12
-                        If Not fits_local(9) Then Return arb(-12)
+                        If Not fits_local(9) Then Return set_is_ok(-12)
                         For jj As Integer = 0 To 8
                             local_buffer(local_buffer_len) = rx_buffer(3 + jj)
                             local_buffer_len += 1US
@@ -156,7 +156,7 @@ Public Class LC02_message_received
                         ' rx_buffer(3) counts 2-byte words starting at index 4, and they must end
                         ' before the CRC. With 3 words, bytes 4 to 9 are copied, so ii must be at
                         ' least 12.
-                        If 4 + rx_buffer(3) * 2 > ii - 2 OrElse Not fits_local(rx_buffer(3) * 2) Then Return arb(-12)
+                        If 4 + rx_buffer(3) * 2 > ii - 2 OrElse Not fits_local(rx_buffer(3) * 2) Then Return set_is_ok(-12)
                         For jj As Integer = 0 To (rx_buffer(3) * 2) - 1
                             local_buffer(local_buffer_len) = rx_buffer(4 + jj)
                             local_buffer_len += 1US
@@ -164,7 +164,7 @@ Public Class LC02_message_received
                     Case 16, 17, 18, 26, 28
                         ' This drops the 2 length bytes, the command byte and the 2 CRC bytes. The
                         ' status byte at index 3 is copied as data.
-                        If Not fits_local(ii - 5) Then Return arb(-12)
+                        If Not fits_local(ii - 5) Then Return set_is_ok(-12)
                         For jj As Integer = 0 To (ii - 5) - 1
                             local_buffer(local_buffer_len) = rx_buffer(3 + jj)
                             local_buffer_len += 1US
@@ -172,21 +172,21 @@ Public Class LC02_message_received
                 End Select
             Case LC02_mode.Belrero
                 ' Raw copy with no header or checksum test.
-                If Not fits_local(c.bytes_to_read) Then Return arb(-12)
+                If Not fits_local(c.bytes_to_read) Then Return set_is_ok(-12)
                 For jj As Integer = 0 To c.bytes_to_read - 1
                     local_buffer(local_buffer_len) = rx_buffer(jj)
                     local_buffer_len += 1US
                 Next
             Case Else
-                Return arb(-1)
+                Return set_is_ok(-1)
         End Select
-        Return arb(0)
+        Return set_is_ok(0)
     End Function
     ''' <summary>
     ''' Stores the code in is_ok and returns True only for 0, so a successful check leaves is_ok at
     ''' 0, while reset sets 1.
     ''' </summary>
-    Private Function arb(ByVal b As Integer) As Boolean
+    Private Function set_is_ok(ByVal b As Integer) As Boolean
         is_ok = b
         Return b = 0
     End Function

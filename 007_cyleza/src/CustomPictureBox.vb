@@ -161,15 +161,15 @@ Public Class CustomPictureBox
     Public Sub New()
 
 
-        bgm()
-        bgn()
+        SetPaintStyles()
+        InitBackColor()
     End Sub
     ''' <summary>
-    ''' SupportsTransparentBackColor must be set before bgn assigns Color.Transparent to the base
-    ''' BackColor, because Control rejects a transparent back color without it. Keep bgm ahead of
-    ''' bgn.
+    ''' SupportsTransparentBackColor must be set before InitBackColor assigns Color.Transparent to the base
+    ''' BackColor, because Control rejects a transparent back color without it. Keep SetPaintStyles ahead of
+    ''' InitBackColor.
     ''' </summary>
-    Private Sub bgm()
+    Private Sub SetPaintStyles()
         Me.SetStyle(ControlStyles.DoubleBuffer, True)
         Me.SetStyle(ControlStyles.AllPaintingInWmPaint, True)
         Me.SetStyle(ControlStyles.ResizeRedraw, True)
@@ -177,7 +177,7 @@ Public Class CustomPictureBox
         Me.SetStyle(ControlStyles.SupportsTransparentBackColor, True)
     End Sub
 
-    Private Sub bgn()
+    Private Sub InitBackColor()
         Me.SuspendLayout()
         ' The base back color stays transparent. The shadowed BackColor only feeds the gradient
         ' brush, so code that reads BackColor through a Control reference sees Transparent.

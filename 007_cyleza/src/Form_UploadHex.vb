@@ -542,9 +542,9 @@ Public Class Form_UploadHex
         With Common.myLC02
             .CloseComPort()
             If err_val = 0 Then
-                die("Upload Firmware success")
+                Scrivi_WorkLog("Upload Firmware success")
             Else
-                die("Upload Firmware failed : " & err_val)
+                Scrivi_WorkLog("Upload Firmware failed : " & err_val)
             End If
         End With
         Return New BworkResult(err_val, cm, cpl)
@@ -1179,17 +1179,17 @@ Public Class Form_UploadHex
             Select Case r.ReportID
                 Case WorkerHelper.Report.ID.SerialNumberAfterBoot
                     Dim sr As New LC02_serial_number(r.ByteArray)
-                    Me.die("S/N after BOOT " & sr.ToString)
+                    Me.Scrivi_WorkLog("S/N after BOOT " & sr.ToString)
                 Case WorkerHelper.Report.ID.S19FirmwareInfo
                     Dim info As String = "S/N after BOOT "
                     info = info & " [" & r.Msg & "]"
-                    Me.die(info)
+                    Me.Scrivi_WorkLog(info)
                 Case WorkerHelper.Report.ID.TerminatedWithErrorResult
-                    Me.die("Worker Error : " & r.Msg)
+                    Me.Scrivi_WorkLog("Worker Error : " & r.Msg)
                 Case WorkerHelper.Report.ID.TerminatedWithSuccessResult
-                    Me.die(r.Msg)
+                    Me.Scrivi_WorkLog(r.Msg)
                 Case Else
-                    Me.die(r.Msg)
+                    Me.Scrivi_WorkLog(r.Msg)
             End Select
         End If
         ProgressBar1.Value = e.ProgressPercentage
@@ -1198,13 +1198,12 @@ Public Class Form_UploadHex
     ''' <summary>
     ''' Marshals to the UI thread and stamps each entry; a line break goes only between entries.
     ''' </summary>
-    Private Sub die(ByVal a As String)
+    Private Sub Scrivi_WorkLog(ByVal a As String)
         If TextBox1.InvokeRequired Then
-            Dim d As New WorkLogDelegate1(AddressOf die)
+            Dim d As New WorkLogDelegate1(AddressOf Scrivi_WorkLog)
             TextBox1.Invoke(d, New Object() {a})
         Else
-            Dim b As String = DateTime.Now & vbTab & ": " & a
-            a = b
+            a = DateTime.Now & vbTab & ": " & a
             If TextBox1.Text <> vbNullString Then
                 a = vbCrLf & a
             End If
