@@ -1,7 +1,7 @@
 Namespace CALRIMEX
 Public Class ModMot
 
-    Private gg() As String = {"Centro Motor 18V con Monitor Temperatura 8 Byte",
+    Private etichette() As String = {"Centro Motor 18V con Monitor Temperatura 8 Byte",
                               "Centro Motor 18V 16 Byte",
                               "Centro Motor 18V Moto Metano con Monitor Temperatura 8 Byte",
                               "Centro Motor 18V Moto Metano 16 Byte",
@@ -25,7 +25,7 @@ Public Class ModMot
 
         Try
 
-            Me.Etichetta = Me.gg(Me.Value)
+            Me.Etichetta = Me.etichette(Me.Value)
 
         Catch ex As Exception
 

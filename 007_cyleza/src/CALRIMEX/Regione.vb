@@ -1,7 +1,7 @@
 Namespace CALRIMEX
     Public Class Regione
 
-        Private gg() As String = {"",
+        Private etichette() As String = {"",
                                   "Multijet CRDi",
                                   "GDI",
                                   "i-VTEC",
@@ -23,7 +23,7 @@ Namespace CALRIMEX
 
             Try
 
-                Me.Etichetta = Me.gg(Me.Value)
+                Me.Etichetta = Me.etichette(Me.Value)
 
             Catch ex As Exception
 
