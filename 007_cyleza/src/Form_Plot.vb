@@ -13,7 +13,7 @@ Public Class Form_Plot
     Private Const VarLabelText As String = "LABEL_VALUE_"
     Private Const VarLabelColor As String = "LABEL_COLOR_"
     Private Const _curveStep As String = "CURVE STEP: "
-    Private _startEndSaved As List(Of aw) = New List(Of aw)
+    Private _startEndSaved As List(Of RecordedSeries) = New List(Of RecordedSeries)
     Dim Gr_MainGraph As ZedGraphControl
     Private _logFilename As String = "logXX.txt"
     Private _logFullFilename As String = Common.TEMP_FOLDER & _logFilename
@@ -66,7 +66,7 @@ Public Class Form_Plot
     ''' <summary>
     ''' One recorded series. x_list and y_list are parallel and hold one time/value pair per index.
     ''' </summary>
-    Private Class aw
+    Private Class RecordedSeries
         Public NomeId As String
         Public TxtLingua As String
         Public UnitaMisura As String
@@ -661,7 +661,7 @@ Public Class Form_Plot
             For Each log_line As String In LogLines
                 If log_line.StartsWith(_curveStep) Then
                     Dim nome_var As String = log_line.Replace(_curveStep, "")
-                    Dim se As aw = New aw
+                    Dim se As RecordedSeries = New RecordedSeries
                     se.NomeId = nome_var
                     se.TxtLingua = Common.max_Lang.GetText_TableLabel(nome_var)
                     se.UnitaMisura = CaratterizzaVar(se.NomeId)
@@ -693,7 +693,7 @@ Public Class Form_Plot
             Next
 
             Dim max_count As Integer = 0
-            For Each record As aw In _startEndSaved
+            For Each record As RecordedSeries In _startEndSaved
                 If record.x_list.Count > max_count Then max_count = record.x_list.Count
             Next
             ' Adds the three header rows (name, factor, column titles) plus one spare row to the
@@ -1253,7 +1253,7 @@ Public Class Form_Plot
 
             While row_var_name(col_indx).IsEmpty = False
 
-                Dim record As aw = New aw
+                Dim record As RecordedSeries = New RecordedSeries
                 value_string = CStr(row_var_name(col_indx).Value)
                 record.NomeId = value_string
                 record.TxtLingua = value_string
@@ -1308,7 +1308,7 @@ Public Class Form_Plot
             Dim aCurve As PlotVar
 
             For ic As Integer = 0 To _startEndSaved.Count - 1
-                Dim serie As aw = _startEndSaved(ic)
+                Dim serie As RecordedSeries = _startEndSaved(ic)
                 aCurve = New PlotVar(serie.NomeId, serie.NomeId, serie.UnitaMisura, serie.FattoreMolt)
 
                 Dim list2 As New PointPairList()
