@@ -3,14 +3,14 @@ Imports CommonLibVB
 
 Public Class CustomPictureBox
     Inherits PictureBox
-    Private bgd As Color = SystemColors.Window
-    Private bge As Color = SystemColors.Window
-    Private bgf As max_Comm.LinearGradientMode = max_Comm.LinearGradientMode.None
-    Private bgg As System.Windows.Forms.BorderStyle = System.Windows.Forms.BorderStyle.None
-    Private bgh As Color = SystemColors.WindowFrame
-    Private bgi As Integer = 1
-    Private bgj As Integer = 0
-    Private bgk As CornerCurveMode = CornerCurveMode.All
+    Private _backColor As Color = SystemColors.Window
+    Private _backColor2 As Color = SystemColors.Window
+    Private _gradientMode As max_Comm.LinearGradientMode = max_Comm.LinearGradientMode.None
+    Private _borderStyle As System.Windows.Forms.BorderStyle = System.Windows.Forms.BorderStyle.None
+    Private _borderColor As Color = SystemColors.WindowFrame
+    Private _borderWidth As Integer = 1
+    Private _curvature As Integer = 0
+    Private _curveMode As CornerCurveMode = CornerCurveMode.All
         ''' <summary>
         ''' Like every property here, the setter repaints only in the designer. At run time the
         ''' caller must Invalidate after a change.
@@ -20,10 +20,10 @@ Public Class CustomPictureBox
         System.ComponentModel.Description("The primary background color used to display text and graphics in the control.")>
         Shadows Property BackColor() As Color
             Get
-            Return bgd
+            Return _backColor
         End Get
             Set(ByVal value As Color)
-            bgd = value
+            _backColor = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -35,10 +35,10 @@ Public Class CustomPictureBox
         System.ComponentModel.Description("The secondary background color used to paint the control.")>
     Property BackColor2() As Color
         Get
-            Return bge
+            Return _backColor2
         End Get
         Set(ByVal value As Color)
-            bge = value
+            _backColor2 = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -49,10 +49,10 @@ Public Class CustomPictureBox
     System.ComponentModel.Description("The gradient direction used to paint the control.")>
     Property GradientMode() As max_Comm.LinearGradientMode
         Get
-            Return bgf
+            Return _gradientMode
         End Get
         Set(ByVal value As max_Comm.LinearGradientMode)
-            bgf = value
+            _gradientMode = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -63,10 +63,10 @@ Public Class CustomPictureBox
      System.ComponentModel.Description("The border style used to paint the control.")>
     Overloads Property BorderStyle() As BorderStyle
         Get
-            Return bgg
+            Return _borderStyle
         End Get
         Set(ByVal value As BorderStyle)
-            bgg = value
+            _borderStyle = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -77,10 +77,10 @@ Public Class CustomPictureBox
      System.ComponentModel.Description("The border color used to paint the control.")>
     Property BorderColor() As Color
         Get
-            Return bgh
+            Return _borderColor
         End Get
         Set(ByVal value As Color)
-            bgh = value
+            _borderColor = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -91,10 +91,10 @@ Public Class CustomPictureBox
      System.ComponentModel.Description("The width of the border used to paint the control.")>
     Property BorderWidth() As Integer
         Get
-            Return bgi
+            Return _borderWidth
         End Get
         Set(ByVal value As Integer)
-            bgi = value
+            _borderWidth = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -105,10 +105,10 @@ Public Class CustomPictureBox
      System.ComponentModel.Description("The radius of the curve used to paint the corners of the control.")>
     Property Curvature() As Integer
         Get
-            Return bgj
+            Return _curvature
         End Get
         Set(ByVal value As Integer)
-            bgj = value
+            _curvature = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -119,10 +119,10 @@ Public Class CustomPictureBox
      System.ComponentModel.Description("The style of the curves to be drawn on the control.")>
     Property CurveMode() As CornerCurveMode
         Get
-            Return bgk
+            Return _curveMode
         End Get
         Set(ByVal value As CornerCurveMode)
-            bgk = value
+            _curveMode = value
             If Me.DesignMode Then
                 Me.Invalidate()
             End If
@@ -132,7 +132,7 @@ Public Class CustomPictureBox
         Get
             Dim i As Integer = 0
 
-            Select Case bgk
+            Select Case _curveMode
                 ' With CurveMode None the radius is 0, and GetPath draws a plain rectangle
                 ' whatever Curvature holds.
                 Case CornerCurveMode.None
@@ -143,10 +143,10 @@ Public Class CustomPictureBox
                     ' The requested radius is clamped to half the width, then to half the height,
                     ' so two opposite arcs never overlap. With Curvature 40 on a 60x50 client
                     ' area, the radius becomes 30, then 25.
-                    If bgj > Me.ClientRectangle.Width / 2 Then
+                    If _curvature > Me.ClientRectangle.Width / 2 Then
                         r = DoubleToInt(Me.ClientRectangle.Width / 2)
                     Else
-                        r = bgj
+                        r = _curvature
                     End If
 
                     If r > Me.ClientRectangle.Height / 2 Then
@@ -206,20 +206,20 @@ Public Class CustomPictureBox
         Dim b As LinearGradientBrush
 
         ' A brush with the same color at both ends gives a solid fill in BackColor.
-        If bgf = max_Comm.LinearGradientMode.None Then
-            b = New LinearGradientBrush(r, bgd, bgd, LinearGradientMode.Vertical)
+        If _gradientMode = max_Comm.LinearGradientMode.None Then
+            b = New LinearGradientBrush(r, _backColor, _backColor, LinearGradientMode.Vertical)
         Else
             ' The cast maps by numeric value onto System.Drawing.Drawing2D.LinearGradientMode.
-            b = New LinearGradientBrush(r, bgd, bge, CType(bgf, LinearGradientMode))
+            b = New LinearGradientBrush(r, _backColor, _backColor2, CType(_gradientMode, LinearGradientMode))
         End If
 
         e.Graphics.FillPath(b, gp)
 
         b.Dispose()
 
-        Select Case Me.bgg
+        Select Case Me._borderStyle
             Case System.Windows.Forms.BorderStyle.FixedSingle
-                Dim p As New Pen(bgh, bgi)
+                Dim p As New Pen(_borderColor, _borderWidth)
                 e.Graphics.DrawPath(p, gp)
                 p.Dispose()
             Case System.Windows.Forms.BorderStyle.Fixed3D
@@ -257,7 +257,7 @@ Public Class CustomPictureBox
         Dim gp As New GraphicsPath
 
         ' The 3D border is drawn as square lines, so the fill stays rectangular to match it.
-        If bgg = BorderStyle.Fixed3D Then
+        If _borderStyle = BorderStyle.Fixed3D Then
             gp.AddRectangle(Me.ClientRectangle)
             Return gp
         End If
@@ -267,11 +267,11 @@ Public Class CustomPictureBox
             Dim rect As Rectangle = Me.ClientRectangle
             Dim d As Integer = 0
 
-            Select Case Me.bgg
+            Select Case Me._borderStyle
                 Case BorderStyle.FixedSingle
                     ' A pen is centred on the path, so a wide border is inset by half its width to
                     ' keep the stroke inside the control. BorderWidth 5 gives an inset of 2.
-                    If bgi > 1 Then
+                    If _borderWidth > 1 Then
                         d = DoubleToInt(Me.BorderWidth / 2)
                     End If
                     r = Me.Radius
@@ -288,7 +288,7 @@ Public Class CustomPictureBox
                 ' corner while the figure stays one continuous path.
                 Dim ww As Integer = 1
 
-                If (bgk And CornerCurveMode.TopRight) <> 0 Then
+                If (_curveMode And CornerCurveMode.TopRight) <> 0 Then
                     ww = r * 2
                 Else
                     ww = 1
@@ -297,21 +297,21 @@ Public Class CustomPictureBox
                 ' with straight edges.
                 gp.AddArc(ex - ww, d, ww, ww, 270, 90)
 
-                If (bgk And CornerCurveMode.BottomRight) <> 0 Then
+                If (_curveMode And CornerCurveMode.BottomRight) <> 0 Then
                     ww = r * 2
                 Else
                     ww = 1
                 End If
                 gp.AddArc(ex - ww, ey - ww, ww, ww, 0, 90)
 
-                If (bgk And CornerCurveMode.BottomLeft) <> 0 Then
+                If (_curveMode And CornerCurveMode.BottomLeft) <> 0 Then
                     ww = r * 2
                 Else
                     ww = 1
                 End If
                 gp.AddArc(d, ey - ww, ww, ww, 90, 90)
 
-                If (bgk And CornerCurveMode.TopLeft) <> 0 Then
+                If (_curveMode And CornerCurveMode.TopLeft) <> 0 Then
                     ww = r * 2
                 Else
                     ww = 1
