@@ -184,8 +184,11 @@ Public Class Form_Excel
             End If
 
             Dim xlsbFileStream = New FileStream(XLSB_FILE, FileMode.Open, FileAccess.Read, FileShare.Read)
-            XlsbContent = New CommonLib.ExcelDataReader(xlsbFileStream) 'Backup to reuse for additionnal information.
-            xlsbFileStream.Close()
+            Try
+                XlsbContent = New CommonLib.ExcelDataReader(xlsbFileStream) 'Backup to reuse for additionnal information.
+            Finally
+                xlsbFileStream.Close()
+            End Try
 
             If XlsbContent.WorkbookData.Tables.Count = 0 Then
                 Return MessageBox_Error("No sheet in EXcel file!")
@@ -350,6 +353,7 @@ Public Class Form_Excel
                 Return
             End If
 
+            atXlsbFileLoaded.Ready = False
             ResetForm()
         End If
 
