@@ -724,6 +724,12 @@ Public Class Form_Flasher
         ' run was cancelled. Controls are re-enabled first so a cancelled run still gives the form
         ' back.
         If e.Cancelled Then Exit Sub
+        If e.Error IsNot Nothing Then
+            append_heart_beat(e.Error.Message)
+            g_exit_status = -1
+            If g_show_console_on_exit Then Close()
+            Exit Sub
+        End If
 
         Dim result As WorkerHelper.Result = CType(e.Result, WorkerHelper.Result)
         ' -1 means no box and no change of exit status; 0 and any failure code set g_exit_status,
