@@ -13,6 +13,7 @@ Partial Public Class Form_FlasherPS
     Dim com_port As String = ""
     Dim sPort_name As SerialPortNameSelector
     Dim can_close As Boolean = False
+    Dim close_pending As Boolean = False
     Dim PARAM_VAR As String = ""
     Dim PARAM_BOOT As String = ""
     Dim PARAM_COM As Object = ""
@@ -280,6 +281,9 @@ exit_options:
             If r = MsgBoxResult.Yes Then
                 If can_close Then
                     Me.FlashWorker.CancelAsync()
+                    ' The form closes from the completion handler once the worker has finished.
+                    Me.close_pending = True
+                    e.Cancel = True
                 End If
             Else
                 e.Cancel = True
@@ -511,9 +515,18 @@ flash_and_exit:
         ' Controls are re-enabled first, which sets can_close to False, so the Close below does
         ' not trigger the "operation running" prompt.
         enableControls(r)
+        If Me.close_pending Then
+            Me.close_pending = False
+            Me.Close()
+            Return
+        End If
         ' This must stay ahead of reading e.Result, because RunWorkerCompletedEventArgs.Result
         ' throws on a cancelled run.
         If e.Cancelled = True Then
+            GoTo exit_setup
+        End If
+        If e.Error IsNot Nothing Then
+            MsgBox(e.Error.Message, MsgBoxStyle.Critical, FLASHER_NAME)
             GoTo exit_setup
         End If
 
