@@ -195,6 +195,7 @@ exit_fn:
                 Const pack_fast_enable As Byte = 0
                 exch.Boot_Fast_Mode(pack_fast_enable)
                 exch.ChangeBps_19200()
+                FAST_MODE = False
             End If
 
             exch.Boot_Disconnect()
@@ -534,6 +535,7 @@ exit_fn:
         If exch.Boot_Fast_Mode(3) = False Then
             Return Boot_Disconnect_specifyAction(ResourceStringTable.GetString(38155))
         End If
+        FAST_MODE = True
 
         exch.ChangeBps(115200)
         System.Threading.Thread.Sleep(200)
