@@ -192,9 +192,9 @@ Public Class Form_Utils
                 Report += "C6 file:" & Path.GetFileName(pathFile2) & vbLf
                 Report &= vbLf
                 Report &= "LC02:" & vbLf
-                Report += String.Format("Flash: 0x{0:X8} - Cal_Key: 0x{1:X8}", l205Descriptor1.CalibChecksum, l205Descriptor1.FlashChecksum) & vbLf
-                Report += String.Format("C6:   Flash: 0x{0:X8} - Cal_Key: 0x{1:X8}", c6_Descriptor1.CalibChecksum, c6_Descriptor1.FlashChecksum) & vbLf
-                Report += String.Format("LINKED:   Flash: {0} - Cal_Key: {1}", CalIsLinked, FlashIsLinked) & vbLf
+                Report += String.Format("Flash: 0x{0:X8} - Cal_Key: 0x{1:X8}", l205Descriptor1.FlashChecksum, l205Descriptor1.CalibChecksum) & vbLf
+                Report += String.Format("C6:   Flash: 0x{0:X8} - Cal_Key: 0x{1:X8}", c6_Descriptor1.FlashChecksum, c6_Descriptor1.CalibChecksum) & vbLf
+                Report += String.Format("LINKED:   Flash: {0} - Cal_Key: {1}", FlashIsLinked, CalIsLinked) & vbLf
                 Report &= vbLf
                 ' The report is logged before the save dialog opens. Cancelling the save still
                 ' leaves it in the log but returns False.
