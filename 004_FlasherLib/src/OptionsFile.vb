@@ -38,7 +38,11 @@ Public Class OptionsFile
             line = line.Trim.ToLower
             If line.StartsWith(value_initial_bps) Then
                 line = line.Substring(value_initial_bps.Length).Trim
-                m_initial_bps_value = Convert.ToUInt32(line)
+                Try
+                    m_initial_bps_value = Convert.ToUInt32(line)
+                Catch _ex As Exception
+                    Return False
+                End Try
             ElseIf line.StartsWith(cfg_use_id_message) Then
                 line = line.Substring(cfg_use_id_message.Length).Trim
                 ' Any other value, including an empty one, turns the message off.

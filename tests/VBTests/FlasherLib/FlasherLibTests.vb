@@ -76,6 +76,6 @@ Public Class FlasherLibTests
         Assert.False(o.UseIdMessage)
 
         File.WriteAllText(f, "initial bps value: fast")
-        Assert.Throws(Of FormatException)(Function() o.Process(f))
+        Assert.False(o.Process(f))
     End Sub
 End Class
