@@ -13,7 +13,7 @@ Friend Module AvatarLibVB
                 ' AscW yields a whole UTF-16 code unit, which is XORed in at once rather than byte
                 ' by byte.
                 hash = (AscW(str(i))) Xor hash
-                hash *= CUInt(FNV_Prime)
+                hash = CUInt((CULng(hash) * CULng(FNV_Prime)) And &HFFFFFFFFUL)
             Next
         End If
         Return hash
