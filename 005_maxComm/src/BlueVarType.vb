@@ -4,7 +4,7 @@ Public Module BlueVarType
     ''' The three arrays are parallel: entry i of each describes one type, so keep their order and
     ''' length in step.
     ''' </summary>
-    Private TypeNames() As String = {"Flag8", "Int8", "Uint8", "Int16", "Uint16", "Int32", "Uint32"}
+    Private TypeNames() As String = {"FLAG8", "INT8", "UINT8", "INT16", "UINT16", "INT32", "UINT32"}
     Private TypeLength() As Byte = {1, 1, 1, 2, 2, 4, 4}
     Private SignedType() As Byte = {0, 1, 0, 1, 0, 1, 0}
 
