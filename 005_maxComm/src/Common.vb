@@ -47,6 +47,7 @@ Public Module Common
             hwrq.Accept = "*/*"
             hwrq.Headers.Add(System.Net.HttpRequestHeader.AcceptLanguage, "en-us")
             hwrq.Headers.Add("Accept-Encoding", "gzip, deflate")
+            hwrq.AutomaticDecompression = System.Net.DecompressionMethods.GZip Or System.Net.DecompressionMethods.Deflate
             hwrq.UserAgent = "Mozilla/4.0 (compatible; MSIE 6.0; Windows NT 5.1)"
             'Retrive Proxy settings
             Dim proxy As System.Net.IWebProxy = hwrq.Proxy
@@ -60,12 +61,13 @@ Public Module Common
                     hwrq.Proxy.Credentials = System.Net.CredentialCache.DefaultCredentials
                 End If
             End If
-            Dim response As System.Net.HttpWebResponse = hwrq.GetResponse
-            Dim sr As System.IO.Stream = response.GetResponseStream
-            ' Bytes outside the ASCII range decode as question marks.
-            Dim sMsg As String = New System.IO.StreamReader(sr, System.Text.Encoding.ASCII).ReadToEnd().Trim
-            sr.Close()
-            response.Close()
+            Dim sMsg As String
+            Using response As System.Net.HttpWebResponse = hwrq.GetResponse
+                Using sr As System.IO.Stream = response.GetResponseStream
+                    ' Bytes outside the ASCII range decode as question marks.
+                    sMsg = New System.IO.StreamReader(sr, System.Text.Encoding.ASCII).ReadToEnd().Trim
+                End Using
+            End Using
             Dim bgnstr As String = "<message_link>"
             Dim endstr As String = "</message_link>"
             ' After trimming, the reply must begin and end with the message_link tags, or an empty
