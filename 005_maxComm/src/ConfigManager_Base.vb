@@ -632,7 +632,8 @@ Public Class ConfigManager_Base
             linea = linea.Trim
             'togliamo eventuali commenti
             Dim index As Integer = linea.IndexOf(COMMENT_START)
-            If index >= 0 Then linea = linea.Substring(0, index - 1).Trim
+            If index >= 0 Then linea = linea.Substring(0, index).Trim
+            If linea = "" Then Continue For
 
             ' suddivisione della linea nei vari parametri
             Dim parts As String() = linea.Split({ControlChars.Tab, " "c}, StringSplitOptions.RemoveEmptyEntries)
