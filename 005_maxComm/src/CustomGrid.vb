@@ -1558,6 +1558,7 @@ Public Class CustomGrid
         If RowsHeaderOn Then
             Dim g As Graphics = Me.CreateGraphics()
             Dim size As SizeF = g.MeasureString("00", RowsHeaderFont, ClientRectangle.Width, New StringFormat())
+            g.Dispose()
             ' Column 0 holds the vertical title, so its width follows the header font height plus
             ' 6 pixels.
             t1 = CInt(size.Height + 6)
@@ -1589,6 +1590,7 @@ Public Class CustomGrid
         If ColsHeaderOn Then
             Dim g As Graphics = Me.CreateGraphics()
             Dim size As SizeF = g.MeasureString("00", ColsHeaderFont, ClientRectangle.Width, New StringFormat())
+            g.Dispose()
             ' Row 0 holds the column title; heights are split with the same rule as
             ' calc_ColumnWidth.
             t1 = CInt(size.Height + 6)
@@ -1875,6 +1877,7 @@ Public Class CustomGrid
         If mDotBorderWidth > 0 Then
             Dim pen As New Pen(mDotBorderColor, mDotBorderWidth)
             g.DrawEllipse(pen, rect)
+            pen.Dispose()
         End If
     End Sub
 
@@ -1902,6 +1905,7 @@ Public Class CustomGrid
                 path.AddLine(pts(1), pts(2))
                 path.AddLine(pts(2), pts(0))
                 g.FillPath(br, path)
+                path.Dispose()
             End If
             If RowsHeaderOn Then
                 pts(0) = New Point(0, CInt(pos.Y))
@@ -1912,9 +1916,11 @@ Public Class CustomGrid
                 path.AddLine(pts(1), pts(2))
                 path.AddLine(pts(2), pts(0))
                 g.FillPath(br, path)
+                path.Dispose()
                 br.Dispose()
             End If
         Else
+            br.Dispose()
             pen.Width += 3
             pen.DashStyle = Drawing2D.DashStyle.Solid
         End If
@@ -1924,6 +1930,7 @@ Public Class CustomGrid
             path = New Drawing2D.GraphicsPath()
             path.AddLine(pts(0), pts(1))
             g.DrawPath(pen, path)
+            path.Dispose()
         End If
         If RowsHeaderOn Then
             pts(0) = New Point(0, CInt(pos.Y + mDotWidth / 2))
@@ -1931,7 +1938,9 @@ Public Class CustomGrid
             path = New Drawing2D.GraphicsPath()
             path.AddLine(pts(0), pts(1))
             g.DrawPath(pen, path)
+            path.Dispose()
         End If
+        pen.Dispose()
     End Sub
 
 
@@ -2564,6 +2573,8 @@ Public Class CustomGrid
 
     Protected Overrides Sub OnPaint(e As PaintEventArgs)
         MyBase.OnPaint(e)
+        If Columns.Count = 0 Then Exit Sub
+        If Rows.Count = 0 Then Exit Sub
         If mColsHeaderOn And mRowsHeaderOn Then
             ' The corner box covers the title and header cells, shaded from the column header
             ' colour to the row header colour. The interpolated value appears there only outside
@@ -2651,8 +2662,10 @@ Public Class CustomGrid
             Dim gBmp As Graphics = Graphics.FromImage(bmp)
             gBmp.Clear(mRowsHeaderBackColor)
             gBmp.DrawString(RowsHeaderTitle, RowsHeaderFont, New SolidBrush(mRowsHeaderForeColor), 0, 0, formato)
+            gBmp.Dispose()
             bmp.RotateFlip(RotateFlipType.Rotate180FlipNone)
             e.Graphics.DrawImage(bmp, tx, ty)
+            bmp.Dispose()
             If Not mSlowMode And Not mHideHeaderVarValues AndAlso DotEnabled AndAlso CurrentRowVarValue.Trim() <> "" Then
                 Dim testo As String = "" + CurrentRowVarValue
                 Dim testoSize As SizeF = e.Graphics.MeasureString(testo, RowsHeaderFont, dimensione, formato)
@@ -2664,8 +2677,10 @@ Public Class CustomGrid
                 Dim gVal As Graphics = Graphics.FromImage(bmpVal)
                 gVal.Clear(mRowsHeaderBackColor)
                 gVal.DrawString(testo, RowsHeaderFont, New SolidBrush(mRowsHeaderForeColor), 0, 0, formato)
+                gVal.Dispose()
                 bmpVal.RotateFlip(RotateFlipType.Rotate180FlipNone)
                 e.Graphics.DrawImage(bmpVal, vx, vy)
+                bmpVal.Dispose()
             End If
         End If
 
