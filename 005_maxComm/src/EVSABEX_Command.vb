@@ -192,6 +192,9 @@ Public Class EVSABEX_Command
                     Return False
                 End If
                 Dim bytes_read As Integer = Stream.EndRead(recv)
+                If (bytes_read = 0) Then
+                    Return False
+                End If
                 RxAddBytes(buf, bytes_read)
                 total_read += bytes_read
             ElseIf (UdpClient IsNot Nothing) Then
@@ -217,6 +220,9 @@ Public Class EVSABEX_Command
                     Return False
                 End If
                 Dim bytes_read As Integer = Socket.EndReceive(recv)
+                If (bytes_read = 0) Then
+                    Return False
+                End If
                 RxAddBytes(buf2, bytes_read)
                 total_read += bytes_read
             Else
