@@ -309,11 +309,13 @@ Public Class EVSABEX_exchanger
 
     Public Function App_Connect_UDP(ByVal p_host As String,
                               ByVal p_port As Integer) As Boolean
+        If m_udp_connection IsNot Nothing Then m_udp_connection.Close()
         m_udp_connection = New System.Net.Sockets.UdpClient
         ' UdpClient.Connect only fixes the default remote endpoint. No datagram is exchanged, so
         ' this does not confirm that a device is present.
         m_udp_connection.Connect(p_host, p_port)
         m_commands_crc8.SetUdpClient(m_udp_connection)
+        Return True
     End Function
 
     Public Function App_Connect_TCP(ByVal p_host As String,
@@ -323,9 +325,10 @@ Public Class EVSABEX_exchanger
             ' socket cannot block the new connection.
             If m_tcp_connection IsNot Nothing Then
                 m_tcp_connection.Client.Disconnect(False)
-                m_tcp_connection.Close()
             End If
         Catch ex As Exception
+        Finally
+            If m_tcp_connection IsNot Nothing Then m_tcp_connection.Close()
         End Try
 
         Try
@@ -338,6 +341,8 @@ Public Class EVSABEX_exchanger
             System.Threading.Thread.Sleep(500)
         Catch ex As Exception
             ' Connection failures are returned as False and are not reported through the worker.
+            If m_tcp_connection IsNot Nothing Then m_tcp_connection.Close()
+            m_tcp_connection = Nothing
             Return False
         End Try
 
