@@ -690,9 +690,9 @@ Partial Public Class Form_GridMod
 
                                 ' A selected value outside the range is clamped to the nearer
                                 ' limit.
-                                If CDbl(grid.SelectedValue) > Me.NumericUpDownFunct2Value.Maximum Then
+                                If IsNumeric(grid.SelectedValue) AndAlso CDbl(grid.SelectedValue) > Me.NumericUpDownFunct2Value.Maximum Then
                                     Me.NumericUpDownFunct2Value.Value = Me.NumericUpDownFunct2Value.Maximum
-                                ElseIf CDbl(grid.SelectedValue) < Me.NumericUpDownFunct2Value.Minimum Then
+                                ElseIf IsNumeric(grid.SelectedValue) AndAlso CDbl(grid.SelectedValue) < Me.NumericUpDownFunct2Value.Minimum Then
                                     Me.NumericUpDownFunct2Value.Value = Me.NumericUpDownFunct2Value.Minimum
                                 End If
 
@@ -1187,10 +1187,10 @@ Partial Public Class Form_GridMod
     ''' matters.
     ''' </summary>
     Private Shared Function Distance(pFirst As PointF, pSecond As PointF) As Integer
-        Return CInt(pFirst.X - pSecond.X)
+        Return pFirst.X.CompareTo(pSecond.X)
     End Function
     Private Shared Function Distance2(pFirst As PointF, pSecond As PointF) As Integer
-        Return CInt(pFirst.Y - pSecond.Y)
+        Return pFirst.Y.CompareTo(pSecond.Y)
     End Function
 
     ''' <summary>
@@ -1484,7 +1484,7 @@ Partial Public Class Form_GridMod
             ' number there.
             row.Cells(0).Value = "?"
             If cmT IsNot Nothing Then
-                row.Cells(1).Value = String.Format("{0:" & cmT.Formato & "}", cell_val)
+                row.Cells(1).Value = String.Format("{0" & cmT.Formato & "}", String2Double(cell_val))
             Else
                 row.Cells(1).Value = cell_val
             End If
