@@ -153,9 +153,9 @@ Public Class Operation
             .StepNext("Flash burning")
 
             '// Stop the download operation
-            If Not exc.BOOT_StopDownload(CType(cks, UInt16)) Then
+            If Not exc.BOOT_StopDownload(CType(cks And &HFFFFUL, UInt16)) Then
 
-                If Not exc.BOOT_StopDownload(CType(cks, UInt16)) Then
+                If Not exc.BOOT_StopDownload(CType(cks And &HFFFFUL, UInt16)) Then
                     Return _ops_exit_point(4)
                 End If
             End If
