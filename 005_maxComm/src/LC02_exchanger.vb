@@ -159,7 +159,8 @@ Public Class LC02_exchanger
     'Conta all'indietro per gestire timeout
     Private Sub TimerTick()
         'Scala di uno i contatori timeout
-        If timeoutTicks > 0 Then timeoutTicks -= 1
+        Dim t As Integer = timeoutTicks
+        If t > 0 Then Interlocked.CompareExchange(timeoutTicks, t - 1, t)
         ' Both counters stop at zero, so a loop testing > 0 always ends.
         If auxTicks > 0 Then auxTicks -= 1
     End Sub
