@@ -254,7 +254,7 @@ Public Class LC02_operation
 
         End While
         If end_flag = False Then
-          Return -10
+          Return On_Fail(-10)
         End If
 
         Dim Start_Addr = item.StartAddr
@@ -288,6 +288,7 @@ Public Class LC02_operation
             If LC02_exchanger.Flash_SetAddr(Start_Addr) = False Then
               Return -11
             End If
+            i -= 1
           Else
             LC02_copy_offset += 128
             Start_Addr += 128
@@ -1309,13 +1310,14 @@ Public Class LC02_operation
       Dim cal As Byte()
       Try
         ' Apri lo Stream dalla locazione del file.
-        Dim str As IO.Stream = IO.File.Open(nome_file, IO.FileMode.Open)
+        Using str As IO.Stream = IO.File.Open(nome_file, IO.FileMode.Open)
         ' Costruisce un BinaryFormatter.
         Dim bin As BinaryFormatter = New BinaryFormatter()
         ' Legge dal file il contenuto.
         outer_buffer = CType(bin.Deserialize(str), tag_SaveParList)
         ' Chiude il file.
         str.Close()
+        End Using
 
       Catch ex As Exception
         Return On_Fail(205)
