@@ -338,15 +338,15 @@ Public Class LC02_serial_number
         b(4) = CByte((t1 - b(3) * 65536) \ 256)
         b(5) = CByte(t1 - b(3) * 65536 - b(4) * 256)
         'software e hardware rev
-        Dim HwRev As Byte = CByte(_hwrev.Chars(0).ToString), PartNumber As Byte = CByte(_hwrev.Chars(2).ToString)
-        ' With digits 0 to 9 the result is at most 0x99, so CByte cannot overflow.
+        Dim HwRev As Byte = CByte(_hwrev.Split("."c)(0)), PartNumber As Byte = CByte(_hwrev.Split("."c)(1))
+        ' Each part is masked to one nibble, so the result is at most 0xFF and CByte cannot overflow.
         Dim revByte As UInt16 = HwRev And &HF
         revByte <<= 4
         revByte += PartNumber And &HF
         b(6) = CByte(revByte)
         'hardware date
         Dim giorno As String = _hwdate.DayOfYear
-        Dim anno As String = _hwdate.Year - 2000
+        Dim anno As String = (_hwdate.Year - 2000).ToString("00")
         ' Same decimal packing that ComputeDate reads: day 45 of 2012 gives "45" + "12" = 4512.
         ' The largest value, day 366 of 2099, is 36699 and fits in two bytes.
         Dim total As Integer = Val(giorno + anno)
