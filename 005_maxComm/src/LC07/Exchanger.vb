@@ -212,8 +212,10 @@ Public Class Exchanger
     ''' zero. Every wait loop in this class polls one of them from the calling thread.
     ''' </summary>
     Private Sub F_1ms_Handler()
-        If tau_general > 0 Then tau_general -= 1
-        If tau_app > 0 Then tau_app -= 1
+        Dim g As Integer = tau_general
+        If g > 0 Then Interlocked.CompareExchange(tau_general, g - 1, g)
+        Dim a As Integer = tau_app
+        If a > 0 Then Interlocked.CompareExchange(tau_app, a - 1, a)
     End Sub
 
     Private Function Is_UnitMsgHeaderOK(ByRef b As Byte()) As Boolean
@@ -995,7 +997,7 @@ Public Class Exchanger
         '
         '   Legge num_byte dalla NVM a partire dall'offset indicato. 
         '
-        If num_byte > 256 * 256 Then
+        If num_byte >= 256 * 256 Then
             Return False
         End If
 
