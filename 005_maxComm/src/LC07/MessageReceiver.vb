@@ -233,6 +233,7 @@ Public Class MessageReceiver
         Dim svl7 As LC02_test_status
         Try
             svl7 = l1
+            If Not [Enum].IsDefined(GetType(LC02_test_status), svl7) Then svl7 = LC02_test_status.E2_BOOT_TEST_STATUS_EXCEPTION
         Catch ex As Exception
             svl7 = LC02_test_status.E2_BOOT_TEST_STATUS_EXCEPTION
         End Try
@@ -246,6 +247,7 @@ Public Class MessageReceiver
         Dim svl7 As LC02_app_status
         Try
             svl7 = l1
+            If Not [Enum].IsDefined(GetType(LC02_app_status), svl7) Then svl7 = LC02_app_status.APPSTATUS_EXCEPTION
         Catch ex As Exception
             svl7 = LC02_app_status.APPSTATUS_EXCEPTION
         End Try
