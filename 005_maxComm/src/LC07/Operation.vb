@@ -100,6 +100,15 @@ Namespace LC07
 			Return 99
 		End Function
 
+		''' <summary>
+		''' Restores 9600 on both sides, then disconnects and returns error_code.
+		''' </summary>
+		Private Function disconnect_disconnect__9600(error_code As Integer) As Integer
+			ex.Set_BitRate_9600()
+			ex.ChangeBps_9600()
+			Return disconnect_disconnect(error_code)
+		End Function
+
 #Region "   Bootloader Version "
 
 		''' <summary>
@@ -205,7 +214,7 @@ Namespace LC07
 						worker.ReportStatus(ERASING_FLASH)
 					End If
 				End While
-				If Not flag_ok Then Return -10
+				If Not flag_ok Then Return disconnect_disconnect__9600(-10)
 
 				Dim Addr As UInt32 = Data.StartAddr
 				Dim DI As UInt32 = &H0
@@ -216,7 +225,7 @@ Namespace LC07
 					Blocks += 1
 				End If
 
-				If Not ex.Flash_SetAddr(Addr) Then Return -11
+				If Not ex.Flash_SetAddr(Addr) Then Return disconnect_disconnect__9600(-11)
 				worker.ReportStatus(UPLOADING_START_FROM & Addr.ToString("X8"))
 
 				For bn As Integer = 0 To Blocks - 1
@@ -226,8 +235,9 @@ Namespace LC07
 					System.Array.Copy(Data.BinaryData, DI, Bytes, 0, Count)
 					If Not ex.Flash_Write(Bytes) Then
 						r -= 1
-						If r = 0 Then Return -11
-						If Not ex.Flash_SetAddr(Addr) Then Return -11
+						If r = 0 Then Return disconnect_disconnect__9600(-11)
+						If Not ex.Flash_SetAddr(Addr) Then Return disconnect_disconnect__9600(-11)
+						bn -= 1
 					Else
 						' DI indexes the source array and Addr the board address, so both move
 						' together.
@@ -261,15 +271,16 @@ Namespace LC07
 			Dim CurrentAddress As UInt32 = addr_start
 			Dim retry As Integer = 5
 			If Not ex.Flash_SetAddr(CurrentAddress) Then
+				Return disconnect_disconnect__9600(-11)
 			End If
-			' The loop stops once the address reaches addr_stop, so nothing is read when start
+			' The loop stops once the address passes addr_stop, so one byte is read when start
 			' equals stop.
-			While retry > 0 And Not CurrentAddress >= addr_stop
+			While retry > 0 And Not CurrentAddress > addr_stop
 				' Each read is capped at 256 bytes. A range from 0 to 0x1FF takes two reads of
 				' 256.
 				Dim ReadLength As Int64 = (addr_stop - CurrentAddress) + 1
 				If ReadLength > 256 Then ReadLength = 256
-				ex.Flash_Read(CUShort(ReadLength))
+				ex.Flash_Read(CUShort(ReadLength + ReadLength Mod 2))
 				worker.ReportStatus(DOWNLOADING_FROM & CurrentAddress.ToString("X8"))
 				If worker.IsCancelled Then
 					Return disconnect_disconnect____canceled()
@@ -452,6 +463,7 @@ Namespace LC07
 							End If
 							System.Array.Copy(data, ToInt32(uploaded - b.Range.StartAddress), data_temp, 0, ToInt32(length))
 							target_array_length = LZ4Codec.Encode(data_temp, 0, CInt(length), array_filled_to, 0, LZ4Codec.MaximumOutputSize(CInt(length)), LZ4Level.L00_FAST)
+							If target_array_length > 32768 AndAlso length <= 32768I Then length = length - 512I
 						End While
 						' The compressed bytes are sent, but the position advances by the
 						' uncompressed length.
