@@ -517,10 +517,10 @@ Public Class Exchanger
             ''' </summary>
             Public Sub UpdateTreeNode(item As StatusTreeNode)
                 item.Children(0).Value = "0x" & Status.ToString("X2")
-                item.Children(1).Value = Temperature & " C "
-                item.Children(2).Value = SupplyVoltage.ToString("F2") & " V"
-                item.Children(3).Value = MotorStepCounter
-                item.Children(4).Value = EncoderStepCounter
+                item.Children(1).Value = MotorStepCounter
+                item.Children(2).Value = EncoderStepCounter
+                item.Children(3).Value = Temperature & " C "
+                item.Children(4).Value = SupplyVoltage.ToString("F2") & " V"
             End Sub
 
             Public Status As Byte = 0
@@ -962,9 +962,9 @@ Public Class Exchanger
                 Return Nothing
             End If
 
-            ' Data(33) declares indices 0 to 33, but only the first 33 reply bytes are copied in.
+            ' Data(32) declares indices 0 to 32, so the first 33 reply bytes fill it exactly.
             ' Array.Copy throws if RxData holds fewer than 33 bytes.
-            Dim Data(33) As Byte
+            Dim Data(32) As Byte
             Array.Copy(m_command.RxData, Data, 33)
             Return Data
         End With
