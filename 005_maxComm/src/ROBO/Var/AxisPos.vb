@@ -57,11 +57,11 @@ Namespace ROBO.Var
         End Function
 
         ''' <summary>
-        ''' The threshold is one controller unit (0.0001 mm). The test is one-sided, so every
-        ''' negative value also returns True.
+        ''' The threshold is one controller unit (0.0001 mm). The test uses the magnitude, so
+        ''' negative values are compared the same way as positive ones.
         ''' </summary>
         Public Function IsZero() As Boolean
-            Return Me.Value < 0.0001
+            Return System.Math.Abs(Me.Value) < 0.0001
         End Function
     End Class
 
