@@ -116,7 +116,12 @@ Public Class tag_SaveParList_SortDiags
     Implements IComparer(Of tag_Diag)
     Public Function Compare(x As tag_Diag, y As tag_Diag) As Integer Implements IComparer(Of tag_Diag).Compare
         If (x.NomeId = y.NomeId) Then
-            Return x.CodiceErrore - y.CodiceErrore
+            Dim a As Double, b As Double
+            Dim xNum As Boolean = Double.TryParse(x.CodiceErrore, a)
+            Dim yNum As Boolean = Double.TryParse(y.CodiceErrore, b)
+            If xNum AndAlso yNum Then Return a.CompareTo(b)
+            If xNum <> yNum Then Return If(xNum, -1, 1)
+            Return String.Compare(x.CodiceErrore, y.CodiceErrore, StringComparison.Ordinal)
         Else
             Return x.NomeId.CompareTo(y.NomeId)
         End If
