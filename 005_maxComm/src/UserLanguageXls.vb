@@ -171,6 +171,11 @@ Public Class UserLanguageXls
     Private Function RebuildXlcFile() As Integer
         ' The plaintext .dat is written from the in-memory workbook before the old .xlc is
         ' deleted. If the export fails, the encrypted file on disk is left as it was.
+        Try
+            System.IO.File.Delete(CONFIG_DAT_PATH)
+        Catch ex As Exception
+            Return 1
+        End Try
         WORKBOOK.Export(CONFIG_DAT_PATH)
         If System.IO.File.Exists(CONFIG_DAT_PATH) = False Then Return 1
         CloseDatabase()
@@ -227,11 +232,11 @@ Public Class UserLanguageXls
             Return False
         End Try
         Try
-            Dim fs As System.IO.FileStream = System.IO.File.Create(path)
-            fs.Write(data.ToArray, 0, CInt(data.Length))
-            fs.Close()
-            fs.Dispose()
+            Using fs As System.IO.FileStream = System.IO.File.Create(path)
+                fs.Write(data.ToArray, 0, CInt(data.Length))
+            End Using
         Catch ex As Exception
+            data.Dispose()
             Return False
         End Try
         With data
@@ -271,7 +276,15 @@ Public Class UserLanguageXls
         End If
         ' The chosen workbook replaces the encrypted .xlc directly. Open(False) then decrypts it
         ' back into the .dat and reloads headers, languages and the menu.
-        Compress_Encrypt_File_To_File(path, CONFIG_XLS_PATH)
+        Try
+            Compress_Encrypt_File_To_File(path, CONFIG_XLS_PATH)
+        Catch ex As Exception
+            Try
+                Compress_Encrypt_File_To_File(CONFIG_DAT_PATH, CONFIG_XLS_PATH)
+            Catch ex2 As Exception
+            End Try
+            Return False
+        End Try
         If Open(False) = False Then Return False
         IS_MODIFIED = False
         Return True
@@ -392,11 +405,11 @@ Public Class UserLanguageXls
                     Dim use_this_combo As Boolean = True
                     If RowExists(id, sheet) = False Then
                         AddIdRow(id, sheet)
-                    ElseIf overwrite_all = False AndAlso GetCellText(id, sheet, "DOC_TOOL", "IT").Trim.Length > 0 Then
+                    ElseIf overwrite_all = False AndAlso GetCellTextByHeader(id, sheet, "DOC_TOOLIT").Trim.Length > 0 Then
                         Dim text As String = ""
                         text &= "Text tag: " & id & """."
                         text &= ControlChars.NewLine
-                        text &= "Already set for '" & GetCellText(id, sheet, "DOC_TOOL", "IT") & ControlChars.Quote
+                        text &= "Already set for '" & GetCellTextByHeader(id, sheet, "DOC_TOOLIT") & ControlChars.Quote
                         text &= "Original text: " & cb.text(32)
                         Dim dmb As New CommonLibVB.DialogBoxMemory(text, "Testo già presente")
                         ' OK stops asking for all remaining items, No skips only this item, and
@@ -657,6 +670,15 @@ Public Class UserLanguageXls
         Return text
     End Function
 
+    Private Function GetCellTextByHeader(ByVal id As String, ByVal sheet As String, ByVal column_header As String) As String
+        Dim row_index As Integer = FindRow(id, sheet)
+        Dim h As Integer = HEADER_LIST.IndexOf(column_header)
+        If row_index = -1 OrElse h = -1 Then Return ""
+        Dim c As Cell = WORKBOOK(sheet)(h, row_index)
+        If c.IsEmpty OrElse c.Value Is Nothing Then Return ""
+        Return c.Value.ToString
+    End Function
+
     Private Function GetCellComment(ByVal id As String, ByVal sheet As String, ByVal header As String, ByVal lang As String) As String
         Dim ws As Worksheet = WORKBOOK(sheet)
         Dim row_index As Integer = FindRow(id, sheet)
@@ -765,10 +787,9 @@ Public Class UserLanguageXls
 
     Private Function OpenDatabase() As Boolean
         Try
-            Dim fs As System.IO.FileStream = System.IO.File.OpenRead(CONFIG_DAT_PATH)
-            WORKBOOK = ExcelXmlWorkbook.Import(fs)
-            fs.Close()
-            fs.Dispose()
+            Using fs As System.IO.FileStream = System.IO.File.OpenRead(CONFIG_DAT_PATH)
+                WORKBOOK = ExcelXmlWorkbook.Import(fs)
+            End Using
             If WORKBOOK Is Nothing Then
                 DB_IS_OPEN = False
                 Return False
