@@ -64,9 +64,10 @@ Public Class cConverterReader
             Try
 
                 DataSetManager.Read(ds, NomeFile)
+                Me.loaded = True
 
             Catch ex As Exception
-                Me.loaded = True
+                Me.loaded = False
             End Try
 
         Else
@@ -340,6 +341,9 @@ Public Class cConverterReader
 
     Sub Save()
 
+        ' After a failed read the table in memory is not the stored one, so the file is left as it is.
+        If Not Me.loaded Then Return
+
         ' The file gets the rows sorted by the first field through a copy, so the in-memory row
         ' order is left as it is.
         Me.ds.Tables(TableName).DefaultView.Sort = tag_Converter.Fields_Names(0)
@@ -471,7 +475,7 @@ Public Class cConverterReader
 
                     ' Reading each field from row 0, which exists here, detects a missing column;
                     ' the catch adds it as a string column.
-                    Dim val = CStr(Me.ds.Tables(TableName).Rows(0)(a))
+                    Dim val = Me.ds.Tables(TableName).Rows(0)(a)
 
                 Catch ex As Exception
 
