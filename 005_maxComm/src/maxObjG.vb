@@ -370,20 +370,23 @@ Public Class maxObjG
             ' type field.
             Dim str1 As String = nome.Substring(prefisso.Length, 16)
             Me.tipoComponenteValue = str1.Trim("_"c)
-            Dim str2 As String = nome.Substring((prefisso.Length + 16), SUFFIX_PAR.Length)
+            Dim suffixLen As Integer = SUFFIX_PAR.Length
+            Dim resto As String = nome.Substring(prefisso.Length + 16)
+            If resto.StartsWith("_GRP_") OrElse resto.StartsWith("LBLX_") Then suffixLen = 5
+            Dim str2 As String = nome.Substring((prefisso.Length + 16), suffixLen)
             Select Case str2
-                Case SUFFIX_PAR
+                Case SUFFIX_PAR, SUFFIX_LBL
                     Me.modeValue = ModeList.Parametro
-                Case SUFFIX_VAR
+                Case SUFFIX_VAR, "LBLX_"
                     Me.modeValue = ModeList.Variabile
                 Case "_GRP_"
                     Me.modeValue = ModeList.PanelLabel
                 Case Else
                     Me.modeValue = ModeList.Errore
             End Select
-            ' The ID is everything after prefix length + 16 + 4 characters. It may be empty, which
+            ' The ID is everything after prefix length + 16 + the suffix length. It may be empty, which
             ' IsValid rejects.
-            Me.nomeIdValue = nome.Remove(0, (prefisso.Length + 16 + SUFFIX_PAR.Length))
+            Me.nomeIdValue = nome.Remove(0, (prefisso.Length + 16 + suffixLen))
         Catch ex As Exception
             Me.ResetValues()
         End Try
