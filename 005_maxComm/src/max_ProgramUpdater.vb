@@ -36,26 +36,26 @@ Public Class max_ProgramUpdater
         Select Case lang
             Case "IT"
                 lista_messaggi.Add("")
-                lista_messaggi.Add("Ricerca varie            schema:")
-                lista_messaggi.Add("Ricerca versione ")
-                lista_messaggi.Add("Installazione nuova    versione")
-                lista_messaggi.Add("Aggiornamento terminato ! ")
-                lista_messaggi.Add("File .buildver non trovato ")
-                lista_messaggi.Add("File .hash non trovato ")
-                lista_messaggi.Add("Nessun file da scaricare - ready")
-                lista_messaggi.Add("Fallita copia delle richieste")
+                lista_messaggi.Add("Ricerca aggiornamenti in corso...")
+                lista_messaggi.Add("Server non raggiungibile")
+                lista_messaggi.Add("Versione non valida")
+                lista_messaggi.Add("Nessuna nuova versione disponibile")
+                lista_messaggi.Add("Nuova versione")
+                lista_messaggi.Add("Scaricarla ora?")
+                lista_messaggi.Add("Download non riuscito")
+                lista_messaggi.Add("Scarica manualmente")
 
             Case "EN"
                 lista_messaggi.Add("")
 
-                lista_messaggi.Add("Search Software version   schema:")
-                lista_messaggi.Add("Searching for new version ")
-                lista_messaggi.Add("Installing new version ")
-                lista_messaggi.Add("Completed ! ")
-                lista_messaggi.Add("File .buildver not found ")
-                lista_messaggi.Add("File .hash not found ")
-                lista_messaggi.Add("Nessun file da scaricare - ready")
-                lista_messaggi.Add("Fallita copia delle richieste")
+                lista_messaggi.Add("Searching for updates...")
+                lista_messaggi.Add("Server not reachable")
+                lista_messaggi.Add("Invalid version")
+                lista_messaggi.Add("No new version available")
+                lista_messaggi.Add("New version")
+                lista_messaggi.Add("Download it now?")
+                lista_messaggi.Add("Download failed")
+                lista_messaggi.Add("Download manually")
 
 
         End Select
@@ -209,6 +209,7 @@ Public Class max_ProgramUpdater
             ' Without the progress dialog (showUI): Mono's cannot be created and throws.
             My.Computer.Network.DownloadFile(url_base & file_url, save.FileName, "", "", False, 500, True)
         Catch ex As Exception
+            MostraMessaggioLink(lista_messaggi(IndiceMessaggio.FAIL_DOWNLOAD), True, lista_messaggi(IndiceMessaggio.DOWNLOAD_LINK), url_info)
             Return ""
         End Try
 
