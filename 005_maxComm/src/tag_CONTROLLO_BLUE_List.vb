@@ -25,7 +25,7 @@ Public Class tag_CONTROLLO_BLUE_List
                 Dim path_nome_plus1 As String
                 ' For example, "C:\cfg\panel.xml" gives "C:\cfg\panel_1.blnk". The name is
                 ' stripped twice, so "a.b.xml" gives "a_1.blnk".
-                path_nome_plus1 = Path.GetDirectoryName(current_file) & "\" & Path.GetFileNameWithoutExtension(path_nome_semplice) & "_1.blnk"
+                path_nome_plus1 = Path.Combine(Path.GetDirectoryName(current_file), Path.GetFileNameWithoutExtension(path_nome_semplice) & "_1.blnk")
                 path_nome_semplice = path_nome_plus1
                 NewFileName = path_nome_semplice
         End Select
@@ -52,6 +52,7 @@ Public Class tag_CONTROLLO_BLUE_List
     End Function
     Public Function Save(nome_file As String) As Boolean
         Dim sw As StreamWriter
+        If Items.Count = 0 Then Return False
         Try
             ' False overwrites any existing file, so a failed write can leave it empty or partial.
             sw = New StreamWriter(nome_file, False)
@@ -59,8 +60,8 @@ Public Class tag_CONTROLLO_BLUE_List
             Return False
         End Try
         Try
-            ' The header is taken only from the first control. An empty list makes Items(0) throw,
-            ' so Save returns False, and the file has already been truncated.
+            ' The header is taken only from the first control. An empty list returns False before
+            ' the file is opened, so an existing file is left untouched.
             sw.Write(Items(0).header)
             For i = 0 To Me.Items.Count - 1
                 sw.Write(Items(i).[string])
