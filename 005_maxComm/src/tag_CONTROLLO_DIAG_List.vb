@@ -38,11 +38,12 @@ Public Class tag_CONTROLLO_DIAG_List
     End Sub
 
     ''' <summary>
-    ''' The header is taken from the first item. On an empty list this fails and returns False after
-    ''' the file has already been truncated.
+    ''' The header is taken from the first item. On an empty list this returns False and leaves the
+    ''' file untouched.
     ''' </summary>
     Public Function Save(ByVal txtFileName As String) As Boolean
         '****** Apro il file in scrittura
+        If Items.Count = 0 Then Return False
         Dim sw As StreamWriter
         Try
             ' False overwrites any existing file.
