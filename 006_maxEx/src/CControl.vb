@@ -36,6 +36,9 @@ Public Class CControl
     ''' the border, not the filled rectangle.
     ''' </summary>
     Private Sub MakeRegion()
+        If _r IsNot Nothing Then _r.Dispose()
+        If _path IsNot Nothing Then _path.Dispose()
+        If _pen IsNot Nothing Then _pen.Dispose()
         _path = New Drawing2D.GraphicsPath
         _pen = New Pen(Color.Black, 7)
         With _path
