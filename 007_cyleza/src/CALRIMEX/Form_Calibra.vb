@@ -194,7 +194,7 @@ Partial Public Class Form_Calibra
                 ' Engine speed is 120 divided by value × nimp × 0.000032. For example, value 7500
                 ' with nimp 2 gives 0.48, so 120 / 0.48 = 250 rpm. A larger raw value means a
                 ' lower speed.
-                Dim rpm As Integer = CInt(120 / (value * nimp * 0.000032))
+                Dim rpm As Integer = If(value = 0, 0, CInt(120 / (value * nimp * 0.000032)))
                 BackgroundWorker1.ReportProgress(0, New VarReport(Me.MaxMetersRPM, CSng(rpm), WorkerProgressType.MeterValue))
                 BackgroundWorker1.ReportProgress(0, New VarReport(Me.fwInfo.NameVarRpm, CSng(rpm), WorkerProgressType.PlotValue))
             Else
