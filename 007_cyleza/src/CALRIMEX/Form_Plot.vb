@@ -167,7 +167,7 @@ Public Class Form_Plot
 
                 name = row2(idx + 1).Value
                 If name.StartsWith("[m.u.") Then
-                    name = name.Remove(0, 3)
+                    name = name.Remove(0, 5)
                     name = name.TrimEnd(")")
                 Else
                     name = ""
@@ -211,11 +211,11 @@ Public Class Form_Plot
 
                 ' The margin is 10% plus a fixed 0.1, so a flat line still gets a range. A y_min
                 ' of 20 becomes 17.9, a y_max of 80 becomes 88.1, and 0 becomes -0.1 and 0.1.
-                y_min = y_min - (y_min * TEN_PERCENT + TEN_PERCENT)
+                y_min = y_min - (Math.Abs(y_min) * TEN_PERCENT + TEN_PERCENT)
 
                 Dim y_max As Double = v_info.max_value()
 
-                y_max = y_max + (y_max * TEN_PERCENT + TEN_PERCENT)
+                y_max = y_max + (Math.Abs(y_max) * TEN_PERCENT + TEN_PERCENT)
 
                 ZedGraphParams1.GraphVars.Add(New CommonLibVB.ZedGraphVar(0, v_info.Name, "", Decimal.MinValue, Decimal.MaxValue, y_min, y_max), True)
 
