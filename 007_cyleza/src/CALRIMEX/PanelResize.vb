@@ -29,9 +29,9 @@ Public Class PanelResize
 
     Private Sub updateControl(ctrls As Control.ControlCollection, scale As Double)
         For Each ctr As Control In ctrls
+            updateControl(ctr.Controls, scale)
             Dim l_size = scale * ctr.Font.SizeInPoints
             ctr.Font = New System.Drawing.Font(ctr.Font.FontFamily, l_size, ctr.Font.Style, GraphicsUnit.Point)
-            updateControl(ctr.Controls, scale)
         Next
     End Sub
 
