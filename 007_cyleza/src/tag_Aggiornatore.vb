@@ -89,7 +89,7 @@ Public Class tag_Aggiornatore
                     ' This is the top bit of a TipoLength-byte field. With TipoLength = 2 it is
                     ' 128 << 8 = &H8000, and the loop walks 16 bits down to &H0001, adding one
                     ' error per set bit.
-                    v1 = 128 << (dgi.TipoLength - 1) * 8
+                    v1 = 128UL << (dgi.TipoLength - 1) * 8
                     For i% = 0 To dgi.TipoLength * 8 - 1
                         v2 = v1 And m.Vread(0)
                         If v2 = v1 Then
