@@ -189,7 +189,7 @@ Public Class CustomCar
     End Sub
     Private Sub picCar_MouseDown(sender As Object, e As MouseEventArgs) Handles picCar.MouseDown
 
-        IsPicBack = Not IsPicBack
+        IsPicBack = -IsPicBack
 
     End Sub
     '--------------------------------------------------------------------
