@@ -13,7 +13,7 @@ Public Class CustomPanel
 
     Private m_SelectionColor As Color = Color.Yellow
 
-    <DefaultValue(GetType(Color), "Window")> _
+    <DefaultValue(GetType(Color), "Yellow")> _
    <Category("Appearance")> _
    <Description("")> _
     Public Property SelectionColor() As Color
@@ -492,7 +492,9 @@ Public Class CustomPanel
                                 ' The name is the panel name, then the string from cb.djw(6264),
                                 ' then the ID.
                                 line.Name = Me.Name & cb.djw(6264) & CStr(line.ID)
-                                line.Draw(Me.CreateGraphics)
+                                Using g As Graphics = Me.CreateGraphics
+                                    line.Draw(g)
+                                End Using
                                 Me.LineList.Add(line)
                             End If
                             Me.Invalidate()
@@ -716,6 +718,7 @@ Public Class CustomPanel
             _LastPointInSegnoMax = _end_selection_point
         End If
         g.DrawLine(linePen, _start_selection_point, _LastPointInSegnoMax)
+        linePen.Dispose()
     End Sub
 
     Private Sub DrawSelecteObj(ByRef g As Graphics, ByVal rect As Rectangle)
@@ -726,6 +729,7 @@ Public Class CustomPanel
             .Color = SelectionColor
             g.DrawRectangle(selectionPen, rect)
         End With
+        selectionPen.Dispose()
     End Sub
 
     Public Sub UnselectAllLines()
