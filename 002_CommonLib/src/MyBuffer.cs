@@ -5,7 +5,7 @@ namespace CommonLib
     /// <summary>An ECU memory image: a byte buffer read as integers of 1, 2 or 4 bytes in its own byte order.</summary>
     public class MyBuffer
     {
-        public enum VarType { U8, S8, U16, S16, U32, S32, UInt16 = U16 }
+        public enum VarType { U8, S8, U16, S16, U32, S32 }
 
         public MyBuffer(byte[] data)
         {

@@ -231,7 +231,7 @@ Public Class EcuInfo
         End Sub
 
         Public Function GetTime() As Long
-            Return New MyBuffer(Bytes).GetVar(2US, MyBuffer.VarType.uint16)
+            Return New MyBuffer(Bytes).GetVar(2US, MyBuffer.VarType.U32)
         End Function
 
         Public Function GetFaultStatus() As Byte
