@@ -17,7 +17,7 @@ Public Class EnumDiagForm
       ' A name starting with ".MSK:", in any case, marks the item as masked. Its row is never
       ' shown and freeze frames naming it are dropped.
       If p_name.ToUpper.StartsWith(".MSK:") Then
-          Name = p_name.Remove(0, 2)
+          Name = p_name.Remove(0, 5)
           IsVisible = False
       Else
           Name = p_name
