@@ -1,6 +1,9 @@
 Public Class Form_About_CALRIMEX
     Dim sel_program As String
     Dim is_iso_lr As Boolean
+    Dim caretHBmp As IntPtr = IntPtr.Zero
+
+    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
 
     Public Sub New(ByVal program_selector As String, ByVal is_lr_iso As Boolean)
 
@@ -53,6 +56,13 @@ Public Class Form_About_CALRIMEX
         Me.Close()
     End Sub
 
+    Private Sub Form_About_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        If caretHBmp <> IntPtr.Zero Then
+            DeleteObject(caretHBmp)
+            caretHBmp = IntPtr.Zero
+        End If
+    End Sub
+
     Private Sub Form_About_KeyPress(sender As Object, e As KeyPressEventArgs) Handles MyBase.KeyPress
         ' 27 is Escape; KeyPreview lets the form see it even when a child control has focus.
         If AscW(e.KeyChar) = 27 Then
@@ -65,12 +75,20 @@ Public Class Form_About_CALRIMEX
     Private Sub txt_SoftwareCodehas_GotFocus(sender As Object, e As EventArgs) Handles txt_SoftwareCode.GotFocus
         Dim ctrl As Control = DirectCast(sender, Control)
         ' A 5x5 black block caret replaces the default one each time the read-only box gets focus.
-        Dim caretBmp As New Bitmap(5, 5)
-        Dim g As Graphics = Graphics.FromImage(caretBmp)
-        g.Clear(Color.Black)
-        Common.CreateCaret(ctrl.Handle, caretBmp.GetHbitmap(), 5, 5)
+        Dim hCaret As IntPtr = caretHBmp
+        If hCaret = IntPtr.Zero Then
+            Using caretBmp As New Bitmap(5, 5)
+                Dim g As Graphics = Graphics.FromImage(caretBmp)
+                g.Clear(Color.Black)
+                g.Dispose()
+                hCaret = caretBmp.GetHbitmap()
+            End Using
+        End If
+        Common.CreateCaret(ctrl.Handle, hCaret, 5, 5)
+        ' Kept only once the caret took it, as in Form_About_RE, so FormClosed frees no handle
+        ' where CreateCaret is not available.
+        caretHBmp = hCaret
         Common.ShowCaret(ctrl.Handle)
-        g.Dispose()
     End Sub
 
     Private Sub lnk_CopyToClipboardWebSoftwareCode_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles lnk_CopyToClipboardWebSoftwareCode.LinkClicked
