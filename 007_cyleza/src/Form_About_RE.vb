@@ -4,6 +4,9 @@ Public Class Form_About_RE
 
     Private is_code As String
     Private readOnly_cryptoCode As Boolean
+    Private caretBitmap As IntPtr = IntPtr.Zero
+
+    Private Declare Function DeleteObject Lib "gdi32" (ByVal hObject As IntPtr) As Boolean
 
     Public Sub New(ByVal program_selector As String, ByVal is_lr_iso As Boolean)
         MyBase.New()
@@ -66,10 +69,20 @@ Public Class Form_About_RE
         Dim g As Graphics = Graphics.FromImage ( caret )
         g.Clear ( Color.Black )
 
-        Common.CreateCaret ( tb.Handle, caret.GetHbitmap, 5, 5 )
+        Dim hCaret As IntPtr = caret.GetHbitmap
+        Common.CreateCaret ( tb.Handle, hCaret, 5, 5 )
         Common.ShowCaret   ( tb.Handle )
         g.Dispose
+        caret.Dispose
 
+        If caretBitmap <> IntPtr.Zero Then DeleteObject ( caretBitmap )
+        caretBitmap = hCaret
+
+    End Sub
+
+    Private Sub Form_About_RE_Disposed ( ByVal s As Object, ByVal e As EventArgs ) Handles Me.Disposed
+        If caretBitmap <> IntPtr.Zero Then DeleteObject ( caretBitmap )
+        caretBitmap = IntPtr.Zero
     End Sub
 
     Private Sub label_SerialNumberFix_LinkClicked(
