@@ -1325,7 +1325,7 @@ Partial Public Class Form_Advanced
     ' Decrypt BLUE file
     ' ===========================================
     Private Function Decrypt_File(ByRef fileName As String) As Boolean
-        If fileName.EndsWith(".xml") Then
+        If fileName.EndsWith(".xml") Or fileName.EndsWith(".XML") Then
             Return True
         End If
 
