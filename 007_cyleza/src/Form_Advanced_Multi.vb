@@ -131,7 +131,7 @@ Public Class Form_Advanced_Multi
 
     End Sub
     Public Sub ShowData(ByVal txt As String, ByVal pos As Point, ByVal nome_id As String, ByVal c As DataGridViewCell)
-        Me.Hide()
+        Me.Nascondi()
         Me.Top = 10000
         Me.Text = nome_id
         MyBase.Show()
