@@ -309,8 +309,10 @@ Partial Public Class Form_Calibra_Base
             If Common.ConfigManager.Open(Me.OfflineConfig) = False Then
                 LogTiming("")
                 Common.obj_Form_Common.Hide()
-                MsgBox(Me.txtCalibrationSaved, MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_NAME)
+                MsgBox(Common.max_Lang.GetText_MainText("Impossibile aprire la configurazione") & " " & Me.OfflineConfig, MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_NAME)
+                Me.closingStep = 2
                 Me.Close()
+                Exit Sub
             End If
         End If
         UpdateTitle() ' Dipende da ConfigName!!!
@@ -421,7 +423,7 @@ Partial Public Class Form_Calibra_Base
         'Pannello Fisso
         'Add Empty Panel
         If Me.MaxTabBar.ButtonsVisible = 0 Then
-            Dim emptyPanel As CustomPanel = CreateEmptyPanel(Me.fixedPanel.BackColor2)
+            Dim emptyPanel As CustomPanel = CreateEmptyPanel(If(Me.fixedPanel IsNot Nothing, Me.fixedPanel.BackColor2, Me.MaxTabBar.PanelContent.BackColor))
             Me.MaxTabBar.PanelContent.Controls.Add(emptyPanel)
             BringEmptyPanelToFront()
         End If
@@ -434,6 +436,7 @@ Partial Public Class Form_Calibra_Base
 
     Private Sub Form_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         SetupCalibra()
+        If Me.myCalibraEvent Is Nothing Then Exit Sub
         If ShowOnlyDiagnosi Then
             Me.ShowInTaskbar = False
             ToggleForm(CType(Me.diagForm, Form))
@@ -540,7 +543,7 @@ Partial Public Class Form_Calibra_Base
                     If Not AskSaveFile(Me.calibrationFilePath) Then
                         Return False
                     End If
-                    SaveCalibrationFile(Me.calibrationFilePath)
+                    If Not SaveCalibrationFile(Me.calibrationFilePath) Then Return False
                     Me.myCalibraEvent.ParametriModificati = False
                 Case MsgBoxResult.No
             End Select
@@ -577,9 +580,9 @@ Partial Public Class Form_Calibra_Base
         If AskSaveFile(Me.calibrationFilePath) Then
             Dim oldCursor As Cursor = System.Windows.Forms.Cursor.Current
             Me.Cursor = Cursors.WaitCursor
-            SaveCalibrationFile(Me.calibrationFilePath)
+            Dim ok As Boolean = SaveCalibrationFile(Me.calibrationFilePath)
             Me.Cursor = oldCursor
-            Me.myCalibraEvent.ParametriModificati = False
+            If ok Then Me.myCalibraEvent.ParametriModificati = False
         End If
     End Sub
 
@@ -593,7 +596,7 @@ Partial Public Class Form_Calibra_Base
                     If Not AskSaveFile(Me.calibrationFilePath) Then
                         Exit Sub
                     End If
-                    SaveCalibrationFile(Me.calibrationFilePath)
+                    If Not SaveCalibrationFile(Me.calibrationFilePath) Then Exit Sub
                     Me.myCalibraEvent.ParametriModificati = False
                 Case MsgBoxResult.No
             End Select
@@ -671,10 +674,10 @@ Partial Public Class Form_Calibra_Base
     Private Function LoadCalibrationFile(ByVal path As String) As Boolean
         Dim saved As New max_Comm.tag_SaveParList
         Try
-            Dim stream As IO.Stream = IO.File.Open(path, IO.FileMode.Open)
-            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
-            saved = CType(formatter.Deserialize(stream), max_Comm.tag_SaveParList)
-            stream.Close()
+            Using stream As IO.Stream = IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.Read)
+                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                saved = CType(formatter.Deserialize(stream), max_Comm.tag_SaveParList)
+            End Using
         Catch ex As Exception
             MsgBox(Me.txtInvalidFile, MsgBoxStyle.Exclamation, max_Comm.Common.PROGRAM_NAME)
             Return False
@@ -751,7 +754,7 @@ Partial Public Class Form_Calibra_Base
         UpdateTitle()
     End Sub
 
-    Private Sub SaveCalibrationFile(ByVal path As String)
+    Private Function SaveCalibrationFile(ByVal path As String) As Boolean
         Dim nome As New NomeCalibrazione(Common.cmList)
         Dim calName As String = IO.Path.GetFileName(path)
         If calName.EndsWith(".cal") Then
@@ -798,6 +801,8 @@ Partial Public Class Form_Calibra_Base
                         End If
                     End If
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_NAME)
+                    Return False
                 End Try
             End If
         Next
@@ -858,12 +863,15 @@ Partial Public Class Form_Calibra_Base
         saved.BinaryHash = CommonLibVB.MD5Helper.GenerateHashCode(saved.BinaryData)
 
         Try
-            Dim stream As IO.Stream = IO.File.Open(path, IO.FileMode.Create)
-            Call New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(stream, saved)
-            stream.Close()
+            Using stream As IO.Stream = IO.File.Open(path, IO.FileMode.Create)
+                Call New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter().Serialize(stream, saved)
+            End Using
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_NAME)
+            Return False
         End Try
-    End Sub
+        Return True
+    End Function
 #End Region
 
 #Region "Closing Form"
@@ -877,8 +885,8 @@ Partial Public Class Form_Calibra_Base
                 Case MsgBoxResult.Yes
                     If Not AskSaveFile(Me.calibrationFilePath) Then
                         Return False
-                    Else
-                        SaveCalibrationFile(Me.calibrationFilePath)
+                    ElseIf Not SaveCalibrationFile(Me.calibrationFilePath) Then
+                        Return False
                     End If
                     Me.myCalibraEvent.ParametriModificati = False
                 Case MsgBoxResult.No
@@ -1644,7 +1652,7 @@ Partial Public Class Form_Calibra_Base
         Me.flpCalibraCommand.BringToFront()
         If Me.Barra.IsHorizontal Then
             Me.Barra.TitleBackColor = itemPanel.BackColor
-            Me.Barra.TitleBackColor2 = Me.fixedPanel.BackColor
+            Me.Barra.TitleBackColor2 = If(Me.fixedPanel IsNot Nothing, Me.fixedPanel.BackColor, itemPanel.BackColor)
         End If
     End Sub
 #End Region
