@@ -684,6 +684,8 @@ Public Class Form_Common
         '-----------------------
 
         workstationLock.Run()
+        RemoveHandler workstationLock.SessionLocked, AddressOf Workstation_SessionLocked
+        RemoveHandler workstationLock.SessionUnlocked, AddressOf Workstation_SessionUnlocked
         AddHandler workstationLock.SessionLocked, AddressOf Workstation_SessionLocked
         AddHandler workstationLock.SessionUnlocked, AddressOf Workstation_SessionUnlocked
 
@@ -727,7 +729,8 @@ Public Class Form_Common
             ' creo cartella Doc e relative sottocartelle
             If max_updater_p.CreateDocToolFolders = False Then
                 MsgBox(cb.djw(15807), 16, max_Comm.Common.PROGRAM_TITLE)
-                Me.Close()
+                Owner.Close()
+                Exit Sub
             End If
             Common.max_User.Reset_LastConfigName(Is_LR_ISO_Comp)
             Common.max_User.Reset_LastConfigReport(Is_LR_ISO_Comp)
@@ -1699,7 +1702,8 @@ Public Class Form_Common
         Try
             File.WriteAllBytes(temp_lf_zip, Common.my_prog_data)
         Catch ex As Exception
-
+            MsgBox(cb.djw(8949), MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_NAME)
+            Exit Sub
         End Try
 
         Dim folder As String = InputBox(cb.djw(8778), cb.djw(8823), cb.djw(8814)).Trim
@@ -1768,6 +1772,8 @@ Public Class Form_Common
 
         Catch ex As Exception
             MsgBox(cb.djw(8949), MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_NAME)
+        Finally
+            z.Dispose()
         End Try
 
 
@@ -2076,8 +2082,8 @@ Public Class Form_Common
     Public Shared Function ReadCalibrationFile(ByVal nome_file As String) As max_Comm.tag_SaveParList
         Dim begun As New max_Comm.tag_SaveParList
 
+        Dim reader As Stream = Nothing
         Try
-            Dim reader As Stream
             reader = File.Open(nome_file, FileMode.Open)
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             begun = CType(formatter.Deserialize(reader), max_Comm.tag_SaveParList)
@@ -2085,6 +2091,8 @@ Public Class Form_Common
         Catch ex As Exception
             MsgBox(cb.djw(9790), MsgBoxStyle.Exclamation, max_Comm.Common.PROGRAM_NAME)
             Return Nothing
+        Finally
+            If reader IsNot Nothing Then reader.Close()
         End Try
         Return begun
     End Function
@@ -2366,9 +2374,15 @@ Public Class Form_Common
                 current_row += 1
             End If
         Next
-        Dim myStream As New IO.FileStream(file_name, IO.FileMode.Create)
-        workbook.Export(myStream)
-        myStream.Close()
+        Dim myStream As IO.FileStream = Nothing
+        Try
+            myStream = New IO.FileStream(file_name, IO.FileMode.Create)
+            workbook.Export(myStream)
+        Catch ex As Exception
+            Return ShowErrorMessage(cb.djw(10331))
+        Finally
+            If myStream IsNot Nothing Then myStream.Close()
+        End Try
         Return True
     End Function
 
@@ -2509,14 +2523,16 @@ Public Class Form_Common
         If openFileDialog1.ShowDialog() = DialogResult.OK Then
             Dim obj As New max_Comm.tag_SaveParList
 
+            Dim reader As Stream = Nothing
             Try
-                Dim reader As Stream
                 reader = File.Open(openFileDialog1.FileName, FileMode.Open)
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 obj = CType(formatter.Deserialize(reader), max_Comm.tag_SaveParList)
                 reader.Close()
             Catch ex As Exception
                 Return ShowErrorMessage(Common.max_Lang.GetText_MainText(cb.djw(11898)))
+            Finally
+                If reader IsNot Nothing Then reader.Close()
             End Try
 
             If obj.NomeConfig Is Nothing Then
