@@ -272,7 +272,11 @@ Public Class Form_ConfigList
         If inputDeviceName("Enter a new configuration title for " & strOldName, strOldName, strNewName) = False Then Exit Sub
 
         ' Apro la configurazione
-        Common.ConfigManager.Open(strOldName)
+        If Common.ConfigManager.Open(strOldName) = False Then
+            ' Impossibile aprire la configurazione selezionata
+            MsgBox("Cannot open this configuration", vbOKOnly + vbCritical, max_Comm.Common.PROGRAM_TITLE)
+            Exit Sub
+        End If
 
         ' Rinomino il file di configurazione
         If Common.ConfigManager.MoveTo(strNewName) = False Then
@@ -309,8 +313,9 @@ Public Class Form_ConfigList
         End If
 
         ' Apro la form delle impostazioni
-        Dim frm As New Form_ConfigProp()
-        If frm.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        Using frm As New Form_ConfigProp()
+            If frm.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+        End Using
 
         ' Aggiorno l'elenco
         updateList()
@@ -351,7 +356,11 @@ Public Class Form_ConfigList
         If inputDeviceName("Enter the name to be used to copy the key to the configuration " & strOldName, strOldName, strNewName) = False Then Exit Sub
 
         ' Apro la configurazione
-        Common.ConfigManager.Open(strOldName)
+        If Common.ConfigManager.Open(strOldName) = False Then
+            ' Impossibile aprire la configurazione selezionata
+            MsgBox("Cannot open this configuration", vbOKOnly + vbCritical, max_Comm.Common.PROGRAM_TITLE)
+            Exit Sub
+        End If
 
         ' Copio il file di configurazione
         If Common.ConfigManager.CopyTo(strNewName) = False Then
