@@ -59,19 +59,21 @@ Public Class Form_ConfigProp
         ComboBox_FieldBps.Items.Add("250000")
     End Sub
     Private Sub Buttone_EnumDiagLista_Click(sender As Object, e As EventArgs) Handles Button_EnumDiagLista.Click
-        Dim frm = New CommonLibVB.EditTextForm(strEnumDiagLista)
+        Using frm = New CommonLibVB.EditTextForm(strEnumDiagLista)
         ' Only Cancel keeps the previous text; any other result takes the edited text.
         If frm.ShowDialog() = DialogResult.Cancel Then
             Return
         End If
         strEnumDiagLista = frm.EditedText()
+        End Using
     End Sub
     Private Sub Button_EnumDiagFrameContent_Click(sender As Object, e As EventArgs) Handles Button_EnumDiagFrameContent.Click
-        Dim frm = New CommonLibVB.EditTextForm(strEnumDiagFrameContent)
+        Using frm = New CommonLibVB.EditTextForm(strEnumDiagFrameContent)
         If frm.ShowDialog() = DialogResult.Cancel Then
             Return
         End If
         strEnumDiagFrameContent = frm.EditedText()
+        End Using
     End Sub
 
 End Class
