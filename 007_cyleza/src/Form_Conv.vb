@@ -222,11 +222,13 @@ Public Class Form_Conv
     Private Sub callback_compute(ByVal sender As Object, ByVal e As EventArgs) Handles bt_ecu_to_standard2.Click
         ' Pending edits are offered for saving before the test conversion.
         commit_current_state()
+        set_target_convertion(CurrentConv)
         Me.tx_ecu_to_standard2.Text = CurrentConv.Compute(String2Double(Me.tx_ecu_to_standard1.Text))
     End Sub
 
     Private Sub callback_rat_to_standard(ByVal sender As Object, ByVal e As EventArgs) Handles bt_standard_to_ecu2.Click
         commit_current_state()
+        set_target_convertion(CurrentConv)
         Me.tx_ecu_to_standard2prev.Text = CurrentConv.ToEcu(String2Double(Me.tx_standard_to_ecu2.Text), 0)
         Me.tx_standard_to_ecu2prev.Text = CurrentConv.ToEcu(String2Double(Me.tx_standard_to_ecu2.Text), 1)
     End Sub
