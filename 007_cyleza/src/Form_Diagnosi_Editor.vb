@@ -297,6 +297,7 @@ Public Class Form_Diagnosi_Editor
     Private Sub close(sender As Object, e As EventArgs) Handles miFileClose.Click
         If m_modified Then
             If Not asknsave() Then Exit Sub
+            m_modified = False
         End If
         MyBase.Close()
     End Sub
@@ -399,7 +400,7 @@ Public Class Form_Diagnosi_Editor
                     Exit Sub
             End Select
             ' The last row is the grid's new-row placeholder and holds no diagnostic.
-            If editingRow = .RowCount - 1 Then Exit Sub
+            If editingRow < 0 OrElse editingRow = .RowCount - 1 Then Exit Sub
             Dim OK As Boolean = (.Rows(editingRow).Cells(7).Value = "AZIONE") Or
             (.Rows(editingRow).Cells(7).Value = "ERRORE")
             If Not OK Then Exit Sub
