@@ -330,9 +330,9 @@ Public Class Form_EcuUpdate
             dr.Cells(7).Value = Base64.EncodeFromBytes(img_bin)
 
             SetRowsStyle(dr, EcuUpdater.Section.SectionFirmware)
-            SetColumnsSize()
 
             ecuSection_firmware.Rows.Add(dr)
+            SetColumnsSize()
 
         End With '  OpenFileDialog
 
@@ -390,9 +390,9 @@ Public Class Form_EcuUpdate
             dr.Cells(7).Value = Base64.EncodeFromBytes(img_bin)
 
             SetRowsStyle(dr, EcuUpdater.Section.SectionCalibration)
-            SetColumnsSize()
 
             ecuSection_calibration.Rows.Add(dr)
+            SetColumnsSize()
 
         End With '  OpenFileDialog
     End Sub
