@@ -92,7 +92,7 @@ Public Class Form_Find
                         Me.p_TRIP = i
                         .Rows(i).Selected = True
                         .CurrentCell = .Rows(i).Cells(0)
-                        If .Rows(i).State <> DataGridViewElementStates.Displayed Then .FirstDisplayedScrollingRowIndex = i
+                        If (.Rows(i).State And DataGridViewElementStates.Displayed) = 0 Then .FirstDisplayedScrollingRowIndex = i
                         Exit Sub
                     End If
                 End If
@@ -106,7 +106,7 @@ Public Class Form_Find
                         Me.p_TRIP = i
                         .Rows(i).Selected = True
                         .CurrentCell = .Rows(i).Cells(0)
-                        If .Rows(i).State <> DataGridViewElementStates.Displayed Then .FirstDisplayedScrollingRowIndex = i
+                        If (.Rows(i).State And DataGridViewElementStates.Displayed) = 0 Then .FirstDisplayedScrollingRowIndex = i
                         Exit Sub
                     End If
                 End If
