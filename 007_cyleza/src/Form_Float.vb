@@ -101,7 +101,7 @@ Public Class Form_Float
     Private Sub Form_Float_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' Closing only hides the form, so the instance and its controls stay available; only
         ' ChiudiFinestra closes it for real.
-        If Not WillClose Then
+        If Not WillClose AndAlso e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
             Me.Hide()
         End If
@@ -153,8 +153,18 @@ Public Class Form_Float
         For Each ctrl As Control In objs.Controls
             AddHandler ctrl.MouseMove, AddressOf Me.objs_MouseMove
         Next
-        ' Anchors use Width and Height as they are when this runs, so a later resize leaves them
-        ' at the old size.
+        ' Anchors use Width and Height as they are when this runs; the Resize handler keeps them
+        ' at the current size.
+        DragAggancio(0) = New Point(0, 0)
+        DragAggancio(1) = New Point(CInt(Width / 2), 0)
+        DragAggancio(2) = New Point(0 + Width, 0)
+        DragAggancio(3) = New Point(0 + Width, CInt(0 + Height / 2))
+        DragAggancio(4) = New Point(0 + Width, 0 + Height)
+        DragAggancio(5) = New Point(CInt(0 + Width / 2), 0 + Height)
+        DragAggancio(6) = New Point(0, 0 + Height)
+        DragAggancio(7) = New Point(0, CInt(0 + Height / 2))
+    End Sub
+    Private Sub Form_Float_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         DragAggancio(0) = New Point(0, 0)
         DragAggancio(1) = New Point(CInt(Width / 2), 0)
         DragAggancio(2) = New Point(0 + Width, 0)
@@ -179,9 +189,10 @@ Public Class Form_Float
             Exit Sub
         End If
         Dim sndr As Control = DirectCast(sender, Control)
-        ' The snap is applied to the screen coordinates before they are converted into panel
-        ' coordinates.
-        Dim tlP As Point = sndr.PointToClient(New Point(Common.SnapCoord(e.X), Common.SnapCoord(e.Y)))
+        ' The screen coordinates are converted into panel coordinates before the snap is
+        ' applied.
+        Dim tlP As Point = sndr.PointToClient(New Point(e.X, e.Y))
+        tlP = New Point(Common.SnapCoord(tlP.X), Common.SnapCoord(tlP.Y))
         Dim gctrl As New GraphicalControl(CalibraEv, tlP, True)
         gctrl.EditMenu = Common.obj_Form_Common.ContextMenuObj
         gctrl.CONTROLLO_MAX = currentMaxObjG
