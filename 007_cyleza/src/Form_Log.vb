@@ -3,7 +3,7 @@ Imports max_ex
 
 
 ''' <summary>
-''' Closing only hides this window; Chiudi is the only way to really close it.
+''' A user close only hides this window; Chiudi, application exit or shutdown really close it.
 ''' </summary>
 Public Class Form_Log
 
@@ -28,7 +28,7 @@ Public Class Form_Log
     End Sub
 
     Private Sub Form_Log_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        If Not Me.p_When_On_Show_ResetElapsed Then
+        If Not Me.p_When_On_Show_ResetElapsed AndAlso e.CloseReason = System.Windows.Forms.CloseReason.UserClosing Then
             e.Cancel = True
             Me.Hide()
         End If
