@@ -502,11 +502,11 @@ Partial Public Class Form_Main
         fn = CType(e.Data.GetData(DataFormats.FileDrop), String())
         For l = 0 To fn.Length - 1
 
-            ' The extension is lowercased before comparison, so xls_exp_ext must be lowercase to
-            ' match. Other files are skipped silently, and each matching file is handled in drop
+            ' The extension is lowercased before comparison, so .hex matches in any case. Other
+            ' files are skipped silently, and each matching file is handled in drop
             ' order.
             Select Case Path.GetExtension(fn(l)).ToLower()
-            Case max_Lang.xls_exp_ext
+            Case ".hex"
                 obj_Form_Common.ExecProgramHexFile(fn(l))
 
             End Select
