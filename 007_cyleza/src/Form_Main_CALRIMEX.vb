@@ -58,11 +58,14 @@ Public Class Form_Main_CALRIMEX
         Common.obj_Form_Common.ExecProcess(Form_Common.Wop.MainOpen, True, Nothing)
     End Sub
     Private Sub Form_Main_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        ' The flag is never cleared, so MainClose runs at most once. If it returns False the first
-        ' close is cancelled, but a later close request is not intercepted again.
+        ' The flag stops MainClose from running again while it is already running. If it returns
+        ' False the close is cancelled and the flag is cleared, so a later close request runs it again.
         If Not closingProgram Then
             closingProgram = True
-            If Not Common.obj_Form_Common.ExecProcess(Form_Common.Wop.MainClose, True, Nothing) Then e.Cancel = True
+            If Not Common.obj_Form_Common.ExecProcess(Form_Common.Wop.MainClose, True, Nothing) Then
+                e.Cancel = True
+                closingProgram = False
+            End If
         End If
     End Sub
     Private Sub Update_DatabaseCounters(crc_value As CommonLibVB.AutoCompare.Results)
