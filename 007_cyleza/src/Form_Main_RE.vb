@@ -216,7 +216,10 @@ Public Class Form_Main_RE
 
                     ' An unknown firmware and calibration pair marks the unit "Non Supportata" and
                     ' sets my_freeze_field, which makes Label6 clickable through Label6_Click.
-                    Dim ecu As CommonLibVB.EcuUpdateManager.SoftwareInfo = Common.my_ecu_update_manager.FindSoftwareByNameAndCalib(result.fw_version, result.calibration_name)
+                    Dim ecu As CommonLibVB.EcuUpdateManager.SoftwareInfo = Nothing
+                    If Common.my_ecu_update_manager IsNot Nothing Then
+                        ecu = Common.my_ecu_update_manager.FindSoftwareByNameAndCalib(result.fw_version, result.calibration_name)
+                    End If
 
                     If ecu IsNot Nothing Then
                         AddTextAvoidDup(Me.Label6.Text, ecu.Group, False)
