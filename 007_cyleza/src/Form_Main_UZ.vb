@@ -6,9 +6,10 @@ Imports CommonLib
 Imports max_Ex
 
 Public Class Form_Main_UZ
-    Declare Auto Function OpenIcon Lib "user32.dll" (ByVal hwnd As Long) As Long
-    Declare Auto Function SetForegroundWindow Lib "user32.dll" (ByVal hwnd As Long) As Long
+    Declare Auto Function OpenIcon Lib "user32.dll" (ByVal hwnd As IntPtr) As Long
+    Declare Auto Function SetForegroundWindow Lib "user32.dll" (ByVal hwnd As IntPtr) As Long
     Protected Overrides Sub OnHandleCreated(ByVal e As EventArgs)
+        MyBase.OnHandleCreated(e)
         ' Single-instance check. GetProcessesByName includes this process, so an upper bound above
         ' 0 means at least one other copy with the same name is running.
         Dim p() As Process = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
@@ -16,15 +17,15 @@ Public Class Form_Main_UZ
             ' Every process with a main window is restored and brought forward, and then this copy
             ' closes. A process with no window yet reports handle 0 and is skipped.
             For i As Integer = 0 To p.GetUpperBound(0)
-                Dim hWnd As Long = p(i).MainWindowHandle.ToInt32
-                If hWnd <> 0 Then
+                Dim hWnd As IntPtr = p(i).MainWindowHandle
+                If hWnd <> IntPtr.Zero Then
                     OpenIcon(hWnd)
                     SetForegroundWindow(hWnd)
                 End If
             Next
             ' Closing raises FormClosing, which runs MainClose and then Environment.Exit, so the
             ' duplicate ends here.
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End If
     End Sub
 
