@@ -21,22 +21,23 @@ Public Class Form_Main_Welratix
 
     ''''''''''''     DllImport SetForegroundWindow and OpenIcon     '''''''''''' 
     <System.Runtime.InteropServices.DllImport("user32.dll")> _
-    Public Shared Function OpenIcon(ByVal hwnd As Long) As Long
+    Public Shared Function OpenIcon(ByVal hwnd As IntPtr) As Integer
     End Function
 
     <System.Runtime.InteropServices.DllImport("user32.dll")> _
-    Public Shared Function SetForegroundWindow(ByVal hwnd As Long) As Long
+    Public Shared Function SetForegroundWindow(ByVal hwnd As IntPtr) As Integer
     End Function
 
     Protected Overrides Sub OnHandleCreated(ByVal e As System.EventArgs)
+        MyBase.OnHandleCreated(e)
         Dim localByName As Process() = Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName)
         ' An upper bound above 0 means at least two processes share this program's name. Each one
         ' that has a window is restored and brought to the front, then this new instance closes
         ' itself.
         If localByName.GetUpperBound(0) > 0 Then
             For j As Integer = 0 To localByName.GetUpperBound(0)
-                Dim hwnd As Long = CLng(localByName(j).MainWindowHandle.ToInt32)
-                If (hwnd <> 0) Then
+                Dim hwnd As IntPtr = localByName(j).MainWindowHandle
+                If (hwnd <> IntPtr.Zero) Then
                     OpenIcon(hwnd)
                     SetForegroundWindow(hwnd)
                 End If
