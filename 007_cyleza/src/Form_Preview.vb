@@ -42,7 +42,7 @@ Public Class Form_Preview
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub btnZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReducir.Click
+    Private Sub btnZoomIn_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAmpliar.Click
         ' 1.25 is the reciprocal of 0.8, so 1.0 goes to 1.25 and back to 1.0.
         PrintPreviewControl1.Zoom = PrintPreviewControl1.Zoom * 1.25
     End Sub
@@ -52,7 +52,7 @@ Public Class Form_Preview
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub btnZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImprimir.Click
+    Private Sub btnZoomOut_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnReducir.Click
         PrintPreviewControl1.Zoom = PrintPreviewControl1.Zoom * 0.8
     End Sub
     ''' <summary>
@@ -61,7 +61,7 @@ Public Class Form_Preview
     ''' <param name="sender"></param>
     ''' <param name="e"></param>
     ''' <remarks></remarks>
-    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAmpliar.Click
+    Private Sub btnPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnImprimir.Click
 
         PrintDialog1.Document = Me.m_PrintDoc
 
