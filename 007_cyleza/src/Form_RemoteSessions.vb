@@ -194,7 +194,7 @@ Public Class Form_RemoteSessions
         grdSessioni.AutoStretchColumnsToFitWidth = True
         grdSessioni.BorderStyle = BorderStyle.FixedSingle
 
-        grdSessioni.SelectionMode = SourceGrid.GridSelectionMode.Column
+        grdSessioni.SelectionMode = SourceGrid.GridSelectionMode.Row
 
     End Sub
 
