@@ -1,8 +1,10 @@
 Public Class Form_Report
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing only hides, so the instance stays usable for later show_form calls.
-        e.Cancel = True
-        Me.Hide()
+        ' A user close only hides, so the instance stays usable for later show_form calls.
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
