@@ -110,7 +110,7 @@ Public Class Form_TableVars
                     ' Inserisco le variabili nella COMBO RIGA ORIGINE
                     If v.ObjG.IsParametro AndAlso v.NomeID <> _var_dim1.NomeID AndAlso (v.NumColonne = 1 And v.NumRighe = _var_dim1.NumRighe) Then
                         cmbRigaOrigine.Items.Add(v.NomeID)
-                    ElseIf _var_lendim1 IsNot Nothing AndAlso varCompatibili(v, _var_lendim1) Then
+                    ElseIf _var_lendim1 IsNot Nothing AndAlso varCompatibili(v, _var_lendim1) AndAlso Not cmbRigaLen.Items.Contains(v.NomeID) Then
                         ' Inserisco le variabili nella COMBO RIGA LEN
                         cmbRigaLen.Items.Add(v.NomeID)
                     End If
