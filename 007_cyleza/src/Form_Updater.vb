@@ -61,7 +61,7 @@ Public Class Form_Updater
 
     Private Sub bgWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BGworker.RunWorkerCompleted
 
-        If e.Cancelled Then
+        If e.Cancelled OrElse e.Error IsNot Nothing Then
             m_Stato = 1
         Else
             m_Stato = 2
