@@ -110,7 +110,7 @@ Public Class Form_UploadHex
     ''' One file per run, stamped with UTC time. Write errors are ignored so the upload carries on.
     ''' </summary>
     Private Sub CreateDebugDocument(doc As String)
-        Dim path As String = max_Comm.Common.DOC_TOOL & "\" & "Calibration_Creation_Debug-" & DateTime.UtcNow.ToString("yyyyMMddhhmmss") & ".txt"
+        Dim path As String = max_Comm.Common.DOC_TOOL & "\" & "Calibration_Creation_Debug-" & DateTime.UtcNow.ToString("yyyyMMddHHmmss") & ".txt"
         Try
             System.IO.File.WriteAllText(path, doc)
         Catch ex As Exception
@@ -480,15 +480,15 @@ Public Class Form_UploadHex
                 Dim buf1 As String = ""
                 For i = 0 To values.Length - 1
                     If i Mod 16 = 0 Then
-                        If i = 0 Then
-                            buf &= "0x"
-                            buf1 &= "0x"
-                        Else
+                        If i <> 0 Then
                             buf &= vbCrLf
                             buf1 &= vbCrLf
                             buf &= ","
                             buf1 &= ","
                         End If
+                    Else
+                        buf &= ","
+                        buf1 &= ","
                     End If
                     buf &= String.Format("0x{0," & max_len & "}", values(i))
                     buf1 &= String.Format("0x{0," & max_len & "}", values1(i))
@@ -507,7 +507,12 @@ Public Class Form_UploadHex
         ' Pins the worker thread culture so CDbl and date-to-string conversions here do not depend
         ' on the user's locale.
         System.Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
-        e.Result = BworkCloseUploadForm()
+        Try
+            e.Result = BworkCloseUploadForm()
+        Catch
+            Common.myLC02.CloseComPort()
+            Throw
+        End Try
         If BackgroundWorker1.CancellationPending Then
             e.Cancel = True
         End If
@@ -1047,6 +1052,7 @@ Public Class Form_UploadHex
 
             ' The S19 file needs at least two blocks at these fixed start addresses, otherwise
             ' 22001.
+            If fw_s19.Blocks.Count < 2 Then Return 22001
             If fw_s19.Blocks(0).Range.StartAddress <> &H80020000UL Then Return 22001
             If fw_s19.Blocks(1).Range.StartAddress <> &H80100000UL Then Return 22001
             Dim new_fw_name As String = CommonLibVB.LC02.Utils.SearchFirmwareName(fw_s19)
@@ -1055,6 +1061,7 @@ Public Class Form_UploadHex
             ElseIf new_fw_name.ToUpper.StartsWith(group_char) = False Then
                 Return 22002
             Else
+                sc.Close()
                 Dim sb As New max_Comm.LC07.Operation(Me.BackgroundWorker1)
                 Return sb.Upload_Firmware_File__cal_app(fw_s19, ComPort, UPLOAD_START_BLOCK, UPLOAD_BLOCK_SIZE, reset_ee, fail_if_app_present)
             End If
@@ -1120,6 +1127,7 @@ Public Class Form_UploadHex
             End If
         End If
         Dim fw_s19 As New FileFormatMotorolaS19Blocks(hex_content)
+        If fw_s19.Blocks.Count < 2 Then Return 22001
         If fw_s19.Blocks(0).Range.StartAddress <> &H80020000UL Then Return 22001
         If fw_s19.Blocks(1).Range.StartAddress <> &H80100000UL Then Return 22001
         Dim new_fw_name As String = CommonLibVB.LC02.Utils.SearchFirmwareName(fw_s19)
@@ -1215,6 +1223,11 @@ Public Class Form_UploadHex
     End Sub
 
     Private Sub BackgroundWorker1_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        If e.Error IsNot Nothing Then
+            MsgBox(Common.max_Lang.GetText_MainText(32) & vbCrLf & e.Error.Message, MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_TITLE)
+            WorkerCloseForm = True
+            Exit Sub
+        End If
         Dim result As BworkResult = e.Result
         Select Case result.Error_id
             ' Success closes the form. Failure shows the message and leaves the form open.
