@@ -37,7 +37,7 @@ Public Class HexWarningItems
                 If id >= 0 Then
                     ' This drops the "(" and the one character before it, so "A -> B (x)" becomes
                     ' "A -> B".
-                    s = s.Substring(0, id - 1)
+                    s = s.Substring(0, Math.Max(0, id - 1))
                 End If
                 Dim subtokens As String() = s.Split(token_list, StringSplitOptions.RemoveEmptyEntries)
                 If subtokens.Length >= 2 Then
