@@ -342,7 +342,14 @@ Friend NotInheritable Class Inflater
         ''' byte received.
         ''' </summary>
         Friend Sub ReadBytes(ByVal buffer As Byte(), ByVal offset As Integer, ByVal count As Integer)
-            Dim received As Integer = source.Read(buffer, offset, count)
+            Dim received As Integer = 0
+            Do While received < count
+                Dim n As Integer = source.Read(buffer, offset + received, count - received)
+                If n <= 0 Then
+                    Exit Do
+                End If
+                received += n
+            Loop
             Position += received << 3
         End Sub
     End Class
