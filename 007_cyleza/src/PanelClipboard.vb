@@ -76,7 +76,14 @@ Module PanelClipboard
             End If
         Next
 
-        panel.LineList.AddRange(paste_lines.ToArray)
+        For Each line As max_Line In panel.LineList
+            line.Selected = False
+        Next
+        ' As with the controls, a line still on the panel is moved and not added again.
+        For Each line As max_Line In paste_lines
+            line.Selected = True
+            If Not panel.LineList.Contains(line) Then panel.LineList.Add(line)
+        Next
         panel.MoveSelectedLines(delta)
 
         panel.Invalidate()
