@@ -309,6 +309,7 @@ Public Class PlusDiagForm
             Next
 
         End With
+        Return True
     End Function
 
     ''' <summary>
@@ -423,7 +424,11 @@ Public Class PlusDiagForm
                         str_c = "---"
                     End Try
 
-                    str_txt = orig_cd.Converter.VerbalTextIds(str_c)
+                    If IsNumeric(str_c) Then
+                        str_txt = orig_cd.Converter.VerbalTextIds(str_c)
+                    Else
+                        Continue For
+                    End If
 
                     Dim row_index As Integer = Me.SearchRowIndex(Common.max_Lang.GetText_TableLabel(d.NomeID), d.Converter.VerbalX(i - start_offs))
                     If row_index >= 0 Then
@@ -1008,6 +1013,7 @@ Public Class PlusDiagForm
         'modificata
 
         Dim dia As tag_CONTROLLO_DIAG = Me.CDList.Search(nome_azione)
+        If dia Is Nothing Then Return True
         Return Not Common.lic.IsControlloUtente(dia.Operatore)
 
     End Function
@@ -1306,9 +1312,11 @@ Public Class PlusDiagForm
 
                 ' export the data 
                 myStream = New System.IO.FileStream(path, IO.FileMode.Create)
-                _workBook.Export(myStream)
-
-                myStream.Close()
+                Try
+                    _workBook.Export(myStream)
+                Finally
+                    myStream.Close()
+                End Try
             End If
 
         End With
@@ -1547,8 +1555,9 @@ Public Class PlusDiagForm
 
         Me.doc_to_print.DocumentName = "MODIFICA DIAGNOSTICI SMART"
 
-        Dim new_pre As New Form_Preview(Me.doc_to_print)
-        new_pre.ShowDialog(Me)
+        Using new_pre As New Form_Preview(Me.doc_to_print)
+            new_pre.ShowDialog(Me)
+        End Using
 
     End Sub
 #End Region
@@ -1606,7 +1615,7 @@ Public Class PlusDiagForm
                 Dim p As Rectangle = Me.DataGridView_Diag.GetCellDisplayRectangle(e.ColumnIndex, e.RowIndex, True)
 
                 Dim p2 As Point = New Point(CType(p.Location + CType(e.Location, Size), Size)) + CType(New Point(10, 10), Size)
-                p2 = Me.PointToScreen(p2)
+                p2 = Me.DataGridView_Diag.PointToScreen(p2)
                 Me.ContextMenuStrip_Diag.Show(p2)
         End Select
     End Sub
@@ -1634,7 +1643,7 @@ Public Class PlusDiagForm
     End Sub
 
     ''' <summary>
-    ''' sender.ToString returns the menu item text. From the header, every row gets its first
+    ''' sender.ToString returns the menu item text. From the header, every editable row gets its first
     ''' combo item and is written. Otherwise every row of the group gets the chosen text, which
     ''' is valid because rows of one logbook share the same items.
     ''' </summary>
@@ -1647,7 +1656,7 @@ Public Class PlusDiagForm
                 Dim row As DataGridViewRow = Me.DataGridView_Diag.Rows(i)
 
                 With CType(row.Cells(NUM.AZIONE), DataGridViewComboBoxCell)
-                    If .Items.Count > 0 Then
+                    If .Items.Count > 0 AndAlso Not .ReadOnly Then
                         row.Cells(NUM.AZIONE).Value = .Items(0)
                         Me.WriteActiveDiag(row)
 
@@ -1874,8 +1883,9 @@ Public Class PlusDiagForm
 
                 Dim Res As Integer = 0
 
-                If Not row_a.Cells(1).Value.ToString().StartsWith("0xFFFF") Then Return -1
-                If Not row_b.Cells(1).Value.ToString().StartsWith("0xFFFF") Then Return 1
+                Dim head_a As Boolean = Not TypeOf row_a.Cells(NUM.AZIONE) Is DataGridViewComboBoxCell
+                Dim head_b As Boolean = Not TypeOf row_b.Cells(NUM.AZIONE) Is DataGridViewComboBoxCell
+                If head_a <> head_b Then Return If(head_a, -1, 1)
 
                 If row_a.Cells(0).Value <> row_b.Cells(0).Value Then
                     Res = String.Compare(row_a.Cells(0).Value.ToString(), row_b.Cells(0).Value.ToString())
