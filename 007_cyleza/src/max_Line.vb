@@ -43,6 +43,7 @@ Public Class max_Line
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
 
         g.DrawLine(p, p0, p1)
+        p.Dispose()
     End Sub
 
     ' adds some internal variables to keep track
@@ -54,6 +55,9 @@ Public Class max_Line
     ' a method that sets up the "test" objects and builds the test region
 
     Private Sub SetupTestRegions()
+        If TestRegion IsNot Nothing Then TestRegion.Dispose()
+        If TestPath IsNot Nothing Then TestPath.Dispose()
+        If TestPen IsNot Nothing Then TestPen.Dispose()
         ' setup a path and add the segment
 
         TestPath = New Drawing2D.GraphicsPath()
