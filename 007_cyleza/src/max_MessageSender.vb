@@ -197,6 +197,7 @@ Public Class max_MessageSender
             Dim msg As max_Comm.max_Message = messages(n)
 
             Dim ok As Boolean = True
+            Dim flag As Byte = 0
             ' A mask other than all ones changes single bits. The current byte is read first so
             ' the other bits keep their values.
             If msg.Mask <> UInteger.MaxValue Then
@@ -206,6 +207,7 @@ Public Class max_MessageSender
                 If myLC02.Read_Parameter(msg.Offset, 1, 0) = True Then
                     Dim bt As Byte = CByte(myLC02.Get_Local_Buffer_Var(0, 1, False))
                     Dim v As Byte = msg.Vwrite.Items.Item(0)
+                    flag = v
                     ' Any nonzero Vwrite(0) sets the masked bits, and zero clears them. For
                     ' example, byte 5 with mask 2 becomes 7 when setting, and stays 5 when
                     ' clearing.
@@ -214,7 +216,8 @@ Public Class max_MessageSender
                     Else
                         v = CByte(bt And Not msg.Mask)
                     End If
-                    ' The composed byte replaces the requested flag in Vwrite.
+                    ' The composed byte replaces the requested flag in Vwrite. The flag is put
+                    ' back if the write fails.
                     msg.Vwrite.Items.Item(0) = v
                 Else
                     ok = False
@@ -227,6 +230,7 @@ Public Class max_MessageSender
             End If
 
             If myLC02.Write_Parameter(msg.Offset, msg.Size * msg.Len, msg.Vwrite.Items.ToArray()) = False Then
+                If msg.Mask <> UInteger.MaxValue Then msg.Vwrite.Items.Item(0) = flag
                 times -= 1
                 Continue While
             Else
