@@ -361,7 +361,7 @@ Public Class max_Updater_Plus
 
         Dim info As String = GetUpdaterInfo()
         Select Case info
-            Case "NO_INTERNET"
+            Case "NO_INTERNET", "ERROR DownloadFile EXCEPTION MSG: "
                 Return 100
         End Select
         strNEW_CONFIG_NAME = GetUpdaterInfo_NewConfig(info)
@@ -404,7 +404,7 @@ Public Class max_Updater_Plus
         'MAKE TXT FILE
 
         Dim str_full_file_path_TXT As String = DOC_TOOL & DOC_TOOL__CONFIG & ".txt"
-        System.IO.File.WriteAllText(str_full_file_path_TXT, "newconfig" & str_NEW_CONFIG_NUM & vbCrLf & MD5Helper.GenerateHashCode("belsabex" & str_NEW_CONFIG_NUM))
+        System.IO.File.WriteAllText(str_full_file_path_TXT, "newconfig" & vbCrLf & str_NEW_CONFIG_NUM & vbCrLf & MD5Helper.GenerateHashCode("belsabex" & str_NEW_CONFIG_NUM))
 
         bDone = False
         i = 5
@@ -594,7 +594,7 @@ Public Class max_Updater_Plus
             If Not (CreateDocToolFolders()) Then Return False
 
             'DECOMPRESSION
-            Dim zip As ZipFile = ZipFile.Read(UPDATER_FOLDER & NewConfigFileName)
+            Using zip As ZipFile = ZipFile.Read(UPDATER_FOLDER & NewConfigFileName)
             zip.Password = CONFIG_ZIP__PASSWORD
             zip.Encryption = EncryptionAlgorithm.WinZipAes256
             For i = 0 To zip.Entries.Count - 1
@@ -628,6 +628,7 @@ Public Class max_Updater_Plus
                 End If
 
             Next
+            End Using
         Catch ex As Exception
             MsgBox("ERROR IN COPYING NEW CONFIG FILES", MsgBoxStyle.Critical, PROGRAM_NAME)
             Return False
