@@ -265,7 +265,7 @@ Public Class LC02_operation
         End If
 
         If LC02_exchanger.Flash_SetAddr(Start_Addr) = False Then
-          Return -11
+          Return On_Fail(-11)
         End If
 
         .ReportStatus((Info_20487_Flash_Address_OK & Start_Addr.ToString(Info_20593_16bit)))
@@ -282,11 +282,11 @@ Public Class LC02_operation
           If LC02_exchanger.Flash_Write(data) = False Then
             count -= 1
             If count = 0 Then
-              Return -11
+              Return On_Fail(-11)
             End If
 
             If LC02_exchanger.Flash_SetAddr(Start_Addr) = False Then
-              Return -11
+              Return On_Fail(-11)
             End If
             i -= 1
           Else
