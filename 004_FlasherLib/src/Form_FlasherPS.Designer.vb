@@ -293,7 +293,7 @@ Partial Class Form_FlasherPS
         'LogBox
         '
         Me.LogBox.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.LogBox.Location = New System.Drawing.Point(320, 342)
+        Me.LogBox.Location = New System.Drawing.Point(9, 290)
         Me.LogBox.Margin = New System.Windows.Forms.Padding(3, 6, 3, 3)
         Me.LogBox.Multiline = True
         Me.LogBox.Name = "TextBox_wr_log"
@@ -332,7 +332,7 @@ Partial Class Form_FlasherPS
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.Color.WhiteSmoke
-        Me.ClientSize = New System.Drawing.Size(412, 290)
+        Me.ClientSize = New System.Drawing.Size(412, 388)
         Me.Controls.Add(Me.PortGroup)
         Me.Controls.Add(Me.LogBox)
         Me.Controls.Add(Me.InfoGroup)
