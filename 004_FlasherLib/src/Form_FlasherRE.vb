@@ -548,6 +548,8 @@ Public Class Form_FlasherRE
         ' read in the Else branch.
         If e.Cancelled = True Then
 
+        ElseIf e.Error IsNot Nothing Then
+            TextBox_Message_Add(e.Error.Message)
         Else
             Dim ris As max_Comm.WorkerHelper.Result = CType(e.Result, max_Comm.WorkerHelper.Result)
 
