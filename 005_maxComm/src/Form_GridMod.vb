@@ -806,9 +806,9 @@ Partial Public Class Form_GridMod
                             Me.NumericUpDownFunct2Value.Value = CDec(grid.SelectedValue)
                         Catch ex As Exception
 
-                            If CDbl(grid.SelectedValue) > Me.NumericUpDownFunct2Value.Maximum Then
+                            If IsNumeric(grid.SelectedValue) AndAlso CDbl(grid.SelectedValue) > Me.NumericUpDownFunct2Value.Maximum Then
                                 Me.NumericUpDownFunct2Value.Value = Me.NumericUpDownFunct2Value.Maximum
-                            ElseIf CDbl(grid.SelectedValue) < Me.NumericUpDownFunct2Value.Minimum Then
+                            ElseIf IsNumeric(grid.SelectedValue) AndAlso CDbl(grid.SelectedValue) < Me.NumericUpDownFunct2Value.Minimum Then
                                 Me.NumericUpDownFunct2Value.Value = Me.NumericUpDownFunct2Value.Minimum
                             End If
                         End Try
