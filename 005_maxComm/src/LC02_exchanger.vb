@@ -162,7 +162,8 @@ Public Class LC02_exchanger
         Dim t As Integer = timeoutTicks
         If t > 0 Then Interlocked.CompareExchange(timeoutTicks, t - 1, t)
         ' Both counters stop at zero, so a loop testing > 0 always ends.
-        If auxTicks > 0 Then auxTicks -= 1
+        Dim a As Integer = auxTicks
+        If a > 0 Then Interlocked.CompareExchange(auxTicks, a - 1, a)
     End Sub
     ''' <summary>
     ''' Checks a 7-byte frame: bytes 0..3 must be 2, 1, 0, 2, and byte 6 must equal the byte sum of
