@@ -371,15 +371,13 @@ namespace CommonLib
                 }
 
                 // Avvio e ricevo
-                HttpWebResponse response = (HttpWebResponse)request.GetResponse();
-                Stream receiveStream = response.GetResponseStream();
-
-                // Procedo a leggere il testo della pagina
-                string body = (new StreamReader(receiveStream)).ReadToEnd().Trim();
-
-                // Chiudo tutto
-                receiveStream.Close();
-                response.Close();
+                string body;
+                using (HttpWebResponse response = (HttpWebResponse)request.GetResponse())
+                using (Stream receiveStream = response.GetResponseStream())
+                {
+                    // Procedo a leggere il testo della pagina
+                    body = (new StreamReader(receiveStream)).ReadToEnd().Trim();
+                }
 
                 return body;
             }
@@ -417,15 +415,13 @@ namespace CommonLib
                 request.Headers.Add(HttpRequestHeader.AcceptLanguage, "en-US, en; q=0.8, *; q=0.8");
 
                 // Avvio e ricevo
-                HttpWebResponse response = (HttpWebResponse)request.GetResponse();
-                Stream receiveStream = response.GetResponseStream();
-
-                // Procedo a leggere il testo della pagina
-                string body = (new StreamReader(receiveStream, enc)).ReadToEnd().Trim();
-
-                // Chiudo tutto
-                receiveStream.Close();
-                response.Close();
+                string body;
+                using (HttpWebResponse response = (HttpWebResponse)request.GetResponse())
+                using (Stream receiveStream = response.GetResponseStream())
+                {
+                    // Procedo a leggere il testo della pagina
+                    body = (new StreamReader(receiveStream, enc)).ReadToEnd().Trim();
+                }
 
                 // Check header tags
                 const string head_tag = "<HTML>";
