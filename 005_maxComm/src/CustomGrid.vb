@@ -2575,6 +2575,8 @@ Public Class CustomGrid
         MyBase.OnPaint(e)
         If Columns.Count = 0 Then Exit Sub
         If Rows.Count = 0 Then Exit Sub
+        Dim testoColsBrush As New SolidBrush(mColsHeaderForeColor)
+        Dim testoRowsBrush As New SolidBrush(mRowsHeaderForeColor)
         If mColsHeaderOn And mRowsHeaderOn Then
             ' The corner box covers the title and header cells, shaded from the column header
             ' colour to the row header colour. The interpolated value appears there only outside
@@ -2589,7 +2591,7 @@ Public Class CustomGrid
                 Dim testoSize As SizeF = e.Graphics.MeasureString(testo, ColsHeaderFont, angoloSize)
                 Dim tx As Single = (angoloSize.Width - testoSize.Width) / 2 + 1
                 Dim ty As Single = (angoloSize.Height - testoSize.Height) / 2 + 1
-                e.Graphics.DrawString(testo, ColsHeaderFont, New SolidBrush(mColsHeaderForeColor), tx, ty)
+                e.Graphics.DrawString(testo, ColsHeaderFont, testoColsBrush, tx, ty)
             End If
         End If
 
@@ -2615,19 +2617,19 @@ Public Class CustomGrid
             Dim titoloSize As SizeF = e.Graphics.MeasureString(ColsHeaderTitle, ColsHeaderFont, dimensione)
             Dim tx As Single = (dimensione.Width - titoloSize.Width) / 2 + inizio.X
             Dim ty As Single = (dimensione.Height - titoloSize.Height) / 2 + inizio.Y
-            e.Graphics.DrawString(ColsHeaderTitle, ColsHeaderFont, New SolidBrush(mColsHeaderForeColor), tx, ty)
+            e.Graphics.DrawString(ColsHeaderTitle, ColsHeaderFont, testoColsBrush, tx, ty)
             If Not mSlowMode And Not mHideHeaderVarValues AndAlso DotEnabled AndAlso CurrentColVarValue.Trim() <> "" Then
                 Dim testo As String = "" + CurrentColVarValue
                 Dim testoSize As SizeF = e.Graphics.MeasureString(testo, ColsHeaderFont, dimensione)
                 Dim vx As Single = dimensione.Width - testoSize.Width + inizio.X
                 Dim vy As Single = (dimensione.Height - testoSize.Height) / 2 + inizio.Y
-                e.Graphics.DrawString(testo, ColsHeaderFont, New SolidBrush(mColsHeaderForeColor), vx, vy)
+                e.Graphics.DrawString(testo, ColsHeaderFont, testoColsBrush, vx, vy)
                 If Not mRowsHeaderOn Then
                     testo = "" + riformattaValoreRowVar()
                     testoSize = e.Graphics.MeasureString(testo, ColsHeaderFont, dimensione)
                     vx = inizio.X
                     vy = (dimensione.Height - testoSize.Height) / 2 + inizio.Y
-                    e.Graphics.DrawString(testo, ColsHeaderFont, New SolidBrush(mColsHeaderForeColor), vx, vy)
+                    e.Graphics.DrawString(testo, ColsHeaderFont, testoColsBrush, vx, vy)
                 End If
             End If
         End If
@@ -2661,7 +2663,7 @@ Public Class CustomGrid
             Dim bmp As Bitmap = New Bitmap(bmpW, bmpH)
             Dim gBmp As Graphics = Graphics.FromImage(bmp)
             gBmp.Clear(mRowsHeaderBackColor)
-            gBmp.DrawString(RowsHeaderTitle, RowsHeaderFont, New SolidBrush(mRowsHeaderForeColor), 0, 0, formato)
+            gBmp.DrawString(RowsHeaderTitle, RowsHeaderFont, testoRowsBrush, 0, 0, formato)
             gBmp.Dispose()
             bmp.RotateFlip(RotateFlipType.Rotate180FlipNone)
             e.Graphics.DrawImage(bmp, tx, ty)
@@ -2676,13 +2678,16 @@ Public Class CustomGrid
                 Dim bmpVal As Bitmap = New Bitmap(bmpW, bmpH)
                 Dim gVal As Graphics = Graphics.FromImage(bmpVal)
                 gVal.Clear(mRowsHeaderBackColor)
-                gVal.DrawString(testo, RowsHeaderFont, New SolidBrush(mRowsHeaderForeColor), 0, 0, formato)
+                gVal.DrawString(testo, RowsHeaderFont, testoRowsBrush, 0, 0, formato)
                 gVal.Dispose()
                 bmpVal.RotateFlip(RotateFlipType.Rotate180FlipNone)
                 e.Graphics.DrawImage(bmpVal, vx, vy)
                 bmpVal.Dispose()
             End If
         End If
+
+        testoColsBrush.Dispose()
+        testoRowsBrush.Dispose()
 
         ' Guide lines and dot are drawn last so they sit on top of cells and headers.
         If mDotEnabled Then
