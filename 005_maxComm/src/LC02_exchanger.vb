@@ -657,7 +657,7 @@ Public Class LC02_exchanger
 #End Region
 #Region "Funzioni SERIE CON RISPOSTA"
     Public Function Read_SysVar(ByVal offset As Integer, ByVal num_byte As Integer) As Boolean
-        If num_byte > 256 * 256 Then Return False
+        If num_byte >= 256 * 256 Then Return False
         'Calcola il numero passi in funzione della dimensione numerica
         Dim len As UShort = num_byte \ 256 + 1
         ' Page count example: 600 bytes gives 600 \ 256 + 1 = 3 pages, the last carrying 600 Mod
@@ -799,9 +799,9 @@ Public Class LC02_exchanger
     End Function
     'Legge numbyte a partire da offset
     Public Function Read_Parameter(ByVal offset As Integer, ByVal num_byte As Integer, Optional ByVal user_max_error As Byte = 0) As Boolean
-        ' Reads num_byte bytes in pages of 256 bytes. At most 65536 bytes (256 pages); larger
-        ' requests return False without sending anything.
-        If num_byte > 256 * 256 Then Return False
+        ' Reads num_byte bytes in pages of 256 bytes. At most 65535 bytes, as the size field is 16
+        ' bits; larger requests return False without sending anything.
+        If num_byte >= 256 * 256 Then Return False
         'Calcola il numero passi in funzione della dimensione numerica
         Dim len As UShort = num_byte \ 256 + 1
         If num_byte Mod 256 = 0 Then len -= 1
@@ -853,7 +853,7 @@ Public Class LC02_exchanger
         Return CBool(timeout)
     End Function
     Public Function Write_Parameter(ByVal offset As Integer, ByVal num_byte As Integer, ByVal dati As Byte()) As Boolean
-        If num_byte > 256 * 256 Then Return False
+        If num_byte >= 256 * 256 Then Return False
         'Calcola il numero passi in funzione della dimensione numerica
         Dim len As UShort = num_byte \ 256 + 1
         If num_byte Mod 256 = 0 Then len -= 1

@@ -802,7 +802,7 @@ Public Class Exchanger
     Public Function Read_SysVar(offset As Int32, num_byte As Int32) As Boolean
 
 
-        If num_byte > 256 * 256 Then
+        If num_byte >= 256 * 256 Then
             Return False
         End If
 
@@ -1073,7 +1073,7 @@ Public Class Exchanger
         ' Scrive num_byte nella NVM a partire dall'offset indicato. 
         ' come formato dei dati da scrivere si utilizza un array di bytes.
 
-        If num_byte > 256 * 256 Then
+        If num_byte >= 256 * 256 Then
             Return False
         End If
 
