@@ -344,12 +344,14 @@ Public Class LC02_operation
 
       Dim start_addr = addr_start
       Dim count = max_attempts
-      LC02_exchanger.Flash_SetAddr(start_addr)
+      If LC02_exchanger.Flash_SetAddr(start_addr) = False Then
+        Return On_Fail(-11)
+      End If
 
-      While (count > 0) And (start_addr < addr_stop)
+      While (count > 0) And (start_addr <= addr_stop)
         Dim len = (addr_stop - start_addr) + 1
         If len > 256 Then len = 256
-        LC02_exchanger.Flash_Read(CUShort(len))
+        LC02_exchanger.Flash_Read(CUShort(len + len Mod 2))
         myWh.ReportStatus(Info_20581_Read_block & start_addr.ToString(Info_20562_bit))
 
         If myWh.IsCancelled = True Then
