@@ -241,6 +241,7 @@ Public Class LC02_message_received
     Public Function eval_test_status_from_boot() As LC02_test_status
         Dim b As Byte = rx_buffer(5)
         Try
+            If Not [Enum].IsDefined(GetType(LC02_test_status), b) Then Return LC02_test_status.E2_BOOT_TEST_STATUS_EXCEPTION
             Return CType(b, LC02_test_status)
         Catch ex As Exception
             Return LC02_test_status.E2_BOOT_TEST_STATUS_EXCEPTION
@@ -249,6 +250,7 @@ Public Class LC02_message_received
     Public Function eval_app_status_from_boot() As LC02_app_status
         Dim b As Byte = rx_buffer(5)
         Try
+            If Not [Enum].IsDefined(GetType(LC02_app_status), b) Then Return LC02_app_status.APPSTATUS_EXCEPTION
             Return CType(b, LC02_app_status)
         Catch ex As Exception
             Return LC02_app_status.APPSTATUS_EXCEPTION
