@@ -64,6 +64,7 @@ Public Class tag_CONTROLLO_MAX_List
 
     Public Function Save(ByVal txtFileName As String) As Boolean
         Dim writer As System.IO.StreamWriter
+        If Items.Count = 0 Then Return False
         Try
             writer = New System.IO.StreamWriter(txtFileName, False)
         Catch ex As Exception
