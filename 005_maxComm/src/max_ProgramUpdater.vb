@@ -201,6 +201,7 @@ Public Class max_ProgramUpdater
         Dim file_url As String = Common.OpenMessaggioURL(url_aggiornamento & nome_script & ".php", 10000)
 
         If (file_url = "") Then
+            MostraMessaggioLink(lista_messaggi(IndiceMessaggio.FAIL_DOWNLOAD), True, lista_messaggi(IndiceMessaggio.DOWNLOAD_LINK), url_info)
             Return ""
         End If
 
