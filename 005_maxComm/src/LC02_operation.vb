@@ -1312,7 +1312,7 @@ Public Class LC02_operation
       Dim cal As Byte()
       Try
         ' Apri lo Stream dalla locazione del file.
-        Using str As IO.Stream = IO.File.Open(nome_file, IO.FileMode.Open)
+        Using str As IO.Stream = IO.File.Open(nome_file, IO.FileMode.Open, IO.FileAccess.Read)
         ' Costruisce un BinaryFormatter.
         Dim bin As BinaryFormatter = New BinaryFormatter()
         ' Legge dal file il contenuto.

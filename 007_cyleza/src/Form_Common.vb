@@ -2084,7 +2084,7 @@ Public Class Form_Common
 
         Dim reader As Stream = Nothing
         Try
-            reader = File.Open(nome_file, FileMode.Open)
+            reader = File.Open(nome_file, FileMode.Open, FileAccess.Read)
             Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             begun = CType(formatter.Deserialize(reader), max_Comm.tag_SaveParList)
             reader.Close()
@@ -2525,7 +2525,7 @@ Public Class Form_Common
 
             Dim reader As Stream = Nothing
             Try
-                reader = File.Open(openFileDialog1.FileName, FileMode.Open)
+                reader = File.Open(openFileDialog1.FileName, FileMode.Open, FileAccess.Read)
                 Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
                 obj = CType(formatter.Deserialize(reader), max_Comm.tag_SaveParList)
                 reader.Close()
