@@ -771,8 +771,11 @@ Public Class Form_Plot
             worksheet_out.FreezeTopRows = 3
 
             Dim workbook_out_output As System.IO.FileStream = New System.IO.FileStream(iTitleFile, IO.FileMode.Create)
-            workbook_out.Export(workbook_out_output)
-            workbook_out_output.Close()
+            Try
+                workbook_out.Export(workbook_out_output)
+            Finally
+                workbook_out_output.Close()
+            End Try
             ' Reopens the file just written, so the chart shows the saved recording with a legend.
             Call Load_Enh(iTitleFile)
 
