@@ -612,6 +612,7 @@ Partial Public Class Form_Advanced
             If Not Setup_Conferma_Chiusura() Then
                 Return
             End If
+            DataGridModificato = False
         End If
         Me.Close()
     End Sub
@@ -965,6 +966,7 @@ Partial Public Class Form_Advanced
 
     Private Sub DataGridControllo_DoubleClick(ByVal sender As Object, ByVal e As EventArgs) Handles DataGridControllo.DoubleClick
         With Me.DataGridControllo
+            If CurrentRow < 0 OrElse CurrentCol < 0 Then Exit Sub
             Select Case .Columns(CurrentCol).HeaderText
                 Case "CONVERTITORE"
                     Dim conv As String = CStr(.Rows(CurrentRow).Cells(CurrentCol).Value)
