@@ -86,6 +86,11 @@ Public Class CylezaTests
     End Sub
 
     <Fact>
+    Public Sub EcuInfoLogBook_ReadsTheFourByteTimeStamp()
+        Assert.Equal(70000L, New EcuInfo.LogBook(0, New Byte() {0, &H80, &H70, &H11, &H1, 0}).GetTime())
+    End Sub
+
+    <Fact>
     Public Sub NomeCalibrazione_ReadsTheNameFromTheCalibrationBuffer()
         Dim cm As New tag_CONTROLLO_MAX_List
         ' The entry is looked up under a hidden name, which the lookup gives as its key in brackets.
@@ -102,7 +107,7 @@ Public Class CylezaTests
     <Fact>
     Public Sub HexWarning_PicksTheUpgradeLineOfTheFirmware()
         Dim nl = Environment.NewLine
-        Dim chk As New HexWarningUpgradeInfoChecker("SRC -> DST" & nl & "QM01V0203 -> QM01V0300" & nl & "QF02V0100 -> QF02V0200 x (offline only)" & nl)
+        Dim chk As New HexWarningUpgradeInfoChecker("SRC -> DST" & nl & "(note)" & nl & "QM01V0203 -> QM01V0300" & nl & "QF02V0100 -> QF02V0200 x (offline only)" & nl)
 
         Dim up = chk.Check("QF02V0100")
         Assert.True(up.ShowWarningMessage)

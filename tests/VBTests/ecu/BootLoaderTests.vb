@@ -81,4 +81,25 @@ Public Class BootLoaderTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' The compressed (super) upload (LC07) of an application that LZ4 cannot shrink: each chunk
+    ''' is cut until it fits one frame, and the bank then holds the file's bytes.
+    ''' </summary>
+    <Fact>
+    Public Sub Lc07CompressedUploadOfIncompressibleDataEnds()
+        Dim app(32767) As Byte
+        Dim rnd As New Random(7)
+        rnd.NextBytes(app)
+        Dim s19 As New FileFormatMotorolaS19Blocks(System.Text.Encoding.ASCII.GetBytes(New BinaryConverterMotorolaS19(Blocks(&H80020000UI, Calibration, &H80100000UI, app)).Text))
+        Using ecu As New StandInTests.StandIn("--lc07"), worker As New BackgroundWorker()
+            Dim upload = Task.Run(Function() New LC07.Operation(worker).Upload_Firmware_File__cal_app_2(s19, ecu.Port))
+            Assert.True(upload.Wait(60000))
+            Dim ex As New LC07.Exchanger()
+            Assert.True(ex.Connect(ecu.Port) AndAlso ex.Send_Reset() AndAlso ex.Boot_Connect(ecu.Port))
+            Assert.True(ex.Boot_Read(&H8000US, &H80100000UI))
+            Assert.Equal(app.Take(32768), ex.GetRxDataBuffer().Take(32768))
+            ex.Boot_Disconnect()
+        End Using
+    End Sub
+
 End Class

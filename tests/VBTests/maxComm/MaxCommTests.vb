@@ -215,4 +215,56 @@ Public Class MaxCommTests
         Assert.Equal(rat, again.ImportBlueRatFunc({2, 10, 1, 1, 0}))
     End Sub
 
+    ''' <summary>
+    ''' A stored converter with an empty field opens; a file that cannot be read is not
+    ''' overwritten by the next import.
+    ''' </summary>
+    <Fact>
+    Public Sub ConverterReaderOpensAnEmptyFieldAndLeavesAnUnreadableFileAsItIs()
+        Dim dir As String = NewTempDir()
+        Dim ds As New DataSet()
+        Dim t As DataTable = ds.Tables.Add("Table")
+        For Each f As String In tag_Converter.Fields_Names
+            t.Columns.Add(f, GetType(String))
+        Next
+        t.Rows.Add("OLD")
+        DataSetManager.Write(ds, dir & "Table.ini", True)
+        Dim reader As New cConverterReader(dir)
+        reader.Open()
+        Assert.True(reader.Search("OLD"))
+
+        File.WriteAllText(dir & "Table.ini", "not a table")
+        Dim broken As New cConverterReader(dir)
+        broken.Open()
+        broken.ImportBlueRatFunc({2, 10, 1, 1, 0})
+        Assert.Equal("not a table", File.ReadAllText(dir & "Table.ini"))
+    End Sub
+
+    <Fact>
+    Public Sub BlueTypeNamesAreFoundInAnyCase()
+        Assert.Equal(CByte(2), BlueVarType.GetLen("Int16"))
+        Assert.Equal(CByte(1), BlueVarType.GetSign("Int16"))
+        Assert.Equal(CByte(4), BlueVarType.GetLen("uint32"))
+    End Sub
+
+    ''' <summary>
+    ''' A revision part above 9 and a production year below 2010 are written back as read and as
+    ''' given: day 45 of 2005 packs to 4505.
+    ''' </summary>
+    <Fact>
+    Public Sub SerialNumberWritesATwoDigitRevisionPartAndAYearBefore2010()
+        Assert.Equal(CByte(&HA5), New LC02_serial_number(New Byte() {1, 0, 0, 1, 0, 0, &HA5, &H11, &H2C}).ToEcuByte()(6))
+        Dim s As New LC02_serial_number()
+        s.FromUserText("1", "1", "1.0", "14/02/2005")
+        Dim b As Byte() = s.ToEcuByte()
+        Assert.Equal(4505, b(7) * 256 + b(8))
+    End Sub
+
+    <Fact>
+    Public Sub DiagnosticsSortByNumericCodeWithUncodedOnesLast()
+        Dim diags As New List(Of tag_Diag) From {New tag_Diag("A", Nothing, ""), New tag_Diag("A", Nothing, "10"), New tag_Diag("A", Nothing, "9")}
+        diags.Sort(New tag_SaveParList_SortDiags())
+        Assert.Equal({"9", "10", ""}, diags.Select(Function(d) d.CodiceErrore).ToArray())
+    End Sub
+
 End Class

@@ -68,6 +68,23 @@ Public Class ServerStandInTests
         Assert.Equal("", up.NewConfigFileName)
     End Sub
 
+    ''' <summary>Without a server to reach, uploading the configuration stops as no connection (100).</summary>
+    <Fact>
+    Public Sub ConfigurationUpload_WithoutServerReportsNoConnection()
+        Dim closed As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        closed.Start()
+        Dim port As Integer = CType(closed.LocalEndpoint, IPEndPoint).Port
+        closed.Stop()
+        Dim upload = Task.Run(Function() InHome("http://127.0.0.1:" & port, AddressOf UploadWithoutServer))
+        Assert.True(upload.Wait(60000))
+        Assert.True(upload.Result Is Nothing, upload.Result)
+    End Sub
+
+    Private Shared Sub UploadWithoutServer()
+        cyleza.Common.max_User = New UserSettings(cyleza.Common.TEMP_FOLDER & "settings.xml")
+        Assert.Equal(100, New max_Updater_Plus(True).UploadCurrentConfig())
+    End Sub
+
     ''' <summary>
     ''' Runs a check against a stand-in that serves the configuration that the program integrates, under number 2.
     ''' </summary>
