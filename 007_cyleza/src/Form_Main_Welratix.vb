@@ -42,7 +42,7 @@ Public Class Form_Main_Welratix
                     SetForegroundWindow(hwnd)
                 End If
             Next
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         End If
     End Sub
 
