@@ -625,8 +625,10 @@ Public Class Form_Common
         Me.Top = System.Windows.Forms.Screen.PrimaryScreen.WorkingArea.Top
     End Sub
     Private Sub Form_Common_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        e.Cancel = True
-        Me.Hide()
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Me.Hide()
+        End If
     End Sub
 #End Region
 

@@ -17,13 +17,15 @@ Public Class Form_Find
     End Sub
 
     ''' <summary>
-    ''' Cancelling keeps the instance for reuse; clearing p_TRIP makes the next search restart from
-    ''' the grid selection.
+    ''' Cancelling a user close keeps the instance for reuse; clearing p_TRIP makes the next search
+    ''' restart from the grid selection.
     ''' </summary>
     Private Sub Form_Find_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        Me.p_TRIP = -1
-        Me.Hide()
-        e.Cancel = True
+        If e.CloseReason = CloseReason.UserClosing Then
+            Me.p_TRIP = -1
+            Me.Hide()
+            e.Cancel = True
+        End If
     End Sub
 
     ''' <summary>

@@ -30,7 +30,7 @@ Public Sub Chiudi()
     Private Sub Form_FloatList_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' An ordinary close cancels itself and hides the list, so its windows stay alive and the
         ' list can be shown again.
-        If workaround_close_Form_FloatList = False Then
+        If workaround_close_Form_FloatList = False AndAlso e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
             Me.Hide()
         End If

@@ -261,7 +261,7 @@ Public Class Form_Plot
     ''' A user close only hides the window. Chiudi sets _ExitPlot so the form really closes.
     ''' </summary>
     Private Sub Form_Plot_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        If Not _ExitPlot Then
+        If Not _ExitPlot AndAlso e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
             Me.Hide()
         End If

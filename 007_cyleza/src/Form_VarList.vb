@@ -182,7 +182,7 @@ Partial Public Class Form_VarList
     Private Sub Form_VarList_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing
         'Impedisce la chiusura della finestra. 
         'La nasconde e basta, così evitiamo che venga ricostruita (con conseguente perdità dei dati impostati)
-        If AllowDispose = False Then
+        If AllowDispose = False AndAlso e.CloseReason = CloseReason.UserClosing Then
             ' Unless ChiudiFinestra ran first, closing only hides the form, so this instance and
             ' its list stay alive.
             e.Cancel = True

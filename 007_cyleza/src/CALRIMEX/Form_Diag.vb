@@ -29,10 +29,10 @@ Public Class Form_Diag
 
     ''' <summary>
     ''' Cancelling the close and hiding keeps this instance and its last fault display for reuse.
-    ''' Every close request ends here until CloseExt sets the flag.
+    ''' Every user close ends here until CloseExt sets the flag.
     ''' </summary>
     Private Sub Form_Closing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
-        If Not bCancelClosing Then
+        If Not bCancelClosing AndAlso e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
             Me.Hide()
         End If

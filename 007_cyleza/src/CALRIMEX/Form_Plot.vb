@@ -299,7 +299,7 @@ Public Class Form_Plot
     Private Sub Form_Plot_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' A user close only hides the form, so it keeps its curves. Only CloseExt sets
         ' should_close_ and really closes it.
-        If Not should_close_ Then
+        If Not should_close_ AndAlso e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
             Hide()
         Else
