@@ -73,14 +73,16 @@ Public Class Form_Main_LF
         If Not Has_Closed Then
             Debug.Print("Chiusura CyleZa")
 
-            ' Set before MainClose runs, so MainClose runs at most once. If it returns False this
-            ' close is cancelled, but a later close attempt skips it and goes ahead.
+            ' Set before MainClose runs, so MainClose does not run again while it is running. If it
+            ' returns False this close is cancelled and the flag is cleared, so a later close runs
+            ' it again.
             Has_Closed = True
 
             Dim iRes As Boolean = Common.obj_Form_Common.ExecProcess(Form_Common.Wop.MainClose, True, Nothing)
 
             If Not iRes Then
                 e.Cancel = True
+                Has_Closed = False
             End If
         End If
 

@@ -85,13 +85,14 @@ Public Class Form_Main_RE
 
     Private Sub Form_Main_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
 
-        ' prog_close is set before MainClose runs, so that process runs at most once. If it
-        ' returns False the close is cancelled, and any later close request skips MainClose and
-        ' closes directly.
+        ' prog_close is set before MainClose runs, so that process does not run again while it is
+        ' running. If it returns False the close is cancelled and the flag is cleared, so a later
+        ' close request runs MainClose again.
         If prog_close = False Then
             prog_close = True
             If Common.obj_Form_Common.ExecProcess(Form_Common.Wop.MainClose, True, Nothing) = False Then
                 e.Cancel = True
+                prog_close = False
             End If
         End If
 
