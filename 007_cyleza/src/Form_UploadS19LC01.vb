@@ -84,7 +84,7 @@ Public Class Form_UploadS19LC01
     End Sub
 
     Private Sub Save_log_file(ByVal in_log_str As String)
-        Dim str As String = max_Comm.Common.DOC_TOOL & "LC0X_log_" & DateTime.UtcNow.ToString("yyyy_MM_dd_hh_mm_ss") & ".csv"
+        Dim str As String = max_Comm.Common.DOC_TOOL & "LC0X_log_" & DateTime.UtcNow.ToString("yyyy_MM_dd_HH_mm_ss") & ".csv"
 
         Try
             ' Any write error is swallowed, and the caller gets no sign of it.
@@ -119,7 +119,12 @@ Public Class Form_UploadS19LC01
         Threading.Thread.CurrentThread.CurrentCulture = New System.Globalization.CultureInfo("en-US")
 
         Dim worker As BackgroundWorker = CType(sender, BackgroundWorker)
-        args.Result = Do_work(worker)
+        Try
+            args.Result = Do_work(worker)
+        Catch
+            Common.myLC01.CloseComPort()
+            Throw
+        End Try
 
         If BackgroundWorker1.CancellationPending Then args.Cancel = True
     End Sub
@@ -212,6 +217,12 @@ Public Class Form_UploadS19LC01
     End Sub
 
     Private Sub ReadingCompleted(ByVal sender As Object, ByVal args As RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
+        If args.Error IsNot Nothing Then
+            MsgBox(args.Error.Message, MsgBoxStyle.Critical, max_Comm.Common.PROGRAM_TITLE)
+            is_close_form_by_activated_var = True
+            HasErrors = True
+            Exit Sub
+        End If
         Dim result As SomeResultData = CType(args.Result, SomeResultData)
 
         ' Status 0 closes the form with OK. Any other code shows a message and leaves the form
