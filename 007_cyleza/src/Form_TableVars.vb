@@ -123,7 +123,7 @@ Public Class Form_TableVars
                     ' Inserisco le variabili nella COMBO COL ORIGINE
                     If v.ObjG.IsParametro AndAlso v.NomeID <> _var_dim1.NomeID AndAlso (v.NumRighe = 1 And v.NumColonne = _var_dim1.NumColonne) Then
                         cmbColOrigine.Items.Add(v.NomeID)
-                    ElseIf _var_dim2 IsNot Nothing AndAlso varCompatibili(v, _var_dim2) Then
+                    ElseIf _var_dim2 IsNot Nothing AndAlso varCompatibili(v, _var_dim2) AndAlso Not cmbColLen.Items.Contains(v.NomeID) Then
                         ' Inserisco le variabili nella COMBO COL LEN
                         cmbColLen.Items.Add(v.NomeID)
                     End If
@@ -132,7 +132,7 @@ Public Class Form_TableVars
         ' Inserisco le variabili che servono per determinare la LEN VARIABILE di Dim1,Dim2
         If _var_dim1.NumColonne > 1 Or _var_dim1.NumRighe > 1 Then
             For Each v As tag_CONTROLLO_MAX In cmList.Items
-                If v.ObjG.IsVariabile Then
+                If v.ObjG.IsVariabile AndAlso Not cmbVarLen.Items.Contains(v.NomeID) Then
                     cmbVarLen.Items.Add(v.NomeID)
                 End If
             Next
