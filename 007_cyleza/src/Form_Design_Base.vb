@@ -356,9 +356,10 @@ Public Partial Class Form_Design_Base
                 End If
 
                 Dim cpanel As Control = CType(sender, Control)
-                ' DragEventArgs coordinates are in screen space. They are snapped first and then
-                ' converted to panel coordinates.
-                Dim p2 As Point = sender.PointToClient(New Point(Common.SnapCoord(e.X), Common.SnapCoord(e.Y)))
+                ' DragEventArgs coordinates are in screen space. They are converted to panel
+                ' coordinates and then snapped.
+                Dim p2 As Point = sender.PointToClient(New Point(e.X, e.Y))
+                p2 = New Point(Common.SnapCoord(p2.X), Common.SnapCoord(p2.Y))
                 Dim ge2 As New GraphicalControl(Evento, p2, True)
                 ge2.EditMenu = obj_Form_Common.ContextMenuObj
                 ge2.CONTROLLO_MAX = cm2
