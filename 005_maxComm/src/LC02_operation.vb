@@ -254,7 +254,7 @@ Public Class LC02_operation
 
         End While
         If end_flag = False Then
-          Return -10
+          Return On_Fail(-10)
         End If
 
         Dim Start_Addr = item.StartAddr
@@ -265,7 +265,7 @@ Public Class LC02_operation
         End If
 
         If LC02_exchanger.Flash_SetAddr(Start_Addr) = False Then
-          Return -11
+          Return On_Fail(-11)
         End If
 
         .ReportStatus((Info_20487_Flash_Address_OK & Start_Addr.ToString(Info_20593_16bit)))
@@ -282,12 +282,13 @@ Public Class LC02_operation
           If LC02_exchanger.Flash_Write(data) = False Then
             count -= 1
             If count = 0 Then
-              Return -11
+              Return On_Fail(-11)
             End If
 
             If LC02_exchanger.Flash_SetAddr(Start_Addr) = False Then
-              Return -11
+              Return On_Fail(-11)
             End If
+            i -= 1
           Else
             LC02_copy_offset += 128
             Start_Addr += 128
@@ -343,12 +344,14 @@ Public Class LC02_operation
 
       Dim start_addr = addr_start
       Dim count = max_attempts
-      LC02_exchanger.Flash_SetAddr(start_addr)
+      If LC02_exchanger.Flash_SetAddr(start_addr) = False Then
+        Return On_Fail(-11)
+      End If
 
-      While (count > 0) And (start_addr < addr_stop)
+      While (count > 0) And (start_addr <= addr_stop)
         Dim len = (addr_stop - start_addr) + 1
         If len > 256 Then len = 256
-        LC02_exchanger.Flash_Read(CUShort(len))
+        LC02_exchanger.Flash_Read(CUShort(len + len Mod 2))
         myWh.ReportStatus(Info_20581_Read_block & start_addr.ToString(Info_20562_bit))
 
         If myWh.IsCancelled = True Then
@@ -1309,13 +1312,14 @@ Public Class LC02_operation
       Dim cal As Byte()
       Try
         ' Apri lo Stream dalla locazione del file.
-        Dim str As IO.Stream = IO.File.Open(nome_file, IO.FileMode.Open)
+        Using str As IO.Stream = IO.File.Open(nome_file, IO.FileMode.Open, IO.FileAccess.Read)
         ' Costruisce un BinaryFormatter.
         Dim bin As BinaryFormatter = New BinaryFormatter()
         ' Legge dal file il contenuto.
         outer_buffer = CType(bin.Deserialize(str), tag_SaveParList)
         ' Chiude il file.
         str.Close()
+        End Using
 
       Catch ex As Exception
         Return On_Fail(205)

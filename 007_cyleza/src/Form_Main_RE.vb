@@ -85,13 +85,14 @@ Public Class Form_Main_RE
 
     Private Sub Form_Main_FormClosing(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
 
-        ' prog_close is set before MainClose runs, so that process runs at most once. If it
-        ' returns False the close is cancelled, and any later close request skips MainClose and
-        ' closes directly.
+        ' prog_close is set before MainClose runs, so that process does not run again while it is
+        ' running. If it returns False the close is cancelled and the flag is cleared, so a later
+        ' close request runs MainClose again.
         If prog_close = False Then
             prog_close = True
             If Common.obj_Form_Common.ExecProcess(Form_Common.Wop.MainClose, True, Nothing) = False Then
                 e.Cancel = True
+                prog_close = False
             End If
         End If
 
@@ -216,7 +217,10 @@ Public Class Form_Main_RE
 
                     ' An unknown firmware and calibration pair marks the unit "Non Supportata" and
                     ' sets my_freeze_field, which makes Label6 clickable through Label6_Click.
-                    Dim ecu As CommonLibVB.EcuUpdateManager.SoftwareInfo = Common.my_ecu_update_manager.FindSoftwareByNameAndCalib(result.fw_version, result.calibration_name)
+                    Dim ecu As CommonLibVB.EcuUpdateManager.SoftwareInfo = Nothing
+                    If Common.my_ecu_update_manager IsNot Nothing Then
+                        ecu = Common.my_ecu_update_manager.FindSoftwareByNameAndCalib(result.fw_version, result.calibration_name)
+                    End If
 
                     If ecu IsNot Nothing Then
                         AddTextAvoidDup(Me.Label6.Text, ecu.Group, False)
