@@ -155,14 +155,7 @@ Public Class Form_Float
         Next
         ' Anchors use Width and Height as they are when this runs; the Resize handler keeps them
         ' at the current size.
-        DragAggancio(0) = New Point(0, 0)
-        DragAggancio(1) = New Point(CInt(Width / 2), 0)
-        DragAggancio(2) = New Point(0 + Width, 0)
-        DragAggancio(3) = New Point(0 + Width, CInt(0 + Height / 2))
-        DragAggancio(4) = New Point(0 + Width, 0 + Height)
-        DragAggancio(5) = New Point(CInt(0 + Width / 2), 0 + Height)
-        DragAggancio(6) = New Point(0, 0 + Height)
-        DragAggancio(7) = New Point(0, CInt(0 + Height / 2))
+        Form_Float_Resize(Me, EventArgs.Empty)
     End Sub
     Private Sub Form_Float_Resize(sender As Object, e As EventArgs) Handles MyBase.Resize
         DragAggancio(0) = New Point(0, 0)
