@@ -134,7 +134,7 @@ namespace ASAP2Lib
                 if (endtag_index >= 0 && begintag_index <= endtag_index - 2)
                 {
                     // Comment found => Remove it
-                    t = t.Remove(begintag_index, endtag_index - begintag_index + 1 + "*/".Length);
+                    t = t.Remove(begintag_index, endtag_index - begintag_index + "*/".Length);
                     begintag_index = t.IndexOf("/*");
                 }
                 else

@@ -360,7 +360,12 @@ internal sealed class Inflater
 		/// </summary>
 		internal void ReadBytes(byte[] buffer, int offset, int count)
 		{
-			int read = _baseStream.Read(buffer, offset, count);
+			int read = 0;
+			while (read < count) {
+				int n = _baseStream.Read(buffer, offset + read, count - read);
+				if (n <= 0) break;
+				read += n;
+			}
 			_totalIn += read << 3;
 		}
 	}

@@ -27,6 +27,9 @@ ASAP2_VERSION 1 60
     /begin CHARACTERISTIC Curve """" CURVE 0x1010 RL_UBYTE 0 NO_COMPU_METHOD 0 255
       /begin AXIS_DESCR COM_AXIS Speed CM_HALF 8 0 1000 AXIS_PTS_REF SpeedAxis /end AXIS_DESCR
     /end CHARACTERISTIC
+    /begin CHARACTERISTIC FixCurve """" CURVE 0x1018 RL_UBYTE 0 NO_COMPU_METHOD 0 255
+      /begin AXIS_DESCR FIX_AXIS NO_INPUT_QUANTITY NO_COMPU_METHOD 4 0 75 FIX_AXIS_PAR_DIST 0 25 4 /end AXIS_DESCR
+    /end CHARACTERISTIC
     /begin CHARACTERISTIC Block """" VAL_BLK 0x1020 RL_UBYTE 0 NO_COMPU_METHOD 0 255 NUMBER 3 /end CHARACTERISTIC
     /begin AXIS_PTS SpeedAxis """" 0x3000 Speed RL_AXIS 0 CM_HALF 8 0 1000 /end AXIS_PTS
     /begin FUNCTION F1 """"
@@ -76,9 +79,10 @@ ASAP2_VERSION 1 60
         [Fact]
         public void CurveTextAndValueBlockByNumber()
         {
-            ASAP2 a = Parse(A2L);
+            ASAP2 a = Parse(A2L + "/* last */");
             var curve = a.AdjustableObjects["Curve"].O_CURVE;
             Assert.Equal(8, curve.C.PhysValues.Length);
+            Assert.Equal(4, a.AdjustableObjects["FixCurve"].O_CURVE.C.PhysValues.Length);
             Assert.Equal(2, curve.ToStrings().Length);
             Assert.Equal(3, a.AdjustableObjects["Block"].O_VAL_BLK.C.PhysValues.Length);
         }

@@ -95,6 +95,7 @@ namespace ASAP2Lib.Sections
             {
                 case E_AxisPointsType.Values.T_COM_AXIS:
                 case E_AxisPointsType.Values.T_RES_AXIS:
+                case E_AxisPointsType.Values.T_FIX_AXIS:
                     break;
 
                 default:
