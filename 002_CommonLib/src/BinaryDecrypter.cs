@@ -31,7 +31,7 @@ namespace CommonLib
         public BinaryDecrypter(string cr_str1)
         {
             key = "1234567890ABCDEFGHIJKLMNOPQRSTUV";  //默认的密钥
-            another_key = "W!X@Y#Z$4567890abcdefghijklmnopqrstu";//默认的密钥
+            another_key = "CR_STRING_2_PLACEHOLDER_32_CHARS";//默认的密钥
 
             dest = new byte[0];
 
@@ -94,12 +94,12 @@ namespace CommonLib
         /// <summary>
         /// 加密字符串
         /// </summary>
-        private string key = "!@#$%^&*()_+ABCDEFGHIJKLMNOPQRSTUV";
+        private string key = "CR_STRING_1_PLACEHOLDER_32_CHARS";
 
         /// <summary>
         /// 加密字符串
         /// </summary>
-        private string another_key = "~_+[]{}abcdefghijklmnopqrstu";
+        private string another_key = "CR_STRING_2_PLACEHOLDER_32_CHARS";
 
         /// <summary>
         /// 解密函数的第一个密钥

@@ -134,6 +134,12 @@ namespace CSharpTests
             enc.Data[10] ^= 1;                        // a changed byte fails the CRC: no data
             dec.ProcessBytes(enc.Data);
             Assert.Empty(dec.Data);
+            foreach (var pair in new[] { Tuple.Create(new BinaryEncrypter(), new BinaryDecrypter()), Tuple.Create(new BinaryEncrypter(k1), new BinaryDecrypter(k1)) })
+            {                                         // the default keys of both sides match
+                pair.Item1.ProcessBytes(plain);
+                pair.Item2.ProcessBytes(pair.Item1.Data);
+                Assert.Equal(plain, pair.Item2.Data.Take(plain.Length));
+            }
         }
 
         [Fact]
