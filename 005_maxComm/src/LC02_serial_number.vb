@@ -301,7 +301,7 @@ Public Class LC02_serial_number
             If month < 1 Or month > 12 Then
                 Return SerialNumberError.HwDateMonthError
             End If
-            If year < 2000 Or month > 2015 Then
+            If year < 2000 Or year > 2099 Then
                 Return SerialNumberError.HwDateYearError
             End If
             'get date and check if date is valid

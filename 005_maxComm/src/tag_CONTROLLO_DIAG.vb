@@ -265,13 +265,11 @@ Public Class tag_CONTROLLO_DIAG
                 Next
             Next
 
-            ' Verbal converters map each default through Compute; every other mode forces all
-            ' defaults to 0.
+            ' Verbal converters map each default through Compute; every other mode keeps the
+            ' defaults as read.
             For n As Integer = 0 To NumRighe * NumColonne - 1
                 If Converter.CurrentMode = ConverterMode.VERBAL Then
                     elements(n) = CStr(Converter.Compute(CDbl(elements(n))))
-                Else
-                    elements(n) = CStr(0)
                 End If
             Next
             Return elements

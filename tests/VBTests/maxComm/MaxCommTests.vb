@@ -249,7 +249,7 @@ Public Class MaxCommTests
 
     ''' <summary>
     ''' A revision part above 9 and a production year below 2010 are written back as read and as
-    ''' given: day 45 of 2005 packs to 4505.
+    ''' given: day 45 of 2005 packs to 4505. A year past 2099, which two digits cannot hold, is refused.
     ''' </summary>
     <Fact>
     Public Sub SerialNumberWritesATwoDigitRevisionPartAndAYearBefore2010()
@@ -258,6 +258,16 @@ Public Class MaxCommTests
         s.FromUserText("1", "1", "1.0", "14/02/2005")
         Dim b As Byte() = s.ToEcuByte()
         Assert.Equal(4505, b(7) * 256 + b(8))
+        Assert.Equal(LC02_serial_number.SerialNumberError.HwDateYearError, s.FromUserText("1", "1", "1.0", "14/02/2100"))
+    End Sub
+
+    ''' <summary>A diagnostic's defaults stay as read when its converter is not verbal.</summary>
+    <Fact>
+    Public Sub DiagnosticDefaultsAreKeptWithANonVerbalConverter()
+        Dim d As New tag_CONTROLLO_DIAG With {.Converter = New tag_Converter("C")}
+        d.add("LEN", "2")
+        d.add("DEFAULT", "3 4")
+        Assert.Equal({"3", "4"}, d.DefualtValue_ToStringArray())
     End Sub
 
     <Fact>
