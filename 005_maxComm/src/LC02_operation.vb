@@ -1314,7 +1314,7 @@ Public Class LC02_operation
         ' Apri lo Stream dalla locazione del file.
         Using str As IO.Stream = IO.File.Open(nome_file, IO.FileMode.Open, IO.FileAccess.Read)
         ' Costruisce un BinaryFormatter.
-        Dim bin As BinaryFormatter = New BinaryFormatter()
+        Dim bin As BinaryFormatter = New BinaryFormatter() With {.Binder = New tag_SaveParList_Binder}
         ' Legge dal file il contenuto.
         outer_buffer = CType(bin.Deserialize(str), tag_SaveParList)
         ' Chiude il file.

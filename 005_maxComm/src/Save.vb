@@ -127,3 +127,18 @@ Public Class tag_SaveParList_SortDiags
         End If
     End Function
 End Class
+
+''' <summary>
+''' Lets a BinaryFormatter build only the classes of a saved set, so that reading a calibration
+''' file creates no other type.
+''' </summary>
+Public Class tag_SaveParList_Binder
+    Inherits System.Runtime.Serialization.SerializationBinder
+    Public Overrides Function BindToType(assemblyName As String, typeName As String) As Type
+        Dim t As Type = Type.GetType(typeName & ", " & assemblyName)
+        If Array.IndexOf(New Type() {GetType(tag_SaveParList), GetType(tag_SavePar), GetType(tag_Diag), GetType(List(Of tag_SavePar)), GetType(List(Of tag_Diag))}, t) < 0 Then
+            Throw New System.Runtime.Serialization.SerializationException(typeName)
+        End If
+        Return t
+    End Function
+End Class

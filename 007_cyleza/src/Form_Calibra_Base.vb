@@ -675,7 +675,7 @@ Partial Public Class Form_Calibra_Base
         Dim saved As New max_Comm.tag_SaveParList
         Try
             Using stream As IO.Stream = IO.File.Open(path, IO.FileMode.Open, IO.FileAccess.Read)
-                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter
+                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter With {.Binder = New max_Comm.tag_SaveParList_Binder}
                 saved = CType(formatter.Deserialize(stream), max_Comm.tag_SaveParList)
             End Using
         Catch ex As Exception

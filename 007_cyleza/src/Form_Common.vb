@@ -2087,7 +2087,7 @@ Public Class Form_Common
         Dim reader As Stream = Nothing
         Try
             reader = File.Open(nome_file, FileMode.Open, FileAccess.Read)
-            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() With {.Binder = New max_Comm.tag_SaveParList_Binder}
             begun = CType(formatter.Deserialize(reader), max_Comm.tag_SaveParList)
             reader.Close()
         Catch ex As Exception
@@ -2528,7 +2528,7 @@ Public Class Form_Common
             Dim reader As Stream = Nothing
             Try
                 reader = File.Open(openFileDialog1.FileName, FileMode.Open, FileAccess.Read)
-                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+                Dim formatter As New System.Runtime.Serialization.Formatters.Binary.BinaryFormatter() With {.Binder = New max_Comm.tag_SaveParList_Binder}
                 obj = CType(formatter.Deserialize(reader), max_Comm.tag_SaveParList)
                 reader.Close()
             Catch ex As Exception
