@@ -93,8 +93,8 @@ Public Class Form_ConfigReport
         'удаляем transform заголовки
         gl1.RemoveRange(0, 2)
         gl2.RemoveRange(0, 2)
-        gl1.Sort()
-        gl2.Sort()
+        gl1.Sort(StringComparer.Ordinal)
+        gl2.Sort(StringComparer.Ordinal)
 
         Dim cnt As Integer = gl1.Count
         If cnt < gl2.Count Then cnt = gl2.Count
@@ -104,13 +104,14 @@ Public Class Form_ConfigReport
         Dim k As Integer = 0
         Dim s1 As String = ""
         Dim s2 As String = ""
-        ' Both lists are sorted, so this walks them as a merge: equal keys make one row, otherwise
+        ' Both lists are sorted by character code, the order that < compares in, so this walks
+        ' them as a merge: equal keys make one row, otherwise
         ' the smaller key gets a row alone and only its side moves on, until both are walked.
         Do While p1 < gl1.Count Or p2 < gl2.Count
 
             Try
                 ' The key is the first 11 characters; an exhausted list or a shorter entry gives
-                ' "~(missing)", which sorts after every name.
+                ' "~(missing)". An exhausted list's side is never taken.
                 s1 = gl1(p1).Substring(0, 11)
             Catch ex As Exception
                 s1 = "~(missing)"
@@ -121,12 +122,12 @@ Public Class Form_ConfigReport
                 s2 = "~(missing)"
             End Try
 
-            If s1 = s2 Then
+            If s1 = s2 And p1 < gl1.Count And p2 < gl2.Count Then
                 AddLine(gl1(p1), gl2(p2))
                 p1 += 1
                 p2 += 1
             Else
-                If s1 < s2 Then
+                If p2 = gl2.Count Or (p1 < gl1.Count And s1 < s2) Then
                     AddLine(gl1(p1), "")
                     p1 += 1
                 Else

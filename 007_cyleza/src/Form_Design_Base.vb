@@ -294,11 +294,11 @@ Public Partial Class Form_Design_Base
         If (chk_cursor.Checked) Then
 
             MainPanel.DrawingMode = CustomPanel.DrawingModeList.Line
-            FixedPanel.DrawingMode = CustomPanel.DrawingModeList.Line
+            If Not FixedPanel Is Nothing Then FixedPanel.DrawingMode = CustomPanel.DrawingModeList.Line
 
         Else
             MainPanel.DrawingMode = CustomPanel.DrawingModeList.SelectionRect
-            FixedPanel.DrawingMode = CustomPanel.DrawingModeList.SelectionRect
+            If Not FixedPanel Is Nothing Then FixedPanel.DrawingMode = CustomPanel.DrawingModeList.SelectionRect
 
 
         End If
@@ -309,12 +309,12 @@ Public Partial Class Form_Design_Base
         If (chbk_add_label.Checked) Then
             ' Cliccando sul panel si devono aggiungere le etichette
             MainPanel.AddingLabel = True
-            FixedPanel.AddingLabel = True
+            If Not FixedPanel Is Nothing Then FixedPanel.AddingLabel = True
 
         Else
             'Cliccando sui label non si fa nulla
             MainPanel.AddingLabel = False
-            FixedPanel.AddingLabel = False
+            If Not FixedPanel Is Nothing Then FixedPanel.AddingLabel = False
 
 
         End If

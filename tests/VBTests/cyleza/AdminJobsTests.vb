@@ -129,7 +129,8 @@ Public Class AdminJobsTests
 
     ''' <summary>
     ''' Edit current configuration: the editor lists the configuration's rows, and lists them
-    ''' again when the layout designer closes.
+    ''' again when the layout designer closes. The designer, also a new configuration's one without
+    ''' a fixed panel, takes its line and label modes.
     ''' </summary>
     <Fact>
     Public Sub ConfigEditor_ListsTheRowsAndListsThemAgainAfterTheLayoutDesigner()
@@ -146,12 +147,22 @@ Public Class AdminJobsTests
         Dim closer As New Timer With {.Interval = 200}
         AddHandler closer.Tick, Sub()
                                     For Each w As Form In Application.OpenForms
-                                        If TypeOf w Is Form_Design_Base Then closer.Stop() : w.Close() : Exit For
+                                        If TypeOf w Is Form_Design_Base Then
+                                            closer.Stop()
+                                            For Each mode As String In {"chk_cursor", "chbk_add_label"}
+                                                CType(w.Controls.Find(mode, True)(0), CheckBox).Checked = True
+                                            Next
+                                            w.Close() : Exit For
+                                        End If
                                     Next
                                 End Sub
         closer.Start()
         CType(f.MainMenuStrip.Items("menuProg"), ToolStripMenuItem).DropDownItems("menuProgEdit").PerformClick()
         Assert.Equal(expected, rows())
+        Assert.True(cyleza.Common.ConfigManager.Add("STANDIN_002") AndAlso Not cyleza.Common.ConfigManager.SetupHasHorizontalBar)
+        closer.Start()    ' a new configuration's designer, without the horizontal bar, has no fixed panel
+        CType(f.MainMenuStrip.Items("menuProg"), ToolStripMenuItem).DropDownItems("menuProgEdit").PerformClick()
+        Assert.True(closer.Enabled = False)
         f.Close()
     End Sub
 
@@ -164,9 +175,11 @@ Public Class AdminJobsTests
     Private Shared Sub ConfigDiff()
         Assert.True(cyleza.Common.ConfigManager.Add("STANDIN_002"))
         cyleza.Common.ConfigManager.WriteDataSet()
+        Assert.True(cyleza.Common.ConfigManager.Add("ÉTALON_0001"))
+        cyleza.Common.ConfigManager.WriteDataSet()
         Dim f As New Form_ConfigReport(cyleza.Common.max_User.Load_LastConfigReport(True), max_Updater_Plus.GetConfigReportString(True), 1)
         Dim cells = Grid(f, "DataGridViewConfigReport").Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(0).Value).Split(" "c)(0) & "|" & CStr(r.Cells(1).Value).Split(" "c)(0) & "|" & r.Cells(0).Style.BackColor.Name)
-        Assert.Equal({"_CONFIG_0190|_CONFIG_0190|GreenYellow", "_LANG_ITA_NEW|_LANG_ITA_NEW|GreenYellow", "STANDIN_001|STANDIN_001|GreenYellow", "|STANDIN_002|0"}, cells)
+        Assert.Equal({"_CONFIG_0190|_CONFIG_0190|GreenYellow", "_LANG_ITA_NEW|_LANG_ITA_NEW|GreenYellow", "STANDIN_001|STANDIN_001|GreenYellow", "|STANDIN_002|0", "|ÉTALON_0001|0"}, cells)
     End Sub
 
     ''' <summary>
