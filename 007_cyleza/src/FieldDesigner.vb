@@ -95,7 +95,7 @@ Friend Module FieldDesigner
   ''' <summary>
   ''' With index -1, picks the selected object whose midpoint is nearest to clickPoint, skipping
   ''' caption labels. It then selects that object through Field_MouseDown as a left click, so no context menu
-  ''' opens.
+  ''' opens. When every selected object is a caption label, nothing is selected.
   ''' </summary>
   Public Sub SelectNearest(ByRef panel As CustomPanel, ByVal clickPoint As Point, Optional ByVal index As Integer = -1)
     Dim i As Integer
@@ -117,7 +117,7 @@ Friend Module FieldDesigner
           End If
 Continua: Next
       End If
-      Field_MouseDown(panel.SelectedObjs(index), New MouseEventArgs(MouseButtons.Left, 1, clickPoint.X, clickPoint.Y, 0))
+      If index >= 0 Then Field_MouseDown(panel.SelectedObjs(index), New MouseEventArgs(MouseButtons.Left, 1, clickPoint.X, clickPoint.Y, 0))
     End If
   End Sub
   Public Sub Field_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)

@@ -1582,7 +1582,7 @@ Public Class GraphicalControl
     End Function
 
     Shared Function LayoutRowItemGetDouble(ByRef r As DataRow, id As FieldsSectionLayout) As Double
-        Return Val(LayoutRowItemGet(r, id).Replace(".", ","))
+        Return Val(LayoutRowItemGet(r, id).Replace(",", "."))
     End Function
 
     Shared Function LayoutRowItemGetBool(ByRef r As DataRow, id As FieldsSectionLayout, Optional default_value As Boolean = True) As Boolean

@@ -240,12 +240,12 @@ Public Class max_Depender
             If dep.SearchDepOptionControllo([cOBJ].Name) Then
                 Dim Occ As New List(Of DepOptionControllo)
                 ' dep's own entry is read right after its SearchDepOptionControllo call for this
-                ' name. The loop then adds the entry from every control whose current option
-                ' targets the same control, including the control that owns dep.
+                ' name. The loop then adds the entry from every other control whose current option
+                ' targets the same control; the control that owns dep gives dep's entry again.
                 Occ.Add(dep.CurrentDepOptionControllo)
                 For zz As Integer = 0 To AllControls.Count - 1
                     Dim co As DepOptionControllo = GetDepOptionControllo(AllControls.Item(zz), [cOBJ].Name)
-                    If Not co Is Nothing Then Occ.Add(co)
+                    If Not co Is Nothing AndAlso co IsNot Occ(0) Then Occ.Add(co)
                 Next
                 '***********************************************
                 'Inzio a cercare i controlli con le opzioni da aggiornare....
@@ -285,15 +285,14 @@ Public Class max_Depender
                         Next
                         Dim aggiorna As Boolean = False
                         ' Hiding wins: one Checked Nascondi hides the control. With none Checked,
-                        ' Visible is forced on only if some entry is Indeterminate. For example,
-                        ' Unchecked, Indeterminate, Unchecked gives HideFalse 2 < 3, so the
-                        ' control is shown. Three Unchecked entries leave Visible unchanged.
+                        ' one Unchecked shows it, as UpdateControl does for a single entry. All
+                        ' Indeterminate leave Visible unchanged.
                         If HideTrue > 0 Then
                             '*********************************
                             'VISIBILITA'
                             [cOBJ].Visible = False
                             aggiorna = True
-                        ElseIf HideTrue = 0 And HideFalse < Occ.Count Then
+                        ElseIf HideTrue = 0 And HideFalse > 0 Then
                             'Visibilita....
                             [cOBJ].Visible = True
                             aggiorna = True
@@ -304,7 +303,7 @@ Public Class max_Depender
                             'ABILITAZIONE
                             [cOBJ].Enabled = False
                             aggiorna = True
-                        ElseIf DisabilitaTrue = 0 And DisabilitaFalse < Occ.Count Then
+                        ElseIf DisabilitaTrue = 0 And DisabilitaFalse > 0 Then
                             [cOBJ].Enabled = True
                             aggiorna = True
                         End If
@@ -361,7 +360,7 @@ Public Class max_Depender
                 Occ.Add(dep.CurrentDepOptionControllo)
                 For zz As Integer = 0 To AllControls.Count - 1
                     Dim co As DepOptionControllo = GetDepOptionControllo(AllControls.Item(zz), [cOBJ].Name)
-                    If Not co Is Nothing Then Occ.Add(co)
+                    If Not co Is Nothing AndAlso co IsNot Occ(0) Then Occ.Add(co)
                 Next
                 '***********************************************
                 'Inzio a cercare i controlli con le opzioni da aggiornare....
@@ -405,7 +404,7 @@ Public Class max_Depender
                             'VISIBILITA'
                             [cOBJ].Visible = False
                             aggiorna = True
-                        ElseIf HideTrue = 0 And HideFalse < Occ.Count Then
+                        ElseIf HideTrue = 0 And HideFalse > 0 Then
                             'Visibilita....
                             [cOBJ].Visible = True
                             aggiorna = True
@@ -415,7 +414,7 @@ Public Class max_Depender
                             'ABILITAZIONE
                             [cOBJ].Enabled = False
                             aggiorna = True
-                        ElseIf DisabilitaTrue = 0 And DisabilitaFalse < Occ.Count Then
+                        ElseIf DisabilitaTrue = 0 And DisabilitaFalse > 0 Then
                             [cOBJ].Enabled = True
                             aggiorna = True
                         End If

@@ -157,6 +157,46 @@ Public Class CylezaTests
         Dim l1 = Assert.Single(fixd2.LineList)
         Assert.Equal({"L1", "5,6", "50,6", "2"}, {l1.Name, l1.p0.X & "," & l1.p0.Y, l1.p1.X & "," & l1.p1.Y, CStr(l1.Width)})
         Assert.Equal("L2", Assert.Single(tab2.LineList).Name)
+        Dim row As DataRow = New DataTable().Columns.Add(FieldsSectionLayout.EXTBAR_FLOODPERC.ToString).Table.Rows.Add("0,25")
+        Assert.Equal(0.25, GraphicalControl.LayoutRowItemGetDouble(row, FieldsSectionLayout.EXTBAR_FLOODPERC))
+    End Sub
+
+    ''' <summary>A check box whose options hide a field when ticked and show it when not: the field follows it.</summary>
+    <Fact>
+    Public Sub Depender_TheFieldFollowsTheOptionOfTheCheckBox()
+        Dim p = Par("GAIN", IdControl.UPDOWN, 10)
+        Dim target = UpDown(p)
+        Dim chk As New max_Ex.ExtCheckBoxPlus With {.Name = "MaxCtrl_CHECKBOX________PAR_ON"}
+        chk.myDO.Enabled = True
+        For Each hide As Boolean In {False, True}
+            Dim o As New max_Ex.DepOption(CStr(hide))
+            o.Controlli.Add(New max_Ex.DepOptionControllo(p.ObjG.NomeComponente, If(hide, max_Ex.CheckState.Checked, max_Ex.CheckState.Unchecked), max_Ex.CheckState.Null))
+            chk.myDO.Items.Add(o)
+        Next
+        Dim fixd As New CustomPanel
+        fixd.Controls.AddRange({chk, target})
+        Dim host As New Form
+        host.Controls.Add(fixd)
+        host.Show()
+        Dim dep As New max_Depender(New tag_CONTROLLO_MAX_List, New Panel, fixd, New Form_FloatList(True), Nothing)
+        chk.Checked = True
+        dep.LoadSingleDep(chk)
+        Assert.False(target.Visible)
+        chk.Checked = False
+        dep.LoadSingleDep(chk)
+        Assert.True(target.Visible)
+        host.Close()
+    End Sub
+
+    ''' <summary>The designer's nearest-object pick, given caption labels alone, selects nothing.</summary>
+    <Fact>
+    Public Sub SelectNearest_LeavesASelectionOfCaptionLabelsAlone()
+        Dim panel As New CustomPanel
+        Dim label As New Label With {.Name = Par("GAIN", IdControl.UPDOWN, 10).ObjG.NomeEtichetta}
+        panel.Controls.Add(label)
+        panel.SelectedObjs.Add(label)
+        GetType(CustomPanel).Assembly.GetType("cyleza.FieldDesigner").GetMethod("SelectNearest").Invoke(Nothing, {panel, Point.Empty, -1})
+        Assert.Same(label, Assert.Single(panel.SelectedObjs))
     End Sub
 
 End Class
