@@ -82,8 +82,8 @@ Module Start
     ''' </summary>
     Private Function ApplicationHex() As Byte()
         Dim image As Byte() = Text.Encoding.ASCII.GetBytes(New String(" "c, &H2000) & " " & FIRMWARE & " ")
-        Dim below As New CommonLib.Memory.RangeCollection() From {New CommonLib.Memory.Range(0, &H1FFF)}
-        Return Text.Encoding.ASCII.GetBytes(New CommonLib.BinaryConverterIntelHex(image, below).Text)
+        Dim calibration As New CommonLib.Memory.RangeCollection() From {New CommonLib.Memory.Range(&H2000, CUInt(image.Length - 1))}
+        Return Text.Encoding.ASCII.GetBytes(New CommonLib.BinaryConverterIntelHex(image, calibration).Text)
     End Function
 
     ''' <summary>

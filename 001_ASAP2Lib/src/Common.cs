@@ -225,7 +225,7 @@ namespace ASAP2Lib
             if (UWORD > (Math.Pow(2, 15) - 1))
             {
                 // NEG
-                UWORD -= (UInt16)(Math.Pow(2, 16));
+                return (Int16)(UWORD - Math.Pow(2, 16));
             }
 
             return (Int16)UWORD;
@@ -240,7 +240,7 @@ namespace ASAP2Lib
             if (ULONG > (Math.Pow(2, 31) - 1))
             {
                 // NEG
-                ULONG -= (UInt32)(Math.Pow(2, 32));
+                return (Int32)(ULONG - Math.Pow(2, 32));
             }
 
             return ((Int32)ULONG);
@@ -304,10 +304,10 @@ namespace ASAP2Lib
 
         public static float BYTES_TO_FLOAT(ref Byte[] b, UInt16 offset, Boolean least_significant_byte_first = true)
         {
-            // Endian convert
+            // Endian convert, on a copy so that the caller's buffer stays as it is
             if (!least_significant_byte_first)
             {
-                Array.Reverse(b, offset, 4);
+                return FloatFromBytes(new Byte[] { b[offset + 3], b[offset + 2], b[offset + 1], b[offset + 0] }, 0);
             }
 
             return FloatFromBytes(b, offset);

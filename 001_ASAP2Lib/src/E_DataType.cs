@@ -85,9 +85,7 @@ namespace ASAP2Lib
 
     public float Convert_Bytes_To_FLOAT_Value(ref byte[] b, ushort offset)
     {
-      byte[] copy = new byte[4]; // BYTES_TO_FLOAT reverses the bytes it is given
-      Array.Copy(b, offset, copy, 0, 4);
-      return Common.BYTES_TO_FLOAT(ref copy, 0, _least_significant_byte_first);
+      return Common.BYTES_TO_FLOAT(ref b, offset, _least_significant_byte_first);
     }
 
     public byte[] Convert_INT_Value_To_Bytes(long v)

@@ -31,7 +31,7 @@ namespace CommonLib
             Boolean l = false;
             while (i < t)
             {
-                if (ranges.IsInRange(i))
+                if (!ranges.IsInRange(i))
                 {
                     i++;
                     j++;
@@ -51,7 +51,7 @@ namespace CommonLib
                 }
 
                 Byte kk = 0; //до 32 байт данных
-                for (; (j < t) && (kk < 32) && (kk == 0 || ((i + kk) & 0xffff) != 0); ) //запись кончается на границе 64K
+                for (; (j < t) && (kk < 32) && (kk == 0 || (((i + kk) & 0xffff) != 0 && ranges.IsInRange(i + kk))); ) //запись кончается на границе 64K и диапазона
                     b_1[kk++] = b[j++];
 
                 _check_sum = 0;

@@ -402,7 +402,7 @@ namespace CommonLib
                     continue;
                 }
 
-                install_path = Registry.GetValue(key + "\\" + @"policy" + @"\" + s, "Install", null);
+                install_path = Registry.GetValue(@"HKEY_LOCAL_MACHINE\" + key + @"\" + s, "Install", null);
                 if (install_path != null)
 
                     return (int)install_path == 1 ? true : false;

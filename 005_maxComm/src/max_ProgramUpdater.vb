@@ -189,8 +189,8 @@ Public Class max_ProgramUpdater
         Dim save As New SaveFileDialog
 
 
-        save.FileName = "_compilato_" & versione_nuova.ToString & ".dll"
-        save.Filter = "DLL (.dll)|*.dll"
+        save.FileName = "_compilato_" & versione_nuova.ToString & ".exe"
+        save.Filter = "EXE (.exe)|*.exe"
         save.FilterIndex = 0
 
 

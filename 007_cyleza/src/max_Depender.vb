@@ -19,6 +19,7 @@ Public Class max_Depender
     Dim my_cm_list As max_Comm.tag_CONTROLLO_MAX_List = Nothing
     Dim is_form_calibra As Boolean = False    'Identifica che il depender è utilizzato in calibrazione
     Dim my_event As CalibraEvent = Nothing
+    Dim dep_u_chain As New List(Of Control)  ' Controls that LoadDepOptionU is reprocessing, outermost first
     Sub New(ByRef cm_list As max_Comm.tag_CONTROLLO_MAX_List, ByRef unique_control As ConfigManager_Ex.UniqueControls)
         my_cm_list = cm_list
         my_controlli = unique_control
@@ -433,11 +434,17 @@ Public Class max_Depender
             For Each cb In CControlsToUpdate
                 'Aggiornato anche la visibilità solo per i controlli visibili e che hanno 
                 'possibilità di modificare il loro stato
-                If cb.Visible Then
+                If cb.Visible AndAlso Not dep_u_chain.Contains(cb) Then
                     ' Applies the updated control's current option in turn, following the
-                    ' dependency chain one level deeper.
-                    LoadSingleDepU(cb)
-
+                    ' dependency chain one level deeper. A control that is already being
+                    ' reprocessed higher up the chain is not entered again, so options that
+                    ' target each other end.
+                    dep_u_chain.Add(cb)
+                    Try
+                        LoadSingleDepU(cb)
+                    Finally
+                        dep_u_chain.Remove(cb)
+                    End Try
                 End If
 
             Next

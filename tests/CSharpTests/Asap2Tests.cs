@@ -74,6 +74,9 @@ ASAP2_VERSION 1 60
             Assert.Equal(3m, a.AdjustableObjects["Mode"].Get_UpperLimit());
             Assert.Equal(4102u, a.AdjustableObjects["Flag"].P_Address);   // decimal, as the format permits
             Assert.Equal(64u, a.AdjustableObjects["Flag"].Get_BitMask());
+            byte[] big = { 0x3F, 0xC0, 0x00, 0x00 };   // 1.5, most significant byte first, read twice
+            Assert.Equal(1.5f, Common.BYTES_TO_FLOAT(ref big, 0, false));
+            Assert.Equal(1.5f, Common.BYTES_TO_FLOAT(ref big, 0, false));
         }
 
         [Fact]

@@ -50,11 +50,11 @@ namespace CSharpTests
             var block = new Block(0x1FFF0, 0x2002F);
             block.InitData(data);
             blocks.Add(block);
-            byte[] image = new byte[0x20030];
+            byte[] image = new byte[0x20040];
             Array.Copy(data, 0, image, 0x1FFF0, 64);
-            var skipped = new RangeCollection();
-            skipped.Add(new Range(0, 0x1FFEF));
-            foreach (string text in new[] { new BinaryConverterIntelHex(blocks).Text, new BinaryConverterIntelHex(image, skipped).Text })
+            var exported = new RangeCollection();
+            exported.Add(new Range(0x1FFF0, 0x2002F));
+            foreach (string text in new[] { new BinaryConverterIntelHex(blocks).Text, new BinaryConverterIntelHex(image, exported).Text })
             {
                 var hex = new FileFormatIntelHex(Encoding.ASCII.GetBytes(text), 0xEE);
                 Assert.Equal(0x1FFF0u, hex.StartAddress);

@@ -188,6 +188,31 @@ Public Class CylezaTests
         host.Close()
     End Sub
 
+    ''' <summary>In configuration mode, two hidden check boxes whose options show each other: the cascade shows both and ends.</summary>
+    <Fact>
+    Public Sub Depender_OptionsThatTargetEachOtherEndTheirCascade()
+        Dim host As New Form
+        Dim unique As New ConfigManager_Ex.UniqueControls(New DataTable().Rows, Nothing, Nothing)
+        Dim chks As New List(Of max_Ex.ExtCheckBoxPlus)
+        For Each nome In {"A", "B"}
+            Dim p = Par(nome, IdControl.CHECK, 1)
+            Dim chk As New max_Ex.ExtCheckBoxPlus With {.Name = "MaxCtrl_CHECKBOX________PAR_" & nome, .Checked = True, .Visible = False}
+            chk.myDO.Enabled = True
+            host.Controls.Add(chk)
+            unique.Items.Add(New ConfigManager_Ex.ControlInfo(chk, p))
+            chks.Add(chk)
+        Next
+        For i = 0 To 1
+            Dim o As New max_Ex.DepOption("True")
+            o.Controlli.Add(New max_Ex.DepOptionControllo(chks(1 - i).Name, max_Ex.CheckState.Unchecked, max_Ex.CheckState.Null))
+            chks(i).myDO.Items.Add(o)
+        Next
+        host.Show()
+        Call New max_Depender(New tag_CONTROLLO_MAX_List, unique).LoadSingleDepU(chks(0))
+        Assert.True(chks(0).Visible AndAlso chks(1).Visible)
+        host.Close()
+    End Sub
+
     ''' <summary>The designer's nearest-object pick, given caption labels alone, selects nothing.</summary>
     <Fact>
     Public Sub SelectNearest_LeavesASelectionOfCaptionLabelsAlone()
